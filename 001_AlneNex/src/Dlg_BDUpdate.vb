@@ -1,0 +1,227 @@
+Option Compare Text
+Imports Microsoft.Office.Interop.Excel
+Imports System.IO
+Imports System.Windows.Forms
+Imports Microsoft.Office.Interop
+#Region " Imports AutoCAD "
+Imports Autodesk.AutoCAD.ApplicationServices
+Imports Autodesk.AutoCAD.EditorInput
+Imports Autodesk.AutoCAD.Runtime
+Imports Autodesk.AutoCAD.DatabaseServices
+Imports Autodesk.AutoCAD.Geometry
+#End Region
+#If acver = "2010" Then
+Imports Autodesk.AutoCAD.Internal
+Imports Autodesk.AutoCAD.Internal.Utils
+Imports Autodesk.AutoCAD
+#ElseIf acver = "2012" Then
+Imports Autodesk.AutoCAD.Internal
+Imports Autodesk.AutoCAD.Internal.Utils
+Imports Autodesk.AutoCAD
+#End If
+
+Public Class Dlg_BDUpdate
+
+    Dim ColHG_TenHG As Integer = 0
+    Dim ColHG_CDTK As Integer = 1
+    Dim ColHG_CDDayHG As Integer = 14
+
+    ''' <summary>
+    ''' Settings are saved before BD_GetDataXML runs, so the later steps run after this dialog's
+    ''' choices are in the config file. The two loads above sit outside the Try, so an error there
+    ''' leaves this handler without closing the dialog.
+    ''' </summary>
+    Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
+        'Đọc dữ liệu Excel
+        Autodesk.AutoCAD.ApplicationServices.Application.SetSystemVariable("MODEMACRO", "Tải dữ liệu từ Excel ...")
+        DBExcelMah.DataSource = GetExcelData.LoadDataHoGa() ' excel
+        DBExcelAct.DataSource = GetExcelData.LoadDataActiveSheet() ' bình đồ từ cad có ghi chú zenlato_pipeNote, zenlato_mahole, zenlato_pipe
+        WriteConfigBD() ' ghi thông tin form
+        ZENLATO_BD.BD_GetDataXML() ' zenlato_config.xml - xoay ghi chú
+        ' Any error in this block still resets DRW and closes with OK, the same as success. The
+        ' grids and ZENLATO_BD globals are released only when no error occurs.
+        Try
+
+            ZENLATO_TD.V1_LayerStyle()
+
+            ' When both boxes are ticked, manholes are updated before pipes.
+            If CbUpdateHG.Checked Then
+                BD_UpdateManhole()
+            End If
+
+            If CbUpdateCong.Checked Then
+                BD_UpdatePipe()
+            End If
+
+            ' giải phóng dữ liệu bình đồ , biến toàn cục
+            DBExcelAct.DataSource = Nothing
+            DBExcelMah.DataSource = Nothing
+            ZENLATO_BD.BD_ReleaseVar()
+            ' DRW is reset to False on every exit: success, failure and Cancel.
+            Call WriteVTDinWindowsVersion("DRW", CStr(False))
+            DialogResult = DialogResult.OK
+            Me.Close()
+
+        Catch ex As System.Exception
+            Call WriteVTDinWindowsVersion("DRW", CStr(False))
+            DialogResult = DialogResult.OK
+            Me.Close()
+        End Try
+    End Sub
+
+    Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
+        Call WriteVTDinWindowsVersion("DRW", CStr(False))
+        DialogResult = DialogResult.Cancel
+        Me.Close()
+    End Sub
+
+#Region ""
+    ''' <summary>
+    ''' On Error Resume Next makes each step optional. A node missing from the file, or a failed
+    ''' save, is skipped silently. CreateXML runs only when the file does not exist.
+    ''' </summary>
+    Private Sub WriteConfigBD()
+        On Error Resume Next
+        If Not File.Exists(ConfigFile) Then
+            CreateXML()
+        End If
+        Dim XmlDoc As New Xml.XmlDocument
+        ' No resolver means external DTDs or entities in the file are not fetched.
+        XmlDoc.XmlResolver = Nothing
+        XmlDoc.Load(ConfigFile)
+
+        XmlDoc.DocumentElement.SelectSingleNode("BD_Precision").InnerText = cbbPrecision.Text
+        XmlDoc.DocumentElement.SelectSingleNode("BD_LengthPrecision").InnerText = cbbLengthPrecision.Text
+
+        ' Booleans are stored as "True"/"False", which the Load handler converts back.
+        XmlDoc.DocumentElement.SelectSingleNode("BD_DLi").InnerText = CStr(rtnDLi.Checked)
+        XmlDoc.DocumentElement.SelectSingleNode("BD_DLShortLength").InnerText = CStr(cbDLShortLength.Checked)
+        XmlDoc.DocumentElement.SelectSingleNode("BD_DLi_Length").InnerText = tbDLi_Length.Text
+
+        XmlDoc.DocumentElement.SelectSingleNode("BD_LoaiCong").InnerText = CStr(CbBD_LoaiCong.Checked)
+
+        XmlDoc.Save(ConfigFile)
+    End Sub
+
+    ''' <summary>
+    ''' If any error occurs, such as a missing file, reading stops and the remaining controls keep
+    ''' their designer defaults.
+    ''' </summary>
+    Private Sub Dlg_BDUpdate_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+        Try
+            Label1.UseCompatibleTextRendering = False
+            Label6.UseCompatibleTextRendering = False
+            Label9.UseCompatibleTextRendering = False
+
+            CbUpdateCong.UseCompatibleTextRendering = False
+            CbUpdateHG.UseCompatibleTextRendering = False
+            CbBD_LoaiCong.UseCompatibleTextRendering = False
+
+            rtnDL.UseCompatibleTextRendering = False
+            rtnDLi.UseCompatibleTextRendering = False
+            cbDLShortLength.UseCompatibleTextRendering = False
+
+            Dim _Reader As System.Xml.XmlReader
+            _Reader = New System.Xml.XmlTextReader(ConfigFile) With {.XmlResolver = Nothing}
+
+            Do While _Reader.Read()
+                Select Case _Reader.NodeType
+                    Case Xml.XmlNodeType.Element
+                        '______________________________________________
+                        ' Doc thong so BD_Precision
+                        If _Reader.Name = "BD_Precision" Then
+                            cbbPrecision.Text = _Reader.ReadInnerXml.ToString()
+                        End If
+                        '______________________________________________
+                        ' Doc thong so BD_LengthPrecision
+                        If _Reader.Name = "BD_LengthPrecision" Then
+                            cbbLengthPrecision.Text = _Reader.ReadInnerXml.ToString()
+                        End If
+                        '______________________________________________
+                        'Doc thong so BD_DLi
+                        If _Reader.Name = "BD_DLi" Then
+                            ' Text that is not a Boolean throws here, so the settings after it in
+                            ' the file are not loaded.
+                            rtnDLi.Checked = _Reader.ReadInnerXml.ToString()
+                        End If
+
+                        'Doc thong so BD_DLShortLength
+                        If _Reader.Name = "BD_DLShortLength" Then
+                            cbDLShortLength.Checked = _Reader.ReadInnerXml.ToString()
+                        End If
+
+                        'Doc thong so BD_DLi_Length
+                        If _Reader.Name = "BD_DLi_Length" Then
+                            tbDLi_Length.Text = _Reader.ReadInnerXml.ToString()
+                        End If
+                        '______________________________________________
+                        'Doc thong so BD_LoaiCong
+                        If _Reader.Name = "BD_LoaiCong" Then
+                            CbBD_LoaiCong.Checked = _Reader.ReadInnerXml.ToString()
+                        End If
+                End Select
+            Loop
+            _Reader.Close()
+
+            ' Setting rtnDLi to False does not tick its sibling, so rtnDL is set explicitly to
+            ' keep one option selected.
+            If rtnDLi.Checked = True Then
+                rtnDL.Checked = False
+            Else
+                rtnDL.Checked = True
+            End If
+        Catch ex As System.Exception
+        End Try
+    End Sub
+#End Region
+
+    ''' <summary>
+    ''' Returns Object. A row or column out of range throws.
+    ''' </summary>
+    Private Function GetCellValueMah(ByVal row As Integer, ByVal column As Integer)
+        Return Me.DBExcelMah.Rows(row).Cells(column).Value
+    End Function
+    Private Function GetCellValueAct(ByVal row As Integer, ByVal column As Integer)
+        Return Me.DBExcelAct.Rows(row).Cells(column).Value
+    End Function
+
+    ''' <summary>
+    ''' Handles both radio buttons, so the short-length option is only available with the D-L-i
+    ''' label. The length box follows the checkbox's ticked state even while the checkbox is
+    ''' disabled.
+    ''' </summary>
+    Private Sub rtnDLi_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rtnDLi.CheckedChanged, rtnDL.CheckedChanged
+        cbDLShortLength.Enabled = rtnDLi.Checked
+        tbDLi_Length.Enabled = cbDLShortLength.Checked
+        If tbDLi_Length.Enabled = False Then
+            Label1.ForeColor = Color.Gray
+        Else
+            Label1.ForeColor = Color.Black
+        End If
+    End Sub
+
+    Private Sub cbDLShortLength_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbDLShortLength.CheckedChanged
+        tbDLi_Length.Enabled = cbDLShortLength.Checked
+        If cbDLShortLength.Checked = False Then
+            Label1.ForeColor = Color.Gray
+        Else
+            Label1.ForeColor = Color.Black
+        End If
+    End Sub
+    Private Sub CbUpdateCong_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CbUpdateCong.CheckedChanged
+        If CbUpdateCong.Checked = True Then
+            CbUpdateCong.ForeColor = Color.Red
+        Else
+            CbUpdateCong.ForeColor = Color.Black
+        End If
+    End Sub
+
+    Private Sub CbUpdateHG_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CbUpdateHG.CheckedChanged
+        If CbUpdateHG.Checked = True Then
+            CbUpdateHG.ForeColor = Color.Red
+        Else
+            CbUpdateHG.ForeColor = Color.Black
+        End If
+    End Sub
+
+End Class

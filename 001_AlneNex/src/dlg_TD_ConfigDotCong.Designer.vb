@@ -1,0 +1,144 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class dlg_TD_ConfigDotCong
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.Rb_LoaiCong1 = New System.Windows.Forms.RadioButton()
+        Me.Label1 = New System.Windows.Forms.Label()
+        Me.Rb_LoaiCong2 = New System.Windows.Forms.RadioButton()
+        Me.Rb_LoaiCong3 = New System.Windows.Forms.RadioButton()
+        Me.TableLayoutPanel1 = New System.Windows.Forms.TableLayoutPanel()
+        Me.OK_Button = New System.Windows.Forms.Button()
+        Me.Cancel_Button = New System.Windows.Forms.Button()
+        Me.TableLayoutPanel1.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'Rb_LoaiCong1
+        '
+        Me.Rb_LoaiCong1.AutoSize = True
+        Me.Rb_LoaiCong1.Checked = True
+        Me.Rb_LoaiCong1.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Rb_LoaiCong1.Location = New System.Drawing.Point(12, 31)
+        Me.Rb_LoaiCong1.Name = "Rb_LoaiCong1"
+        Me.Rb_LoaiCong1.Size = New System.Drawing.Size(167, 17)
+        Me.Rb_LoaiCong1.TabIndex = 0
+        Me.Rb_LoaiCong1.TabStop = True
+        Me.Rb_LoaiCong1.Text = "Số lượng đốt cống - Loại cống"
+        Me.Rb_LoaiCong1.UseVisualStyleBackColor = True
+        '
+        'Label1
+        '
+        Me.Label1.AutoSize = True
+        Me.Label1.Font = New System.Drawing.Font("Segoe UI", 8.25!, System.Drawing.FontStyle.Italic, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label1.Location = New System.Drawing.Point(6, 9)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(177, 13)
+        Me.Label1.TabIndex = 1
+        Me.Label1.Text = "Thể hiện phần Loại cống - Đốt cống"
+        '
+        'Rb_LoaiCong2
+        '
+        Me.Rb_LoaiCong2.AutoSize = True
+        Me.Rb_LoaiCong2.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Rb_LoaiCong2.Location = New System.Drawing.Point(12, 54)
+        Me.Rb_LoaiCong2.Name = "Rb_LoaiCong2"
+        Me.Rb_LoaiCong2.Size = New System.Drawing.Size(112, 17)
+        Me.Rb_LoaiCong2.TabIndex = 0
+        Me.Rb_LoaiCong2.Text = "Số lượng đốt cống"
+        Me.Rb_LoaiCong2.UseVisualStyleBackColor = True
+        '
+        'Rb_LoaiCong3
+        '
+        Me.Rb_LoaiCong3.AutoSize = True
+        Me.Rb_LoaiCong3.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Rb_LoaiCong3.Location = New System.Drawing.Point(12, 77)
+        Me.Rb_LoaiCong3.Name = "Rb_LoaiCong3"
+        Me.Rb_LoaiCong3.Size = New System.Drawing.Size(70, 17)
+        Me.Rb_LoaiCong3.TabIndex = 0
+        Me.Rb_LoaiCong3.Text = "Loại cống"
+        Me.Rb_LoaiCong3.UseVisualStyleBackColor = True
+        '
+        'TableLayoutPanel1
+        '
+        Me.TableLayoutPanel1.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.TableLayoutPanel1.ColumnCount = 2
+        Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
+        Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
+        Me.TableLayoutPanel1.Controls.Add(Me.OK_Button, 0, 0)
+        Me.TableLayoutPanel1.Controls.Add(Me.Cancel_Button, 1, 0)
+        Me.TableLayoutPanel1.Location = New System.Drawing.Point(87, 100)
+        Me.TableLayoutPanel1.Name = "TableLayoutPanel1"
+        Me.TableLayoutPanel1.RowCount = 1
+        Me.TableLayoutPanel1.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
+        Me.TableLayoutPanel1.Size = New System.Drawing.Size(146, 36)
+        Me.TableLayoutPanel1.TabIndex = 2
+        '
+        'OK_Button
+        '
+        Me.OK_Button.Anchor = System.Windows.Forms.AnchorStyles.None
+        Me.OK_Button.Location = New System.Drawing.Point(3, 3)
+        Me.OK_Button.Name = "OK_Button"
+        Me.OK_Button.Size = New System.Drawing.Size(67, 30)
+        Me.OK_Button.TabIndex = 0
+        Me.OK_Button.Text = "OK"
+        '
+        'Cancel_Button
+        '
+        Me.Cancel_Button.Anchor = System.Windows.Forms.AnchorStyles.None
+        Me.Cancel_Button.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.Cancel_Button.Location = New System.Drawing.Point(76, 3)
+        Me.Cancel_Button.Name = "Cancel_Button"
+        Me.Cancel_Button.Size = New System.Drawing.Size(67, 30)
+        Me.Cancel_Button.TabIndex = 1
+        Me.Cancel_Button.Text = "Đóng"
+        '
+        'dlg_TD_ConfigDotCong
+        '
+        Me.AcceptButton = Me.OK_Button
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.CancelButton = Me.Cancel_Button
+        Me.ClientSize = New System.Drawing.Size(239, 140)
+        Me.ControlBox = False
+        Me.Controls.Add(Me.TableLayoutPanel1)
+        Me.Controls.Add(Me.Label1)
+        Me.Controls.Add(Me.Rb_LoaiCong2)
+        Me.Controls.Add(Me.Rb_LoaiCong3)
+        Me.Controls.Add(Me.Rb_LoaiCong1)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.Name = "dlg_TD_ConfigDotCong"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+        Me.Text = "Hiệu chỉnh thể hiện Loại cống"
+        Me.TableLayoutPanel1.ResumeLayout(False)
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+    Friend WithEvents Rb_LoaiCong1 As System.Windows.Forms.RadioButton
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Rb_LoaiCong2 As System.Windows.Forms.RadioButton
+    Friend WithEvents Rb_LoaiCong3 As System.Windows.Forms.RadioButton
+    Friend WithEvents TableLayoutPanel1 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents OK_Button As System.Windows.Forms.Button
+    Friend WithEvents Cancel_Button As System.Windows.Forms.Button
+
+End Class

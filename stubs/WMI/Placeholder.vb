@@ -1,0 +1,3 @@
+' Stand-in for WMI (System.Management) on this machine: see README.
+Namespace Global.System.Management
+End Namespace

@@ -6,7 +6,7 @@ Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.EditorInput
 Imports Autodesk.AutoCAD.Runtime
 Imports Autodesk.AutoCAD.Geometry
-Module M_RWRegistry
+Public Module M_RWRegistry
     Public Function AES_EncryptUni(ByVal input As String, ByVal pass As String) As String
         Dim AES As New RijndaelManaged()
         Dim Hash_AES As New MD5CryptoServiceProvider()

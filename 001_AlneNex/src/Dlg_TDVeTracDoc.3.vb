@@ -341,8 +341,8 @@ Partial Public Class Dlg_TDVeTracDoc
 
                 Ulti.AddPline(Pline_Coll, "ZENLATO_TD_Khung trac doc")
                 Pline_Coll.Clear()
-                Ulti.AddText(Microsoft.VisualBasic.Format(DoDoc, M_General.TD_Precision), TextPos0, "ZENLATO_TD_Text", M_General.TD_Text_Height)
-                Ulti.AddText(TextString, TextPos1, "ZENLATO_TD_Text", M_General.TD_Text_Height)
+                Ulti.AddText(Microsoft.VisualBasic.Format(DoDoc, M_General.TD_Precision), TextPos0, "ZENLATO_TD_Text", M_General.TD_Text_Height, 0, 1, 3)
+                Ulti.AddText(TextString, TextPos1, "ZENLATO_TD_Text", M_General.TD_Text_Height, 0, 1, 3)
                 ' Moves the cursor by the cell's scaled width, which is the same sum used for the
                 ' frame, and draws the closing tick.
                 Text_Point = New Geometry.Point3d(Text_Point.X + CD_Ngang / M_General.TD_TLN, Text_Point.Y, 0)

@@ -53,6 +53,105 @@ Partial Public Class Dlg_TDVeTracDoc
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Asks for the insertion point of the profile. A cancelled pick leaves Pick_Point as it is.
+    ''' </summary>
+    Private Sub ChonDiemDatPickPoint()
+        Dim ed As Editor = acApp.DocumentManager.MdiActiveDocument.Editor
+        Dim ppr As PromptPointResult = ed.GetPoint(New PromptPointOptions(vbLf & "Chọn điểm đặt trắc dọc: "))
+        If ppr.Status = PromptStatus.OK Then Pick_Point = ppr.Value
+    End Sub
+
+    ''' <summary>
+    ''' Draws one profile per run of consecutive pipes in the chosen rows. A run ends where a row's
+    ''' end manhole (TenHGC) is not the next row's start manhole (TenHGD), as in
+    ''' Dlg_BDVeBinhDo.VeBinhDo. Runs with fewer pipes than TD_SoLuongVe are skipped, and each
+    ''' drawn run moves the next one down by TD_Header_Length (TD_Offset).
+    ''' </summary>
+    Private Sub ZENLATO_VeTracDoc()
+        Try
+            ZENLATO_TD.V0_TD_GetData()
+            ZENLATO_TD.V1_LayerStyle()
+            ' Row heights by header position, read from the file as V3_DauTracDoc reads them.
+            Dim RowHeight(12) As String
+            Dim xnr As New XmlTextReader(ConfigFile) With {.XmlResolver = Nothing}
+            Do While xnr.Read()
+                If xnr.NodeType = XmlNodeType.Element Then
+                    For k = 1 To 12
+                        If xnr.Name = "TD_Header_H" & k & "Height" Then RowHeight(k) = xnr.ReadInnerXml()
+                    Next
+                End If
+            Loop
+            xnr.Close()
+
+            Dim iRow_i, nRow As Integer
+            ' STT in the dialog is 1-based and grid rows are 0-based; the end stops at the last
+            ' row of the sheet.
+            If TD_DrawAll Then
+                iRow_i = 0
+                nRow = DatabaseExcel.RowCount - 1
+            Else
+                iRow_i = TD_StartRow - 1
+                nRow = Math.Min(TD_EndRow, DatabaseExcel.RowCount) - 1
+            End If
+            For stt = iRow_i To nRow
+                If stt = nRow OrElse CStr(GetCellValue(stt, Col_TenHGC)) <> CStr(GetCellValue(stt + 1, Col_TenHGD)) Then
+                    If stt - iRow_i + 1 >= TD_SoLuongVe Then
+                        VeTracDocDoan(iRow_i, stt, RowHeight)
+                        Pick_Point = New Point3d(Pick_Point.X, Pick_Point.Y - TD_Header_Length, 0)
+                    End If
+                    iRow_i = stt + 1
+                End If
+            Next
+            ' The page frames drawn by V3_DauTracDoc become viewports and title blocks in a new
+            ' layout.
+            If TD_Layout Then
+                Ulti.AddLayoutZENLATO()
+                Ulti.DantrangLayoutZENLATO()
+            End If
+        Catch ex As Autodesk.AutoCAD.Runtime.Exception
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Draws the profile of rows Row_i to Row_N at Pick_Point: datum bar, header table, the rows
+    ''' that TD_Header_Check switches on, each written by what its TD_Header_Header letter names
+    ''' (the index of TD_Header_NameN), then the lines, pipes and manholes above the table.
+    ''' </summary>
+    Private Sub VeTracDocDoan(ByVal Row_i As Integer, ByVal Row_N As Integer, ByVal RowHeight() As String)
+        V2_DrawMSS(Row_i, Row_N)
+        V3_DauTracDoc(Row_i, Row_N)
+        ' The same running sum as in V3_DauTracDoc: L_Offset is the bottom of the row, and a row
+        ' with no height keeps the previous row's height.
+        Dim HeaderHeight, L_Offset As Double
+        For k = 1 To 12
+            If Convert.ToInt32(Mid(TD_Header_Check, k, 1)) = 1 Then
+                If RowHeight(k) IsNot Nothing Then HeaderHeight = Convert.ToDouble(RowHeight(k))
+                L_Offset = L_Offset + HeaderHeight
+                Select Case ConvertLetterToNum(Mid(TD_Header_Header, k, 1))
+                    Case 0 : TD_WriteCaoDo(Col_CDTKD, Col_CDTKC, Col_Length, Col_RongHGD, Col_RongHGC, Row_i, Row_N, L_Offset)
+                    Case 1 : TD_WriteCaoDo(Col_CDTND, Col_CDTNC, Col_Length, Col_RongHGD, Col_RongHGC, Row_i, Row_N, L_Offset)
+                    Case 2 : TD_WrDayCongVao(Col_Length, Col_CDDCC, Row_i, Row_N, L_Offset)
+                    Case 3 : TD_WrDayCongRa(Col_Length, Col_CDDCD, Row_i, Row_N, L_Offset)
+                    Case 4 : TD_WriteCaoDo(Col_CDDHGD, Col_CDDHGC, Col_Length, Col_RongHGD, Col_RongHGC, Row_i, Row_N, L_Offset)
+                    Case 5 : TD_WriteChieuCaoHG(Col_Length, Col_RongHGD, Col_RongHGC, Row_i, Row_N, L_Offset)
+                    Case 6 : TD_WriteDDDK(Col_Length, Col_DoDoc, Col_DK, Col_LoaiCongHopTron, Row_i, Row_N, L_Offset, HeaderHeight)
+                    Case 7 : TD_WriteLength(Row_i, Row_N, L_Offset, HeaderHeight)
+                    Case 8 : TD_WriteLyTrinh(Row_i, Row_N, L_Offset, HeaderHeight)
+                    Case 9 : TD_WrTenHG(Col_TenHGD, Col_TenHGC, Col_Length, Row_i, Row_N, L_Offset, HeaderHeight)
+                    Case 10 : TD_WrLoaiHG(Col_LoaiHGDTracDoc, Col_LoaiHGCTracDoc, Col_Length, Row_i, Row_N, L_Offset, HeaderHeight)
+                    Case 11 : TD_WrSLDC(Col_Length, Col_DotCong, Row_i, Row_N, L_Offset, HeaderHeight)
+                End Select
+            End If
+        Next
+        If TD_DrawDuongTK Then TD_DrawDuongTKTNTimHG(Col_Length, Col_CDTKD, Col_CDTKC, Col_RongHGD, Col_RongHGC, Row_i, Row_N, "ZENLATO_TD_Duong thiet ke")
+        If TD_DrawDuongTN Then TD_DrawDuongTKTNTimHG(Col_Length, Col_CDTND, Col_CDTNC, Col_RongHGD, Col_RongHGC, Row_i, Row_N, "ZENLATO_TD_Duong tu nhien")
+        TD_DrawDuongGiongTimHG(Col_Length, Col_CDDHGD, Col_CDDHGC, Col_RongHGD, Col_RongHGC, Row_i, Row_N)
+        TD_DrawPipe(Col_Length, Col_DK, Col_CDDCD, Col_CDDCC, Col_BeDayCong, Col_RongHGD, Col_RongHGC, Row_i, Row_N)
+        TD_DrawManhole(Col_Length, Col_CDTKD, Col_CDTKC, Col_CDDHGD, Col_CDDHGC, Col_RongHGD, Col_RongHGC, Row_i, Row_N)
+        TD_CongBangDuong(Col_CDDCV1, Col_DKCV1, Col_CDDCV2, Col_DKCV2, Col_Length, Col_RongHGD, Col_RongHGC, Row_i, Row_N, Col_CDDCVHGC, Col_DKCVHGC, Col_CDDCRHGC, Col_DKCRHGC)
+    End Sub
+
     Private Function GetCellValue(ByVal row As Integer, ByVal column As Integer) As Object
         Try
             Return DatabaseExcel.Rows(row).Cells(column).Value

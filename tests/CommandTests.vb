@@ -1,0 +1,109 @@
+Imports Microsoft.Win32
+Imports AlneNex
+Imports AcadHost
+Imports Autodesk.AutoCAD.ApplicationServices
+Imports Autodesk.AutoCAD.DatabaseServices
+
+''' <summary>InstallDir points at build/ZENLATO while the tests run; the host has the plug-in's commands.</summary>
+Public Class CommandFixture
+    Implements IDisposable
+
+    Private Const ZenKey As String = "HKEY_CURRENT_USER\SOFTWARE\ZENLATO"
+    Private ReadOnly _OldInstallDir As Object = Registry.GetValue(ZenKey, "InstallDir", Nothing)
+
+    Public Sub New()
+        Dim testsDir As String = IO.Path.GetDirectoryName(GetType(CommandFixture).Assembly.Location)
+        Registry.SetValue(ZenKey, "InstallDir", IO.Path.GetFullPath(IO.Path.Combine(testsDir, "..", "ZENLATO")))
+        Host.Load(GetType(ZENLATO_TD).Assembly)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If _OldInstallDir Is Nothing Then
+            Registry.CurrentUser.OpenSubKey("SOFTWARE\ZENLATO", True).DeleteValue("InstallDir", False)
+        Else
+            Registry.SetValue(ZenKey, "InstallDir", _OldInstallDir)
+        End If
+    End Sub
+
+    ''' <summary>Runs the command with the licence value set as Welcome writes it (encrypted "False"), then puts the old value back.</summary>
+    Public Shared Function RunWithFalse(valueName As String, command As String) As System.Exception
+        Dim old As Object = Registry.GetValue(ZenKey, valueName, Nothing)
+        Ulti.WriteVTDinWindowsVersion(valueName, "False")
+        Try
+            Return Host.RunCommand(command)
+        Finally
+            If old Is Nothing Then
+                Registry.CurrentUser.OpenSubKey("SOFTWARE\ZENLATO", True).DeleteValue(valueName, False)
+            Else
+                Registry.SetValue(ZenKey, valueName, old)
+            End If
+        End Try
+    End Function
+End Class
+
+Public Class CommandTests
+    Implements IClassFixture(Of CommandFixture)
+
+    Private Shared ReadOnly AppsKey As String = HostApplicationServices.Current.RegistryProductRootKey & "\Applications"
+
+    Private Shared Function FontsCopy() As String
+        Return HostSide.SupportPath.Split(";"c).First(Function(p) p.EndsWith("\fonts")) & "\uv-abc.shx"
+    End Function
+
+    <Fact>
+    Public Sub Register_WritesEntryShowsAboutOnceAndCopiesFont()
+        Try
+            Using about = FormWatch.Watch(Of Dlg_About)()
+                Assert.Null(Host.RunCommand("ZENLATO_Register"))
+                Assert.Equal(1, about.Count)
+            End Using
+            Using entry As RegistryKey = Registry.CurrentUser.OpenSubKey(AppsKey & "\ZENLATOStorm")
+                Assert.Equal("ZENLATOStorm", entry.GetValue("DESCRIPTION"))
+                Assert.Equal(14, entry.GetValue("LOADCTRLS"))
+                Assert.Equal(GetType(ZENLATO_TD).Assembly.Location, entry.GetValue("LOADER"))
+                Assert.Equal(1, entry.GetValue("MANAGED"))
+            End Using
+            Assert.True(IO.File.Exists(FontsCopy()))
+            Using about = FormWatch.Watch(Of Dlg_About)()
+                Assert.Null(Host.RunCommand("ZENLATO_Register"))
+                Assert.Equal(0, about.Count)
+            End Using
+        Finally
+            Registry.CurrentUser.OpenSubKey(AppsKey, True).DeleteSubKeyTree("ZENLATOStorm", False)
+            IO.File.Delete(FontsCopy())
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Unregister_RemovesEntry()
+        Using about = FormWatch.Watch(Of Dlg_About)()
+            Host.RunCommand("ZENLATO_Register")
+        End Using
+        IO.File.Delete(FontsCopy())
+        Assert.Null(Host.RunCommand("ZENLATO_Unregister"))
+        Assert.Null(Registry.CurrentUser.OpenSubKey(AppsKey & "\ZENLATOStorm"))
+    End Sub
+
+    <Theory>
+    <InlineData("ZENLATO_SettingHeader")>
+    <InlineData("ZENLATO_SettingXref")>
+    <InlineData("ZENLATO_DrawProfiles")>
+    <InlineData("ZENLATO_DrawPlanning")>
+    <InlineData("ZENLATO_EditHeaderName")>
+    Public Sub DrwFalse_ShowsNotice(command As String)
+        Using notice = FormWatch.Watch(Of Dlg_ThongBao)()
+            Assert.Null(CommandFixture.RunWithFalse("DRW", command))
+            Assert.Equal(1, notice.Count)
+            Assert.Empty(notice.Others)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub UpdatePlanning_LicFalse_ShowsError200()
+        Dim code As String = Nothing
+        Using err = FormWatch.Watch(Of Dlg_Error)(Sub(f) code = f.Controls.Find("lbErrMaLoi", True)(0).Text)
+            Assert.Null(CommandFixture.RunWithFalse("LIC", "ZENLATO_UpdatePlanning"))
+        End Using
+        Assert.EndsWith("200", code)
+    End Sub
+End Class

@@ -1,0 +1,130 @@
+' Stand-in for AutoCAD's Autodesk.AutoCAD.Runtime (exception with error status, command attribute,
+' progress meter) so the plug-in builds and runs without AutoCAD. Only the members the plug-in calls.
+Namespace Autodesk.AutoCAD.Runtime
+
+    Public Enum ErrorStatus
+        OK = 0
+        NotImplementedYet
+        InvalidInput
+        KeyNotFound
+        DuplicateKey
+        DuplicateRecordName
+        NullObjectId
+        WasErased
+        NotOpenForWrite
+        NoActiveTransactions
+        WrongDatabase
+        FileNotFound
+        FilerError
+        UndefinedLineType
+        InvalidSymbolTableName
+        InvalidKey
+        NotApplicable
+        CannotBeErasedByCaller
+        NoDatabase
+        AlreadyInDb
+        NotInDatabase
+        WrongObjectType
+        InvalidIndex
+        OutOfRange
+        LockViolation
+    End Enum
+
+    Public Class Exception
+        Inherits System.Exception
+
+        Public ReadOnly Property ErrorStatus As ErrorStatus
+
+        Public Sub New(ByVal status As ErrorStatus)
+            MyBase.New("e" & status.ToString())
+            ErrorStatus = status
+        End Sub
+
+        Public Sub New(ByVal status As ErrorStatus, ByVal message As String)
+            MyBase.New(message)
+            ErrorStatus = status
+        End Sub
+    End Class
+
+    <Flags>
+    Public Enum CommandFlags
+        Modal = 0
+        Transparent = 1
+        UsePickSet = 2
+        Redraw = 4
+        NoPerspective = 8
+        NoMultiple = 16
+        NoTileMode = 32
+        NoPaperSpace = 64
+        NoOem = 256
+        Undefined = 512
+        InProgress = 1024
+        Defun = 2048
+        NoNewStack = 65536
+        NoInternalLock = 131072
+        DocReadLock = 524288
+        DocExclusiveLock = 1048576
+        Session = 2097152
+        Interruptible = 4194304
+        NoHistory = 8388608
+        NoUndoMarker = 16777216
+        NoBlockEditor = 33554432
+        NoActionRecording = 67108864
+        ActionMacro = 134217728
+        NoInferConstraint = 1073741824
+    End Enum
+
+    ''' <summary>Marks a method as a command; the host finds commands by this attribute.</summary>
+    <AttributeUsage(AttributeTargets.Method, AllowMultiple:=True)>
+    Public NotInheritable Class CommandMethodAttribute
+        Inherits Attribute
+
+        Public ReadOnly Property GlobalName As String
+        Public ReadOnly Property Flags As CommandFlags
+
+        Public Sub New(ByVal globalName As String)
+            Me.New(globalName, CommandFlags.Modal)
+        End Sub
+
+        Public Sub New(ByVal globalName As String, ByVal flags As CommandFlags)
+            Me.GlobalName = globalName
+            Me.Flags = flags
+        End Sub
+    End Class
+
+    ''' <summary>A progress meter; the progress is written to the console (the host's output).</summary>
+    Public Class ProgressMeter
+        Implements IDisposable
+
+        Private _limit As Integer
+        Private _pos As Integer
+        Private _title As String = ""
+
+        Public Sub SetLimit(ByVal max As Integer)
+            _limit = max
+        End Sub
+
+        Public Sub Start(ByVal displayString As String)
+            _title = displayString
+            _pos = 0
+            Console.WriteLine(_title)
+        End Sub
+
+        Public Sub Start()
+            Start("")
+        End Sub
+
+        Public Sub MeterProgress()
+            _pos += 1
+            Console.WriteLine(_title & " " & _pos & "/" & _limit)
+        End Sub
+
+        Public Sub [Stop]()
+            _pos = 0
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+        End Sub
+    End Class
+
+End Namespace

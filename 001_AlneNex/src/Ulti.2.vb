@@ -1,4 +1,3 @@
-Imports Microsoft.VisualBasic
 Imports System.Data.OleDb
 Imports Excel = Microsoft.Office.Interop.Excel
 Imports System

@@ -185,21 +185,13 @@ Partial Class Dlg_editHeader
         Me.tbHeaderName6.Size = New System.Drawing.Size(320, 20)
         Me.tbHeaderName6.TabIndex = 11
         '
-        'btnConfigChieuCaoHG
-        '
-        Me.btnConfigChieuCaoHG.Location = New System.Drawing.Point(396, 141)
-        Me.btnConfigChieuCaoHG.Name = "btnConfigChieuCaoHG"
-        Me.btnConfigChieuCaoHG.Size = New System.Drawing.Size(25, 22)
-        Me.btnConfigChieuCaoHG.TabIndex = 12
-        Me.btnConfigChieuCaoHG.Text = "..."
-        '
         'lbHeaderName7
         '
         Me.lbHeaderName7.AutoSize = True
         Me.lbHeaderName7.Location = New System.Drawing.Point(12, 171)
         Me.lbHeaderName7.Name = "lbHeaderName7"
         Me.lbHeaderName7.Size = New System.Drawing.Size(45, 13)
-        Me.lbHeaderName7.TabIndex = 13
+        Me.lbHeaderName7.TabIndex = 12
         Me.lbHeaderName7.Text = "Hàng 7"
         '
         'tbHeaderName7
@@ -207,7 +199,15 @@ Partial Class Dlg_editHeader
         Me.tbHeaderName7.Location = New System.Drawing.Point(70, 168)
         Me.tbHeaderName7.Name = "tbHeaderName7"
         Me.tbHeaderName7.Size = New System.Drawing.Size(320, 20)
-        Me.tbHeaderName7.TabIndex = 14
+        Me.tbHeaderName7.TabIndex = 13
+        '
+        'btnConfigChieuCaoHG
+        '
+        Me.btnConfigChieuCaoHG.Location = New System.Drawing.Point(396, 167)
+        Me.btnConfigChieuCaoHG.Name = "btnConfigChieuCaoHG"
+        Me.btnConfigChieuCaoHG.Size = New System.Drawing.Size(25, 22)
+        Me.btnConfigChieuCaoHG.TabIndex = 14
+        Me.btnConfigChieuCaoHG.Text = "..."
         '
         'lbHeaderName8
         '
@@ -324,9 +324,9 @@ Partial Class Dlg_editHeader
         Me.Controls.Add(Me.tbHeaderName5)
         Me.Controls.Add(Me.lbHeaderName6)
         Me.Controls.Add(Me.tbHeaderName6)
-        Me.Controls.Add(Me.btnConfigChieuCaoHG)
         Me.Controls.Add(Me.lbHeaderName7)
         Me.Controls.Add(Me.tbHeaderName7)
+        Me.Controls.Add(Me.btnConfigChieuCaoHG)
         Me.Controls.Add(Me.lbHeaderName8)
         Me.Controls.Add(Me.tbHeaderName8)
         Me.Controls.Add(Me.lbHeaderName9)

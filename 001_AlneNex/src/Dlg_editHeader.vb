@@ -61,7 +61,7 @@ Public Class Dlg_editHeader
     End Sub
 
     ''' <summary>
-    ''' The manhole height row. Its dialog saves how the height is measured and the slab
+    ''' The manhole height row (7). Its dialog saves how the height is measured and the slab
     ''' thicknesses; it writes no row name.
     ''' </summary>
     Private Sub btnConfigChieuCaoHG_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnConfigChieuCaoHG.Click

@@ -169,7 +169,7 @@ Partial Class Dlg_TDVeTracDoc
         Me.tbEnd.Size = New System.Drawing.Size(53, 21)
         Me.tbEnd.TabIndex = 3
         Me.tbEnd.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
-        Me.tbEnd.Value = New Decimal(New Integer() {1, 0, 0, 0})
+        Me.tbEnd.Value = New Decimal(New Integer() {88157, 0, 0, 0})
         '
         'tbStart
         '

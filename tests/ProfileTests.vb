@@ -1,0 +1,256 @@
+Imports System.Globalization
+Imports System.Xml
+Imports Microsoft.Win32
+Imports AlneNex
+Imports AcadHost
+Imports Autodesk.AutoCAD.ApplicationServices
+Imports Autodesk.AutoCAD.DatabaseServices
+
+''' <summary>
+''' Longitudinal profiles: each test writes its own workbook (three runs M1..M4, N1..N4, P1..P13), sets LIC as
+''' Welcome writes it (False, so the trial limits hold), opens the dialogs behind the DRW check, types into them,
+''' and reads the drawing in the host's text form. app.config and the registry values are put back after each test.
+''' Pick point 100,200; TD_TLN 0.5 and manholes 1 m wide, so pipe M1-M2 (30 m) spans 62 units.
+''' </summary>
+Public Class ProfileTests
+    Implements IDisposable
+
+    Private Const Key As String = "HKEY_CURRENT_USER\SOFTWARE\ZENLATO"
+    Private Shared ReadOnly Inv As CultureInfo = CultureInfo.InvariantCulture
+    Private ReadOnly _Config As String = Registry.GetValue(Key, "InstallDir", "") & "\app.config"
+    Private ReadOnly _ConfigText As Byte() = IO.File.ReadAllBytes(_Config.Replace("\", "/"))
+    Private ReadOnly _Saved As New Dictionary(Of String, Object)
+    Private ReadOnly _Book As String = IO.Path.Combine(IO.Path.GetTempPath, "ProfileTests.xlsx")
+
+    Public Sub New()
+        For Each name In {"RecentFile", "SheetName", "LIC", "DRW"}
+            _Saved(name) = Registry.GetValue(Key, name, Nothing)
+        Next
+        Dim rows As New List(Of Object()) From {New Object() {"STT"}, New Object() {"-"}, New Object() {"-"}}
+        For k = 0 To 17
+            ' Run M: 30, 40, 25 m from design level 12.30; run N: 3 x 20 m from 8.60; run P: 12 x 10 m from 9.00.
+            Dim run As String = If(k < 3, "M", If(k < 6, "N", "P"))
+            Dim j As Integer = If(k < 3, k, If(k < 6, k - 3, k - 6))
+            Dim length As Double = If(k < 3, {30.0, 40.0, 25.0}(j), If(k < 6, 20.0, 10.0))
+            Dim total As Double = If(k < 3, {30.0, 70.0, 95.0}(j), length * (j + 1))
+            Dim top As Double = If(k < 3, 12.3, If(k < 6, 8.6, 9.0)) - 0.2 * j
+            rows.Add(New Object() {k + 1, run & (j + 1), run & (j + 2), "Ha", "Ha", top - 1.7, 0, top - 1.7, 0, top, top - 0.2,
+                                   top - 1.7, top - 1.85, top, top - 0.2, top - 0.3, top - 0.5, top - 1.8, top - 2.0, 600, length, total, 0.5,
+                                   0, 0, 0, 0, 1.0, 1.0, 0.05, 1, "BTCT 004", top - 2, 400, top - 2, 0, "H1", "H1", length + 1, total + j + 1, 0,
+                                   0, 0, 0, 0, "600", 0, 0, "T", "T", 0, 0, "T", "T"})
+        Next
+        XlsxFile.Write(_Book, ("Cong", rows.ToArray))
+        Registry.SetValue(Key, "RecentFile", _Book)
+        Registry.SetValue(Key, "SheetName", "Cong")
+        Ulti.WriteVTDinWindowsVersion("LIC", "False")
+        Host.Start()
+        Application.DocumentManager.MdiActiveDocument = New Document(New Database(True, False))
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        IO.File.WriteAllBytes(_Config.Replace("\", "/"), _ConfigText)
+        For Each v In _Saved
+            If v.Value Is Nothing Then
+                Registry.CurrentUser.OpenSubKey("SOFTWARE\ZENLATO", True).DeleteValue(v.Key, False)
+            Else
+                Registry.SetValue(Key, v.Key, v.Value)
+            End If
+        Next
+        IO.File.Delete(_Book)
+        Host.Answers.Clear()
+        HostSide.CommandQueue.Clear()
+        Application.SetSystemVariable("TILEMODE", 1)
+    End Sub
+
+    Private Sub SetConfig(ParamArray values() As (Name As String, Value As String))
+        Dim doc As New XmlDocument
+        doc.Load(_Config.Replace("\", "/"))
+        For Each v In values
+            doc.DocumentElement.SelectSingleNode(v.Name).InnerText = v.Value
+        Next
+        doc.Save(_Config.Replace("\", "/"))
+    End Sub
+
+    Private Function Config(name As String) As String
+        Dim doc As New XmlDocument
+        doc.Load(_Config.Replace("\", "/"))
+        Return doc.DocumentElement.SelectSingleNode(name).InnerText
+    End Function
+
+    Private Shared Function Ctl(Of T As Control)(f As Form, name As String) As T
+        Return CType(f.Controls.Find(name, True)(0), T)
+    End Function
+
+    ''' <summary>Opens the profile dialog (as the command does once DRW passes), lets type() fill it, presses OK and answers the point prompt.</summary>
+    Private Shared Sub Draw(Optional type As Action(Of Dlg_TDVeTracDoc) = Nothing)
+        Host.Answers.Enqueue("100,200")
+        Using w = FormWatch.Watch(Of Dlg_TDVeTracDoc)(Sub(f)
+                                                          If type IsNot Nothing Then type(f)
+                                                          f.AcceptButton.PerformClick()
+                                                      End Sub)
+            Using f As New Dlg_TDVeTracDoc
+                f.ShowDialog()
+            End Using
+            Assert.Equal(1, w.Count)
+            Assert.Empty(w.Others)
+        End Using
+    End Sub
+
+    ''' <summary>The drawing as the host writes it: one entity a line, the type name under the key "" and its fields.</summary>
+    Private Shared Function Entities() As List(Of Dictionary(Of String, String))
+        Dim sw As New IO.StringWriter
+        DrawingText.Write(Application.DocumentManager.MdiActiveDocument.Database, sw)
+        Dim list As New List(Of Dictionary(Of String, String))
+        For Each line In sw.ToString.Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries)
+            If line.StartsWith("#") Then Continue For
+            Dim parts As String() = line.Split(vbTab)
+            Dim e As New Dictionary(Of String, String) From {{"", parts(0)}}
+            For Each p In parts.Skip(1)
+                e(p.Substring(0, p.IndexOf("="c))) = p.Substring(p.IndexOf("="c) + 1)
+            Next
+            list.Add(e)
+        Next
+        Return list
+    End Function
+
+    ''' <summary>"x,y" rounded to 0.01, in invariant culture.</summary>
+    Private Shared Function XY(point As String) As String
+        Dim v = point.Split(","c).Select(Function(s) Math.Round(Double.Parse(s, Inv), 2).ToString(Inv)).ToArray
+        Return v(0) & "," & v(1)
+    End Function
+
+    ''' <summary>Where the drawing has the text: the positions "x,y" of every DBText with it, in drawing order.</summary>
+    Private Shared Function TextAt(text As String) As String
+        Return String.Join(" ", Entities.Where(Function(e) e("") = "DBText" AndAlso e("TextString") = text).Select(Function(e) XY(e("Position"))))
+    End Function
+
+    Private Shared Function OnLayer(layer As String) As List(Of Dictionary(Of String, String))
+        Return Entities.Where(Function(e) e.ContainsKey("Layer") AndAlso e("Layer") = layer).ToList
+    End Function
+
+    <Fact>
+    Public Sub DrawProfiles_TwoRunsFromWorkbook()
+        SetConfig(("TD_Start", "1"), ("TD_End", "6"), ("TD_Item", "2"), ("TD_MSSFixed", "5"))
+        Draw()
+        ' Run M at 100,200: title over the run (100 + 196/2 - 50/2, 200 + (13 - 5)/0.1 + 15).
+        Assert.Equal("173,295", TextAt("TRẮC DỌC ĐỌAN CỐNG M1 ÷ M4"))
+        ' Design levels in header row 1 (height 10): at the manhole centres 100, 162, 244, 296.
+        Assert.Equal("100,191", TextAt("12.30"))
+        Assert.Equal("296,191", TextAt("11.70"))
+        Assert.StartsWith("47,195 ", TextAt("Cao độ thiết kế (m)"))
+        ' Slope and size of M1-M2 in row 6 (F, rows 1-6 are 66 high): above and below the diagonal.
+        Assert.Contains("133,142", TextAt("0.50"))
+        Assert.Contains("129,136", TextAt("D600"))
+        ' Run N, TD_Offset 200 lower: natural level of N1 in row 2.
+        Assert.Equal("138,55", TextAt("TRẮC DỌC ĐỌAN CỐNG N1 ÷ N4"))
+        Assert.Equal("100,-19", TextAt("8.30"))
+        Assert.Equal("", TextAt("TRẮC DỌC ĐỌAN CỐNG P1 ÷ P13"))
+    End Sub
+
+    <Fact>
+    Public Sub Trial_EndRow15_Rows7To12Off_NoLayout()
+        SetConfig(("TD_Draw", "True"), ("TD_End", "40"), ("TD_Layout", "True"), ("TD_Precision", "0.000"))
+        Draw()
+        Assert.Equal("15", Config("TD_End"))
+        Assert.Equal("False", Config("TD_Draw"))
+        Assert.Equal("False", Config("TD_Layout"))
+        ' Row 15 is P9-P10, so run P stops there.
+        Assert.Equal("174,-85", TextAt("TRẮC DỌC ĐỌAN CỐNG P1 ÷ P10"))
+        Assert.Equal(3, Entities.Where(Function(e) e("") = "DBText" AndAlso e("TextString").StartsWith("TRẮC DỌC")).Count)
+        Assert.Equal(3, TextAt("Đường kính (mm) - Độ dốc (%)").Split(" "c).Length)
+        Assert.Equal("", TextAt("Chiều cao hố ga (m)"))
+        Assert.Equal("", TextAt("Tên hố ga"))
+        Assert.Empty(OnLayer("ZENLATO_Layout_Khung TD"))
+        Assert.Equal("100,191", TextAt("12.30"))
+        Assert.Equal(3, TextAt("Thoát nước ZENLATO [Phiên bản miễn phí] - https://drainage-profile.example").Split(" "c).Length)
+    End Sub
+
+    <Fact>
+    Public Sub StartAfterEnd_IsPulledBack()
+        SetConfig(("TD_Start", "1"), ("TD_End", "6"), ("TD_Item", "1"))
+        Dim start As Decimal
+        Draw(Sub(f)
+                 Ctl(Of NumericUpDown)(f, "tbEnd").Value = 5
+                 Ctl(Of NumericUpDown)(f, "tbStart").Value = 9
+                 start = Ctl(Of NumericUpDown)(f, "tbStart").Value
+             End Sub)
+        Assert.Equal(5D, start)
+        Assert.Equal("5", Config("TD_Start"))
+        Assert.Equal("96,305", TextAt("TRẮC DỌC ĐỌAN CỐNG N2 ÷ N3"))
+        Assert.Single(Entities.Where(Function(e) e("") = "DBText" AndAlso e("TextString").StartsWith("TRẮC DỌC")))
+    End Sub
+
+    <Fact>
+    Public Sub HeaderAndXrefDialogs_SaveAndNextProfileUsesThem()
+        SetConfig(("TD_Start", "1"), ("TD_End", "6"), ("TD_Item", "2"), ("TD_MSSFixed", "5"))
+        Using w = FormWatch.Watch(Of Dlg_TDDauTracDoc)(Sub(f)
+                                                           Ctl(Of TextBox)(f, "tbTD_Offset").Text = "300"
+                                                           Ctl(Of ComboBox)(f, "tbDTD_TextCase").SelectedIndex = 0
+                                                           Ctl(Of TextBox)(f, "TbDTDRow1").Text = "16"
+                                                           f.AcceptButton.PerformClick()
+                                                       End Sub)
+            Using f As New Dlg_TDDauTracDoc
+                f.ShowDialog()
+            End Using
+        End Using
+        Assert.Equal("ZENLATO_DrawProfiles", String.Join(" ", HostSide.CommandQueue))
+        HostSide.CommandQueue.Clear()
+        Host.Answers.Enqueue("12.5,34")
+        Using w = FormWatch.Watch(Of Dlg_TDXref)(Sub(f)
+                                                     Ctl(Of CheckBox)(f, "CbVeDuongThietKe").Checked = False
+                                                     Ctl(Of Button)(f, "btnXrefClick").PerformClick()
+                                                     f.AcceptButton.PerformClick()
+                                                 End Sub)
+            Using f As New Dlg_TDXref
+                f.ShowDialog()
+            End Using
+        End Using
+        Assert.Equal("ZENLATO_DrawProfiles", String.Join(" ", HostSide.CommandQueue))
+        HostSide.CommandQueue.Clear()
+        Assert.Equal("300 0 16 False 12.5 34", String.Join(" ",
+                     Config("TD_Offset"), Config("TD_Header_TextCase"), Config("TD_Header_H1Height"), Config("TD_DrawDuongTK"), Config("TD_XrefX"), Config("TD_XrefY")))
+        Application.DocumentManager.MdiActiveDocument = New Document(New Database(True, False))
+        Draw()
+        ' Row 1 is 16 high and names are upper case; run N is 300 lower.
+        Assert.StartsWith("47,192 ", TextAt("CAO ĐỘ THIẾT KẾ (M)"))
+        Assert.Equal("100,185", TextAt("12.30"))
+        Assert.Equal("138,-45", TextAt("TRẮC DỌC ĐỌAN CỐNG N1 ÷ N4"))
+        Assert.Empty(OnLayer("ZENLATO_TD_Duong thiet ke").Where(Function(e) e("") = "Polyline"))
+        Assert.Equal(2, OnLayer("ZENLATO_TD_Duong tu nhien").Where(Function(e) e("") = "Polyline").Count)
+    End Sub
+
+    <Fact>
+    Public Sub Runs_SplitWhereChainBreaks_ShortRunsSkipped()
+        ' Rows 2-6: M2-M3-M4 (2 pipes) then N1..N4 (3 pipes); with at least 3 pipes only N is drawn, at the pick point.
+        SetConfig(("TD_Start", "2"), ("TD_End", "6"), ("TD_Item", "3"), ("TD_MSSFixed", "5"))
+        Draw()
+        Assert.Equal("138,255", TextAt("TRẮC DỌC ĐỌAN CỐNG N1 ÷ N4"))
+        Assert.Single(Entities.Where(Function(e) e("") = "DBText" AndAlso e("TextString").StartsWith("TRẮC DỌC")))
+    End Sub
+
+    <Fact>
+    Public Sub Datum_FromTypedLevelUpToWholeNumberAboveHighest()
+        SetConfig(("TD_Start", "1"), ("TD_End", "6"), ("TD_Item", "2"))
+        Draw(Sub(f) Ctl(Of NumericUpDown)(f, "tbMssCoDinh").Value = 5)
+        ' Run M (highest 12.30): bands 6.00 to 13.00, one per metre (10 units); run N (8.60) up to 9.00.
+        Assert.Equal("92,200 92,0", TextAt("MSS: 5.00"))
+        Assert.Equal("92,210 92,10", TextAt("6.00"))
+        Assert.Equal("92,280", TextAt("13.00"))
+        Assert.Equal("92,240 92,40", TextAt("9.00"))
+        ' Levels are measured up from the datum: design level 12.30 of M1 at 200 + 7.3 / 0.1.
+        Dim line = OnLayer("ZENLATO_TD_Duong thiet ke").First(Function(e) e("") = "Polyline")
+        Assert.Equal("100,273", XY(line("Points").Split(";"c)(0) & ",0"))
+    End Sub
+
+    <Fact>
+    Public Sub HeaderRows_InTheOrderOfTheirLetters()
+        ' Row 1 (12 high) shows the manhole names (J), row 2 (10) the design levels (A).
+        SetConfig(("TD_Start", "1"), ("TD_End", "3"), ("TD_Header_Header", "JAFBCDEGHIKL"), ("TD_Header_H1Height", "12"), ("TD_MSSFixed", "5"))
+        Draw()
+        Assert.Equal("47,194", TextAt("Tên hố ga"))
+        Assert.Equal("100,194", TextAt("M1"))
+        Assert.Equal("296,194", TextAt("M4"))
+        Assert.Equal("47,183", TextAt("Cao độ thiết kế (m)"))
+        Assert.Equal("100,179", TextAt("12.30"))
+    End Sub
+End Class

@@ -186,6 +186,84 @@ Public Class Dlg_BDUpdate
     End Function
 
     ''' <summary>
+    ''' The work of ZENLATO_BD.BD_UpdateManhole_V2 from this dialog's manhole grid: each
+    ''' ZENLATO_BD_M tag in model space whose HG is found in column ColHG_TenHG gets CD1 (design
+    ''' level) and CD2 (manhole-bottom level) formatted with BD_Precision. A tag whose manhole is
+    ''' not in the sheet keeps its values.
+    ''' </summary>
+    Private Sub BD_UpdateManhole()
+        Dim bd_doc = Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument
+        Dim db = bd_doc.Database
+        Using tr = bd_doc.TransactionManager.StartTransaction()
+            Dim bt As BlockTable = tr.GetObject(db.BlockTableId, OpenMode.ForRead)
+            Dim btr As BlockTableRecord = tr.GetObject(bt(BlockTableRecord.ModelSpace), OpenMode.ForRead)
+            For Each acObjId As ObjectId In btr
+                Dim r As BlockReference = TryCast(tr.GetObject(acObjId, OpenMode.ForRead), BlockReference)
+                If r IsNot Nothing AndAlso r.Name = "ZENLATO_BD_M" Then
+                    Dim maHo As String = ""
+                    For Each attId As ObjectId In r.AttributeCollection
+                        Dim attRef As AttributeReference = TryCast(tr.GetObject(attId, OpenMode.ForRead), AttributeReference)
+                        If attRef IsNot Nothing AndAlso attRef.Tag = "HG" Then maHo = attRef.TextString
+                    Next
+                    For i As Integer = 0 To DBExcelMah.RowCount - 1
+                        If Convert.ToString(GetCellValueMah(i, ColHG_TenHG)) = maHo Then
+                            'cap nhat cao do
+                            For Each attId As ObjectId In r.AttributeCollection
+                                Dim attRef As AttributeReference = TryCast(tr.GetObject(attId, OpenMode.ForWrite), AttributeReference)
+                                If attRef.Tag = "CD1" Then
+                                    attRef.TextString = Format(CDbl(GetCellValueMah(i, ColHG_CDTK)), BD_Precision)
+                                ElseIf attRef.Tag = "CD2" Then
+                                    attRef.TextString = Format(CDbl(GetCellValueMah(i, ColHG_CDDayHG)), BD_Precision)
+                                End If
+                            Next
+                            Exit For
+                        End If
+                    Next
+                End If
+            Next
+            tr.Commit()
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Each ZENLATO_BD_P label in model space finds its pipe row in DBExcelAct by its start and
+    ''' end manholes (P2, P3) and gets its D-L-i text (P1) anew, by the rules the plan drawing uses
+    ''' (Dlg_BDVeBinhDo.BD_TextDLi). A label whose pipe is not in the sheet keeps its text.
+    ''' </summary>
+    Private Sub BD_UpdatePipe()
+        Dim bd_doc = Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument
+        Dim db = bd_doc.Database
+        Using tr = bd_doc.TransactionManager.StartTransaction()
+            Dim bt As BlockTable = tr.GetObject(db.BlockTableId, OpenMode.ForRead)
+            Dim btr As BlockTableRecord = tr.GetObject(bt(BlockTableRecord.ModelSpace), OpenMode.ForRead)
+            For Each acObjId As ObjectId In btr
+                Dim r As BlockReference = TryCast(tr.GetObject(acObjId, OpenMode.ForRead), BlockReference)
+                If r IsNot Nothing AndAlso r.Name = "ZENLATO_BD_P" Then
+                    Dim attP1 As AttributeReference = Nothing
+                    Dim DiaChiHGD As String = ""
+                    Dim DiaChiHGC As String = ""
+                    For Each attId As ObjectId In r.AttributeCollection
+                        Dim attRef As AttributeReference = TryCast(tr.GetObject(attId, OpenMode.ForWrite), AttributeReference)
+                        If attRef.Tag = "P1" Then attP1 = attRef
+                        If attRef.Tag = "P2" Then DiaChiHGD = attRef.TextString
+                        If attRef.Tag = "P3" Then DiaChiHGC = attRef.TextString
+                    Next
+                    For i As Integer = 0 To DBExcelAct.RowCount - 1
+                        If Convert.ToString(GetCellValueAct(i, Col_TenHGD)) = DiaChiHGD And Convert.ToString(GetCellValueAct(i, Col_TenHGC)) = DiaChiHGC Then
+                            ' Box culverts (LoaiCongHopTron not "0") are labelled with their size.
+                            Dim CheckKetHop As Boolean = CStr(GetCellValueAct(i, Col_LoaiCongHopTron)) <> "0"
+                            If attP1 IsNot Nothing Then attP1.TextString = Dlg_BDVeBinhDo.BD_TextDLi(CStr(GetCellValueAct(i, Col_KichThuocCongHop)), CheckKetHop, _
+                                CDbl(GetCellValueAct(i, Col_DK)), CDbl(GetCellValueAct(i, Col_Length)), CDbl(GetCellValueAct(i, Col_DoDoc)))
+                            Exit For
+                        End If
+                    Next
+                End If
+            Next
+            tr.Commit()
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' Handles both radio buttons, so the short-length option is only available with the D-L-i
     ''' label. The length box follows the checkbox's ticked state even while the checkbox is
     ''' disabled.

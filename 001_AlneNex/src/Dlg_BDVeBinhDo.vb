@@ -285,7 +285,7 @@ Public Class Dlg_BDVeBinhDo
             TrialVersion = Not ReadWindowsVersion()
             ' The trial limits are applied again here, on the values read through BD_GetDataXML,
             ' so they hold whatever the config file contains. BD_EndRow 15 stops drawing at row
-            ' index 14.
+            ' index 14, or at the sheet's last row when it has fewer.
             If TrialVersion = True Then
                 BD_Precision = "0.00"
                 BD_LengthPrecision = "0.0"
@@ -305,6 +305,7 @@ Public Class Dlg_BDVeBinhDo
                 iRow_N = BD_StartRow - 1
                 nRow = BD_EndRow - 1
             End If
+            If nRow > DatabaseExcel.RowCount() - 1 Then nRow = DatabaseExcel.RowCount() - 1
             ' Starting one below the first row makes the first run begin at iRow_N.
             iRow_i = iRow_N - 1
             ' Rows are grouped into runs of consecutive pipes. A run ends at a row whose end
@@ -570,46 +571,53 @@ Public Class Dlg_BDVeBinhDo
                         Rotate = Rotate + Math.PI
                     End If
                 End If
-                If BD_DLi = True Then
-                    If BD_ShortDLCheck = True Then
-                        ' With the short-length option, pipes shorter than BD_ShortDLValue get
-                        ' only D and L, and longer ones still get the slope. D600, L 35.456, i
-                        ' 0.25 with length precision "0.0" gives "D600;L35.5;i0.25".
-                        If ChieuDaiHoa < BD_ShortDLValue Then
-                            ' Box culverts (LoaiCongHopTron not "0") are labelled with their size
-                            ' text instead of "D" plus the diameter.
-                            If CheckKetHop = True Then
-                                D_i_L = KichThuocCongHop & ";L" & Format(ChieuDaiHoa, BD_LengthPrecision)
-                            Else
-                                D_i_L = "D" & Format(Dk, "0") & ";L" & Format(ChieuDaiHoa, BD_LengthPrecision)
-                            End If
-                        Else
-                            If CheckKetHop = True Then
-                                D_i_L = KichThuocCongHop & ";L" & Format(ChieuDaiHoa, BD_LengthPrecision) & ";i" & Format(DoDoc, "0.00")
-                            Else
-                                D_i_L = "D" & Format(Dk, "0") & ";L" & Format(ChieuDaiHoa, BD_LengthPrecision) & ";i" & Format(DoDoc, "0.00")
-                            End If
-                        End If
-                    Else
-                        If CheckKetHop = True Then
-                            D_i_L = KichThuocCongHop & ";L" & Format(ChieuDaiHoa, BD_LengthPrecision) & ";i" & Format(DoDoc, "0.00")
-                        Else
-                            D_i_L = "D" & Format(Dk, "0") & ";L" & Format(ChieuDaiHoa, BD_LengthPrecision) & ";i" & Format(DoDoc, "0.00")
-                        End If
-                    End If
-                Else
-                    If CheckKetHop = True Then
-                        D_i_L = KichThuocCongHop & ";L" & Format(ChieuDaiHoa, BD_LengthPrecision)
-                    Else
-                        D_i_L = "D" & Format(Dk, "0") & ";L" & Format(ChieuDaiHoa, BD_LengthPrecision)
-                    End If
-                End If
+                D_i_L = BD_TextDLi(KichThuocCongHop, CheckKetHop, Dk, ChieuDaiHoa, DoDoc)
 
                 InsertBlockATTDLi(point_P, pathP, BlNameP, BD_Text_Height, D_i_L, DiaChiHGD, DiaChiHGC, LoaiCongHopTron, Rotate, "ZENLATO_MB_D-L-i") 'Them block p
             Next
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
         End Try
     End Sub
+    ''' <summary>
+    ''' The D-L-i label text of one pipe row, by the BD_DLi, BD_ShortDLCheck/BD_ShortDLValue and
+    ''' BD_LengthPrecision settings. Shared so that Dlg_BDUpdate writes the same label.
+    ''' </summary>
+    Friend Shared Function BD_TextDLi(ByVal KichThuocCongHop As String, ByVal CheckKetHop As Boolean, ByVal Dk As Double, ByVal ChieuDaiHoa As Double, ByVal DoDoc As Double) As String
+        If BD_DLi = True Then
+            If BD_ShortDLCheck = True Then
+                ' With the short-length option, pipes shorter than BD_ShortDLValue get
+                ' only D and L, and longer ones still get the slope. D600, L 35.456, i
+                ' 0.25 with length precision "0.0" gives "D600;L35.5;i0.25".
+                If ChieuDaiHoa < BD_ShortDLValue Then
+                    ' Box culverts (LoaiCongHopTron not "0") are labelled with their size
+                    ' text instead of "D" plus the diameter.
+                    If CheckKetHop = True Then
+                        BD_TextDLi = KichThuocCongHop & ";L" & Format(ChieuDaiHoa, BD_LengthPrecision)
+                    Else
+                        BD_TextDLi = "D" & Format(Dk, "0") & ";L" & Format(ChieuDaiHoa, BD_LengthPrecision)
+                    End If
+                Else
+                    If CheckKetHop = True Then
+                        BD_TextDLi = KichThuocCongHop & ";L" & Format(ChieuDaiHoa, BD_LengthPrecision) & ";i" & Format(DoDoc, "0.00")
+                    Else
+                        BD_TextDLi = "D" & Format(Dk, "0") & ";L" & Format(ChieuDaiHoa, BD_LengthPrecision) & ";i" & Format(DoDoc, "0.00")
+                    End If
+                End If
+            Else
+                If CheckKetHop = True Then
+                    BD_TextDLi = KichThuocCongHop & ";L" & Format(ChieuDaiHoa, BD_LengthPrecision) & ";i" & Format(DoDoc, "0.00")
+                Else
+                    BD_TextDLi = "D" & Format(Dk, "0") & ";L" & Format(ChieuDaiHoa, BD_LengthPrecision) & ";i" & Format(DoDoc, "0.00")
+                End If
+            End If
+        Else
+            If CheckKetHop = True Then
+                BD_TextDLi = KichThuocCongHop & ";L" & Format(ChieuDaiHoa, BD_LengthPrecision)
+            Else
+                BD_TextDLi = "D" & Format(Dk, "0") & ";L" & Format(ChieuDaiHoa, BD_LengthPrecision)
+            End If
+        End If
+    End Function
     Private Sub BD_MB_BlockCDHG(ByVal Row_i As Integer, ByVal Row_N As Integer)
         Try
             Dim BlNameM As String = "ZENLATO_BD_M"

@@ -275,9 +275,7 @@ Partial Public Class Ulti
                     Call LoadMlineStyle()
                 End If
                 Dim mLineEnt As New Mline
-                ' The drawing's current multiline style is used. This method does not make
-                ' ZENLATO current.
-                mLineEnt.Style = db.CmlstyleID
+                mLineEnt.Style = mSTy.GetAt("ZENLATO")
                 mLineEnt.Normal = Vector3d.ZAxis
                 ' Zero justification centres the elements on the line from Pt1 to Pt2.
                 mLineEnt.Justification = MlineJustification.Zero

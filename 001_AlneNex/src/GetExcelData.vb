@@ -8,7 +8,7 @@ Imports ExcelDataReader
 ''' cột 0 là cột A của sheet (đánh số như M_General.Col_*). Trả về Nothing khi không đọc được file
 ''' hoặc không có sheet.
 ''' </summary>
-Module GetExcelData
+Public Module GetExcelData
     ' Sheet cống: 3 dòng tiêu đề, dữ liệu từ dòng 4 (như ZENLATO_BD quét cột B từ dòng 4).
     ' Sheet hố ga: 2 dòng tiêu đề, dữ liệu từ dòng 3 (như BD_UpdateManhole_V2).
     Const SoDongTieuDeCong As Integer = 3

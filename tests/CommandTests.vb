@@ -4,29 +4,17 @@ Imports AcadHost
 Imports Autodesk.AutoCAD.ApplicationServices
 Imports Autodesk.AutoCAD.DatabaseServices
 
-''' <summary>InstallDir points at build/ZENLATO while the tests run; the host has the plug-in's commands.</summary>
-Public Class CommandFixture
-    Implements IDisposable
-
+''' <summary>The plug-in's commands run through the host, as it joins them (by their CommandMethod attribute).</summary>
+Public Class CommandTests
     Private Const ZenKey As String = "HKEY_CURRENT_USER\SOFTWARE\ZENLATO"
-    Private ReadOnly _OldInstallDir As Object = Registry.GetValue(ZenKey, "InstallDir", Nothing)
+    Private Shared ReadOnly AppsKey As String = HostApplicationServices.Current.RegistryProductRootKey & "\Applications"
 
-    Public Sub New()
-        Dim testsDir As String = IO.Path.GetDirectoryName(GetType(CommandFixture).Assembly.Location)
-        Registry.SetValue(ZenKey, "InstallDir", IO.Path.GetFullPath(IO.Path.Combine(testsDir, "..", "ZENLATO")))
+    Shared Sub New()
         Host.Load(GetType(ZENLATO_TD).Assembly)
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
-        If _OldInstallDir Is Nothing Then
-            Registry.CurrentUser.OpenSubKey("SOFTWARE\ZENLATO", True).DeleteValue("InstallDir", False)
-        Else
-            Registry.SetValue(ZenKey, "InstallDir", _OldInstallDir)
-        End If
-    End Sub
-
-    ''' <summary>Runs the command with the licence value set as Welcome writes it (encrypted "False"), then puts the old value back.</summary>
-    Public Shared Function RunWithFalse(valueName As String, command As String) As System.Exception
+    ''' <summary>Runs the command with the licence value as Welcome writes it (encrypted "False"), then puts the old value back.</summary>
+    Private Shared Function RunWithFalse(valueName As String, command As String) As System.Exception
         Dim old As Object = Registry.GetValue(ZenKey, valueName, Nothing)
         Ulti.WriteVTDinWindowsVersion(valueName, "False")
         Try
@@ -39,12 +27,6 @@ Public Class CommandFixture
             End If
         End Try
     End Function
-End Class
-
-Public Class CommandTests
-    Implements IClassFixture(Of CommandFixture)
-
-    Private Shared ReadOnly AppsKey As String = HostApplicationServices.Current.RegistryProductRootKey & "\Applications"
 
     Private Shared Function FontsCopy() As String
         Return HostSide.SupportPath.Split(";"c).First(Function(p) p.EndsWith("\fonts")) & "\uv-abc.shx"
@@ -92,7 +74,7 @@ Public Class CommandTests
     <InlineData("ZENLATO_EditHeaderName")>
     Public Sub DrwFalse_ShowsNotice(command As String)
         Using notice = FormWatch.Watch(Of Dlg_ThongBao)()
-            Assert.Null(CommandFixture.RunWithFalse("DRW", command))
+            Assert.Null(RunWithFalse("DRW", command))
             Assert.Equal(1, notice.Count)
             Assert.Empty(notice.Others)
         End Using
@@ -102,7 +84,7 @@ Public Class CommandTests
     Public Sub UpdatePlanning_LicFalse_ShowsError200()
         Dim code As String = Nothing
         Using err = FormWatch.Watch(Of Dlg_Error)(Sub(f) code = f.Controls.Find("lbErrMaLoi", True)(0).Text)
-            Assert.Null(CommandFixture.RunWithFalse("LIC", "ZENLATO_UpdatePlanning"))
+            Assert.Null(RunWithFalse("LIC", "ZENLATO_UpdatePlanning"))
         End Using
         Assert.EndsWith("200", code)
     End Sub

@@ -40,9 +40,9 @@ Public Class ZENLATO_TD
             Dim arrAppKeyName() As String = aKey.GetSubKeyNames
             'Kiem tra app co ton tai ko?
             For Each _AppKeyName As String In arrAppKeyName
-                ' String.Equals compares ordinally, so Option Compare Text does not apply here and
-                ' the key name must match in case exactly.
-                If _AppKeyName.Equals(ApplicationName) Then
+                ' Registry key names ignore case (Mono's registry gives them back in lower case), so
+                ' the name is compared under Option Compare Text.
+                If _AppKeyName = ApplicationName Then
                     aKey.Close()
                     ' An existing entry is left untouched, so a moved assembly keeps its old
                     ' LOADER path until ZENLATO_Unregister is run and registration is repeated.

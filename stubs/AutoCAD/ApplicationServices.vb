@@ -30,10 +30,10 @@ Namespace Autodesk.AutoCAD.ApplicationServices
     Public NotInheritable Class Application
         Private Shared ReadOnly _DocumentManager As New DocumentCollection
         Private Shared ReadOnly _AcadApplication As New Autodesk.AutoCAD.Interop.AcadApplication
-        ' The variables the plug-in reads and sets, with AutoCAD's start values.
+        ' The variables the plug-in reads and sets that live with the application, with AutoCAD's start values;
+        ' TILEMODE, TEXTSTYLE, INSUNITS and LUNITS live in the drawing.
         Private Shared ReadOnly _SystemVariables As New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase) From {
-            {"OSMODE", CShort(4133)}, {"CMDECHO", CShort(1)}, {"REGENMODE", CShort(1)}, {"INSUNITS", CShort(4)},
-            {"LUNITS", CShort(2)}, {"TILEMODE", CShort(1)}, {"TEXTSTYLE", "Standard"}, {"MODEMACRO", ""},
+            {"OSMODE", CShort(4133)}, {"CMDECHO", CShort(1)}, {"REGENMODE", CShort(1)}, {"MODEMACRO", ""},
             {"VIEWCTR", New Autodesk.AutoCAD.Geometry.Point3d(0, 0, 0)}}
 
         Private Sub New()
@@ -59,28 +59,42 @@ Namespace Autodesk.AutoCAD.ApplicationServices
         End Property
 
         Public Shared Function GetSystemVariable(name As String) As Object
+            Dim db As Database = DocumentManager.MdiActiveDocument.Database
+            Select Case name.ToUpperInvariant
+                Case "TILEMODE" : Return CShort(If(db.TileMode, 1, 0))
+                Case "INSUNITS" : Return CShort(db.Insunits)
+                Case "LUNITS" : Return CShort(db.Lunits)
+                Case "TEXTSTYLE"
+                    Using tr As Transaction = db.TransactionManager.StartTransaction()
+                        Return CType(tr.GetObject(db.Textstyle, OpenMode.ForRead), TextStyleTableRecord).Name
+                    End Using
+            End Select
             If Not _SystemVariables.ContainsKey(name) Then Throw New Autodesk.AutoCAD.Runtime.Exception(Autodesk.AutoCAD.Runtime.ErrorStatus.InvalidInput)
             Return _SystemVariables(name)
         End Function
 
         ''' <summary>The value takes the variable's type; TEXTSTYLE must name a text style of the drawing.</summary>
         Public Shared Sub SetSystemVariable(name As String, value As Object)
-            If Not _SystemVariables.ContainsKey(name) OrElse value Is Nothing Then Throw New Autodesk.AutoCAD.Runtime.Exception(Autodesk.AutoCAD.Runtime.ErrorStatus.InvalidInput)
             Dim v As Object
             Try
-                v = Convert.ChangeType(value, _SystemVariables(name).GetType, Globalization.CultureInfo.InvariantCulture)
-            Catch ex As System.Exception
+                v = Convert.ChangeType(value, GetSystemVariable(name).GetType, Globalization.CultureInfo.InvariantCulture)
+            Catch ex As System.Exception When Not TypeOf ex Is Autodesk.AutoCAD.Runtime.Exception
                 Throw New Autodesk.AutoCAD.Runtime.Exception(Autodesk.AutoCAD.Runtime.ErrorStatus.InvalidInput)
             End Try
-            If String.Equals(name, "TEXTSTYLE", StringComparison.OrdinalIgnoreCase) Then
-                Dim db As Database = DocumentManager.MdiActiveDocument.Database
-                Using tr As Transaction = db.TransactionManager.StartTransaction()
-                    Dim tst As TextStyleTable = tr.GetObject(db.TextStyleTableId, OpenMode.ForRead)
-                    If Not tst.Has(CStr(v)) Then Throw New Autodesk.AutoCAD.Runtime.Exception(Autodesk.AutoCAD.Runtime.ErrorStatus.InvalidInput)
-                    tr.Commit()
-                End Using
-            End If
-            _SystemVariables(name) = v
+            Dim db As Database = DocumentManager.MdiActiveDocument.Database
+            Select Case name.ToUpperInvariant
+                Case "TILEMODE" : db.TileMode = (CShort(v) <> 0)
+                Case "INSUNITS" : db.Insunits = CShort(v)
+                Case "LUNITS" : db.Lunits = CShort(v)
+                Case "TEXTSTYLE"
+                    Using tr As Transaction = db.TransactionManager.StartTransaction()
+                        Dim tst As TextStyleTable = tr.GetObject(db.TextStyleTableId, OpenMode.ForRead)
+                        If Not tst.Has(CStr(v)) Then Throw New Autodesk.AutoCAD.Runtime.Exception(Autodesk.AutoCAD.Runtime.ErrorStatus.InvalidInput)
+                        db.Textstyle = tst(CStr(v))
+                        tr.Commit()
+                    End Using
+                Case Else : _SystemVariables(name) = v
+            End Select
         End Sub
 
         ''' <summary>AutoCAD's alert box: the message with an OK button.</summary>
@@ -95,7 +109,7 @@ Namespace Autodesk.AutoCAD.ApplicationServices
         ''' <summary>The open drawing; a new empty one when the host has opened none.</summary>
         Public Property MdiActiveDocument As Document
             Get
-                If _MdiActiveDocument Is Nothing Then MdiActiveDocument = New Document(New Database(True, False))
+                If _MdiActiveDocument Is Nothing Then Me.MdiActiveDocument = New Document(New Database(True, False))
                 Return _MdiActiveDocument
             End Get
             Set(value As Document)

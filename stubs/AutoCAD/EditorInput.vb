@@ -272,80 +272,18 @@ Namespace Autodesk.AutoCAD.EditorInput
             End Using
         End Sub
 
-        ''' <summary>
-        ''' Whether the entity passes the filter: type (0), block name (2) and layer (8) against comma-separated wildcard
-        ''' patterns, all items together, grouped by the -4 operators "&lt;and" ... "and&gt;" and "&lt;or" ... "or&gt;".
-        ''' </summary>
         Private Shared Function Matches(filter As SelectionFilter, ent As Entity) As Boolean
-            If filter Is Nothing Then Return True
-            Return MatchGroup(filter.GetFilter, 0, ent, "and>")
+            Return filter Is Nothing OrElse DrawingText.Matches(ent, filter.GetFilter)
         End Function
 
-        Private Shared Function MatchGroup(items As TypedValue(), ByRef pos As Integer, ent As Entity, closing As String) As Boolean
-            Dim all As Boolean = True, any As Boolean = False
-            While pos < items.Length
-                Dim tv As TypedValue = items(pos)
-                pos += 1
-                Dim r As Boolean
-                If tv.TypeCode = -4 Then
-                    Dim op As String = CStr(tv.Value).ToLowerInvariant
-                    If op = closing Then Exit While
-                    If op = "<and" Then
-                        r = MatchGroup(items, pos, ent, "and>")
-                    ElseIf op = "<or" Then
-                        r = MatchGroup(items, pos, ent, "or>")
-                    Else
-                        Throw New Autodesk.AutoCAD.Runtime.Exception(Autodesk.AutoCAD.Runtime.ErrorStatus.InvalidInput)
-                    End If
-                Else
-                    r = MatchItem(tv, ent)
-                End If
-                all = all And r
-                any = any Or r
-            End While
-            Return If(closing = "or>", any, all)
-        End Function
-
-        Private Shared Function MatchItem(tv As TypedValue, ent As Entity) As Boolean
-            Dim text As String
-            Select Case tv.TypeCode
-                Case 0
-                    text = DxfName(ent)
-                Case 2
-                    If Not TypeOf ent Is BlockReference Then Return False
-                    text = CType(ent, BlockReference).Name
-                Case 8
-                    text = ent.Layer
-                Case Else
-                    Return False
-            End Select
-            For Each pattern As String In CStr(tv.Value).Split(","c)
-                Dim negate As Boolean = pattern.StartsWith("~")
-                If negate Then pattern = pattern.Substring(1)
-                If (text.ToUpperInvariant Like pattern.ToUpperInvariant.Replace("@", "[A-Z]")) <> negate Then Return True
-            Next
-            Return False
-        End Function
-
-        ''' <summary>The DXF type name the filter's group 0 names.</summary>
-        Private Shared Function DxfName(ent As Entity) As String
-            Select Case ent.GetType.Name
-                Case "Polyline" : Return "LWPOLYLINE"
-                Case "Polyline2d", "Polyline3d" : Return "POLYLINE"
-                Case "BlockReference" : Return "INSERT"
-                Case "DBText" : Return "TEXT"
-                Case "AttributeDefinition" : Return "ATTDEF"
-                Case Else
-                    If ent.GetType.Name.EndsWith("Dimension") Then Return "DIMENSION"
-                    Return ent.GetType.Name.ToUpperInvariant
-            End Select
-        End Function
-
-        ''' <summary>Makes paper space current in the current layout (TILEMODE must be 0).</summary>
+        ''' <summary>
+        ''' Paper space of the current layout. The stand-in's drawing has no active viewport: with TILEMODE 0 its
+        ''' current space already is the layout's paper space, so there is nothing to switch.
+        ''' </summary>
         Public Sub SwitchToPaperSpace()
         End Sub
 
-        ''' <summary>Makes model space current through the layout's viewport.</summary>
+        ''' <summary>Model space through a viewport of the layout: not kept by the stand-in's drawing (see SwitchToPaperSpace).</summary>
         Public Sub SwitchToModelSpace()
         End Sub
 

@@ -442,16 +442,24 @@ Namespace Autodesk.AutoCAD.DatabaseServices
 
         ''' <summary>
         ''' Loads a multiline style from a .mln file (pairs of group-code and value lines: 2 = name,
-        ''' 3 = description, 49 = element offset). Throws eFileNotFound or eKeyNotFound.
+        ''' 3 = description, 49 = element offset; 0 ends a style). Throws eFileNotFound, or eKeyNotFound
+        ''' when the file has no style of that name.
         ''' </summary>
         Public Sub LoadMlineStyleFile(ByVal name As String, ByVal fileName As String)
             Dim path As String = HostApplicationServices.Current.FindFile(fileName, Me, FindFileHint.Default)
             Dim lines As String() = IO.File.ReadAllLines(path)
             Dim dict As DBDictionary = Obj(Of DBDictionary)(MlineStyleDictH)
             Dim style As MlineStyle = Nothing
-            For i As Integer = 0 To lines.Length - 2 Step 2
+            ' A leading line that is no group code (such as MLSTYLE) is skipped; code 0 ends a style.
+            Dim start As Integer = 0
+            Dim n As Integer
+            While start < lines.Length AndAlso Not Integer.TryParse(lines(start).Trim(), n)
+                start += 1
+            End While
+            For i As Integer = start To lines.Length - 2 Step 2
                 Dim code As String = lines(i).Trim()
                 Dim value As String = lines(i + 1).Trim()
+                If code = "0" AndAlso style IsNot Nothing Then Exit For
                 If code = "2" Then
                     If style IsNot Nothing Then Exit For
                     If String.Equals(value, name, StringComparison.OrdinalIgnoreCase) Then

@@ -333,6 +333,14 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Sub FlushGraphics()
         End Sub
 
+        ''' <summary>Whether an active transaction has the object open already (an object open for write stays so).</summary>
+        Friend Function OpenedInActive(ByVal obj As DBObject) As Boolean
+            For Each tr As Transaction In _stack
+                If tr.IsOpenedHere(obj) Then Return True
+            Next
+            Return False
+        End Function
+
         Friend Sub NoteModify(ByVal obj As DBObject)
             Dim tr As Transaction = TopTransaction
             If tr IsNot Nothing Then tr.RecordSnapshot(obj)
@@ -397,7 +405,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             If mode = OpenMode.ForWrite Then
                 RecordSnapshot(obj)
                 obj._writeEnabled = True
-            ElseIf Not IsOpenedHere(obj) Then
+            ElseIf Not (IsOpenedHere(obj) OrElse obj._db.TransactionManager.OpenedInActive(obj)) Then
                 obj._writeEnabled = False
             End If
             _opened.Add(obj)
@@ -430,7 +438,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Abort()
         End Sub
 
-        Private Function IsOpenedHere(ByVal obj As DBObject) As Boolean
+        Friend Function IsOpenedHere(ByVal obj As DBObject) As Boolean
             Return _opened.Contains(obj) OrElse _addedSet.Contains(obj)
         End Function
 

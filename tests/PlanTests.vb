@@ -146,6 +146,22 @@ Public Class PlanTests
     End Sub
 
     <Fact>
+    Public Sub DrawPlanning_SavedStartRow_RunStartsThere()
+        Book(1)
+        Dim doc As New Xml.XmlDocument
+        doc.Load(_Config)
+        doc.DocumentElement.SelectSingleNode("BD_Start").InnerText = "2"
+        doc.DocumentElement.SelectSingleNode("BD_End").InnerText = "4"
+        doc.Save(_Config)
+        Dim start As Decimal
+        Run(Of Dlg_BDVeBinhDo)(Sub(f) start = Ctl(Of NumericUpDown)(f, "tbStart").Value)
+        Assert.Equal(2D, start)
+        ' Rows 2 to 4: run H from H2 (its start manhole and tag there), then run K.
+        Assert.Equal({"H2-H3", "H3-H4", "K1-K2"}, Labels("ZENLATO_BD_P").Keys)
+        Assert.Equal({"H2", "H3", "H4", "K1", "K2"}, Labels("ZENLATO_BD_M").Keys)
+    End Sub
+
+    <Fact>
     Public Sub UpdatePlanning_WritesNewLevelsAndLabels_KeepsWhatTheSheetLacks()
         Book(3)
         Run(Of Dlg_BDVeBinhDo)()

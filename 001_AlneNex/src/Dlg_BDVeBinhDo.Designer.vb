@@ -198,7 +198,7 @@ Partial Class Dlg_BDVeBinhDo
         Me.tbEnd.Size = New System.Drawing.Size(50, 21)
         Me.tbEnd.TabIndex = 4
         Me.tbEnd.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
-        Me.tbEnd.Value = New Decimal(New Integer() {1, 0, 0, 0})
+        Me.tbEnd.Value = New Decimal(New Integer() {88157, 0, 0, 0})
         '
         'tbStart
         '

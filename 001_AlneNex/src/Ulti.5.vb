@@ -303,9 +303,9 @@ Partial Public Class Ulti
                 For Each dictionaryEntry As DBDictionaryEntry In layouts
                     layoutName = dictionaryEntry.Key
 
-                    If Left(layoutName, 3) = "ZENLATO" Then
-                        If Len(layoutName) > 3 AndAlso IsNumeric(Mid(layoutName, 4, 3)) Then
-                            If CDbl(Mid(layoutName, 4, 3)) > MaxVar Then MaxVar = CInt(Mid(layoutName, 4, 3))
+                    If Left(layoutName, 7) = "ZENLATO" Then
+                        If Len(layoutName) > 7 AndAlso IsNumeric(Mid(layoutName, 8, 3)) Then
+                            If CDbl(Mid(layoutName, 8, 3)) > MaxVar Then MaxVar = CInt(Mid(layoutName, 8, 3))
                         End If
                         CountVar = CountVar + 1
                     End If

@@ -149,7 +149,7 @@ Public Class ProfileTests
 
     <Fact>
     Public Sub Trial_EndRow15_Rows7To12Off_NoLayout()
-        SetConfig(("TD_Draw", "True"), ("TD_End", "40"), ("TD_Layout", "True"), ("TD_Precision", "0.000"))
+        SetConfig(("TD_Draw", "True"), ("TD_Start", "1"), ("TD_End", "40"), ("TD_Item", "2"), ("TD_Layout", "True"), ("TD_Precision", "0.000"))
         Draw()
         Assert.Equal("15", Config("TD_End"))
         Assert.Equal("False", Config("TD_Draw"))
@@ -182,7 +182,18 @@ Public Class ProfileTests
 
     <Fact>
     Public Sub HeaderAndXrefDialogs_SaveAndNextProfileUsesThem()
-        SetConfig(("TD_Start", "1"), ("TD_End", "6"), ("TD_Item", "2"), ("TD_MSSFixed", "5"))
+        SetConfig(("TD_Start", "1"), ("TD_End", "6"), ("TD_Item", "2"))
+        ' The profile dialog's menu item saves what was typed and sends the header settings command.
+        Using w = FormWatch.Watch(Of Dlg_TDVeTracDoc)(Sub(f)
+                                                          Ctl(Of NumericUpDown)(f, "tbMssCoDinh").Value = 5
+                                                          CType(f.MainMenuStrip.Items(0), ToolStripMenuItem).DropDownItems("SettingDauTracDoc").PerformClick()
+                                                      End Sub)
+            Using f As New Dlg_TDVeTracDoc
+                f.ShowDialog()
+            End Using
+        End Using
+        Assert.Equal("ZENLATO_SettingHeader", String.Join(" ", HostSide.CommandQueue))
+        HostSide.CommandQueue.Clear()
         Using w = FormWatch.Watch(Of Dlg_TDDauTracDoc)(Sub(f)
                                                            Ctl(Of TextBox)(f, "tbTD_Offset").Text = "300"
                                                            Ctl(Of ComboBox)(f, "tbDTD_TextCase").SelectedIndex = 0
@@ -207,7 +218,7 @@ Public Class ProfileTests
         End Using
         Assert.Equal("ZENLATO_DrawProfiles", String.Join(" ", HostSide.CommandQueue))
         HostSide.CommandQueue.Clear()
-        Assert.Equal("300 0 16 False 12.5 34", String.Join(" ",
+        Assert.Equal("5 300 0 16 False 12.5 34", String.Join(" ", Config("TD_MSSFixed"),
                      Config("TD_Offset"), Config("TD_Header_TextCase"), Config("TD_Header_H1Height"), Config("TD_DrawDuongTK"), Config("TD_XrefX"), Config("TD_XrefY")))
         Application.DocumentManager.MdiActiveDocument = New Document(New Database(True, False))
         Draw()

@@ -5,7 +5,6 @@ Namespace Autodesk.AutoCAD.Colors
     Public Enum ColorMethod
         ByBlock = 193
         ByLayer = 192
-        ByColor = 194
         ByAci = 195
         None = 200
     End Enum
@@ -25,12 +24,6 @@ Namespace Autodesk.AutoCAD.Colors
             If index < 0 OrElse index > 257 Then Throw New Autodesk.AutoCAD.Runtime.Exception(Autodesk.AutoCAD.Runtime.ErrorStatus.InvalidInput)
             Return New Color(method, index)
         End Function
-
-        Public ReadOnly Property IsByLayer As Boolean
-            Get
-                Return ColorMethod = ColorMethod.ByLayer
-            End Get
-        End Property
 
         Public Overrides Function ToString() As String
             If ColorMethod = ColorMethod.ByLayer Then Return "BYLAYER"

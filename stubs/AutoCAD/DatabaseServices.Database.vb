@@ -64,11 +64,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Next
         End Function
 
-        Public Function GetObjectId(ByVal createIfNotFound As Boolean, ByVal objHandle As Handle, ByVal identifier As Integer) As ObjectId
-            If _objects.ContainsKey(objHandle.Value) Then Return New ObjectId(Me, objHandle.Value)
-            Throw New Runtime.Exception(ErrorStatus.KeyNotFound)
-        End Function
-
         Friend Function Obj(Of T As DBObject)(ByVal id As ObjectId) As T
             If id.IsNull Then Return Nothing
             Return TryCast(id.Db.Lookup(id.H), T)
@@ -198,12 +193,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             End Get
         End Property
 
-        Public ReadOnly Property NamedObjectsDictionaryId As ObjectId
-            Get
-                Return NamedObjectsH
-            End Get
-        End Property
-
         Public ReadOnly Property LayoutDictionaryId As ObjectId
             Get
                 Return LayoutDictH
@@ -282,16 +271,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             End Set
         End Property
 
-        Public Property Ltscale As Double
-            Get
-                Return Header.Ltscale
-            End Get
-            Set(ByVal value As Double)
-                If value <= 0 Then Throw New Runtime.Exception(ErrorStatus.OutOfRange)
-                SetHeader(Sub(h) h.Ltscale = value)
-            End Set
-        End Property
-
         Public Property Celtscale As Double
             Get
                 Return Header.Celtscale
@@ -327,12 +306,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Set(ByVal value As Integer)
                 SetHeader(Sub(h) h.Lunits = value)
             End Set
-        End Property
-
-        Public ReadOnly Property Ucsorg As Point3d
-            Get
-                Return Header.Ucsorg
-            End Get
         End Property
 
         Public ReadOnly Property Ucsxdir As Vector3d

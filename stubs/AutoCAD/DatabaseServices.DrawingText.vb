@@ -221,19 +221,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Next
         End Sub
 
-        Public Shared Sub Write(ByVal db As Database, ByVal fileName As String, Optional ByVal includeBlocks As Boolean = False)
-            Using w As New IO.StreamWriter(fileName, False, New UTF8Encoding(False))
-                Write(db, w, includeBlocks)
-            End Using
-        End Sub
-
-        ''' <summary>The whole drawing as text (see Write).</summary>
-        Public Shared Function ToText(ByVal db As Database, Optional ByVal includeBlocks As Boolean = False) As String
-            Using w As New IO.StringWriter(Inv)
-                Write(db, w, includeBlocks)
-                Return w.ToString()
-            End Using
-        End Function
 #End Region
 
 #Region "Reading"

@@ -199,15 +199,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             End Set
         End Property
 
-        Public Property Color As Color
-            Get
-                Return _color
-            End Get
-            Set(ByVal value As Color)
-                _color = value
-            End Set
-        End Property
-
         ''' <summary>ACI colour; 256 is ByLayer and 0 ByBlock.</summary>
         Public Property ColorIndex As Integer
             Get
@@ -222,12 +213,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                     _color = Color.FromColorIndex(ColorMethod.ByAci, CShort(value))
                 End If
             End Set
-        End Property
-
-        Public ReadOnly Property BlockId As ObjectId
-            Get
-                Return OwnerId
-            End Get
         End Property
 
         ''' <summary>Current layer, linetype and linetype scale of the drawing (the working one for a new entity); colour ByLayer.</summary>
@@ -290,11 +275,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Next
         End Sub
 
-        ''' <summary>Adds the simpler entities this one is made of to entitySet.</summary>
-        Public Overridable Sub Explode(ByVal entitySet As DBObjectCollection)
-            Throw New Runtime.Exception(ErrorStatus.NotApplicable)
-        End Sub
-
         Friend Shared Function RotationOf(ByVal m As Matrix3d) As Double
             Dim v As Vector3d = Vector3d.XAxis.TransformBy(m)
             Return Math.Atan2(v.Y, v.X)
@@ -303,15 +283,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
 
     Public MustInherit Class Curve
         Inherits Entity
-
-        Public MustOverride ReadOnly Property StartPoint As Point3d
-        Public MustOverride ReadOnly Property EndPoint As Point3d
-
-        Public Overridable ReadOnly Property Closed As Boolean
-            Get
-                Return False
-            End Get
-        End Property
 
         ''' <summary>Length along the curve from its start to the point of the curve closest to point.</summary>
         Public Function GetDistAtPoint(ByVal point As Point3d) As Double
@@ -330,13 +301,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Return best
         End Function
 
-        Public Overridable Function GetOffsetCurves(ByVal offsetDist As Double) As DBObjectCollection
-            Throw New Runtime.Exception(ErrorStatus.NotImplementedYet)
-        End Function
-
-        Public Overridable Function GetSplitCurves(ByVal points As Point3dCollection) As DBObjectCollection
-            Throw New Runtime.Exception(ErrorStatus.NotImplementedYet)
-        End Function
     End Class
 
     Public Class Line
@@ -345,43 +309,20 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Private _start As Point3d
         Private _end As Point3d
 
-        Public Sub New()
-        End Sub
-
         Public Sub New(ByVal pointer1 As Point3d, ByVal pointer2 As Point3d)
             _start = pointer1
             _end = pointer2
         End Sub
 
-        Public Overrides ReadOnly Property StartPoint As Point3d
+        Public ReadOnly Property StartPoint As Point3d
             Get
                 Return _start
             End Get
         End Property
 
-        Public Overrides ReadOnly Property EndPoint As Point3d
+        Public ReadOnly Property EndPoint As Point3d
             Get
                 Return _end
-            End Get
-        End Property
-
-        Public Sub SetStartPoint(ByVal value As Point3d)
-            _start = value
-        End Sub
-
-        Public Sub SetEndPoint(ByVal value As Point3d)
-            _end = value
-        End Sub
-
-        Public ReadOnly Property Length As Double
-            Get
-                Return _start.DistanceTo(_end)
-            End Get
-        End Property
-
-        Public ReadOnly Property Angle As Double
-            Get
-                Return New Point2d(_start.X, _start.Y).GetVectorTo(New Point2d(_end.X, _end.Y)).Angle
             End Get
         End Property
 
@@ -395,7 +336,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Sub
 
         ''' <summary>The pieces between the given points (points off the line or at its ends do not split it).</summary>
-        Public Overrides Function GetSplitCurves(ByVal points As Point3dCollection) As DBObjectCollection
+        Public Function GetSplitCurves(ByVal points As Point3dCollection) As DBObjectCollection
             Dim v As Vector3d = _start.GetVectorTo(_end)
             Dim l As Double = v.Length
             Dim ts As New List(Of Double) From {0, 1}
@@ -434,24 +375,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Me.Radius = radius
         End Sub
 
-        Public Overrides ReadOnly Property StartPoint As Point3d
-            Get
-                Return New Point3d(Center.X + Radius, Center.Y, Center.Z)
-            End Get
-        End Property
-
-        Public Overrides ReadOnly Property EndPoint As Point3d
-            Get
-                Return StartPoint
-            End Get
-        End Property
-
-        Public Overrides ReadOnly Property Closed As Boolean
-            Get
-                Return True
-            End Get
-        End Property
-
         Friend Overrides Function Segments() As List(Of Seg)
             Return New List(Of Seg) From {Seg.Arc(Center, Radius, 0, 2 * Math.PI)}
         End Function
@@ -462,14 +385,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Normal = Normal.TransformBy(transform).GetNormal()
         End Sub
 
-        Public Overrides Function GetOffsetCurves(ByVal offsetDist As Double) As DBObjectCollection
-            If Radius + offsetDist <= 0 Then Throw New Runtime.Exception(ErrorStatus.InvalidInput)
-            Dim c As Circle = CType(CloneDetached(), Circle)
-            c.Radius = Radius + offsetDist
-            Dim res As New DBObjectCollection()
-            res.Add(c)
-            Return res
-        End Function
     End Class
 
     Public Class Arc
@@ -480,9 +395,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Property StartAngle As Double
         Public Property EndAngle As Double
         Public Property Normal As Vector3d = Vector3d.ZAxis
-
-        Public Sub New()
-        End Sub
 
         Public Sub New(ByVal center As Point3d, ByVal radius As Double, ByVal startAngle As Double, ByVal endAngle As Double)
             Me.New(center, Vector3d.ZAxis, radius, startAngle, endAngle)
@@ -510,12 +422,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             End Get
         End Property
 
-        Public ReadOnly Property Length As Double
-            Get
-                Return Radius * TotalAngle
-            End Get
-        End Property
-
         ''' <summary>The arc as seen in world XY: angles are taken about Normal from its object X axis.</summary>
         Friend Overrides Function Segments() As List(Of Seg)
             Dim xAx As Vector3d = Matrix3d.ArbitraryXAxis(Normal)
@@ -524,20 +430,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             ' Seen from below the arc runs clockwise: the same points, counterclockwise from the end.
             Return New List(Of Seg) From {Seg.Arc(Center, Radius, a0 - StartAngle - TotalAngle, TotalAngle)}
         End Function
-
-        Public Overrides ReadOnly Property StartPoint As Point3d
-            Get
-                Dim s As Seg = Segments()(0)
-                Return If(Normal.Z >= 0, s.P1, s.P2)
-            End Get
-        End Property
-
-        Public Overrides ReadOnly Property EndPoint As Point3d
-            Get
-                Dim s As Seg = Segments()(0)
-                Return If(Normal.Z >= 0, s.P2, s.P1)
-            End Get
-        End Property
 
         Public Overrides Sub TransformBy(ByVal transform As Matrix3d)
             Dim rot As Double = RotationOf(transform)
@@ -563,9 +455,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Property StartAngle As Double
         Public Property EndAngle As Double = 2 * Math.PI
 
-        Public Sub New()
-        End Sub
-
         Public Sub New(ByVal center As Point3d, ByVal unitNormal As Vector3d, ByVal majorAxis As Vector3d, ByVal radiusRatio As Double, ByVal startAngle As Double, ByVal endAngle As Double)
             If radiusRatio <= 0 OrElse radiusRatio > 1 Then Throw New Runtime.Exception(ErrorStatus.InvalidInput)
             Me.Center = center
@@ -585,18 +474,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Private Function PointAt(ByVal t As Double) As Point3d
             Return Center + MajorAxis * Math.Cos(t) + MinorAxis * Math.Sin(t)
         End Function
-
-        Public Overrides ReadOnly Property StartPoint As Point3d
-            Get
-                Return PointAt(StartAngle)
-            End Get
-        End Property
-
-        Public Overrides ReadOnly Property EndPoint As Point3d
-            Get
-                Return PointAt(EndAngle)
-            End Get
-        End Property
 
         ''' <summary>The ellipse as 64 straight pieces (enough for intersections and extents).</summary>
         Friend Overrides Function Segments() As List(Of Seg)
@@ -642,12 +519,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Verts.Insert(index, New Vertex With {.Pt = pt, .Bulge = bulge, .StartWidth = startWidth, .EndWidth = endWidth})
         End Sub
 
-        Public Sub RemoveVertexAt(ByVal index As Integer)
-            CheckIndex(index)
-            Touch()
-            Verts.RemoveAt(index)
-        End Sub
-
         Private Sub CheckIndex(ByVal index As Integer)
             If index < 0 OrElse index >= Verts.Count Then Throw New Runtime.Exception(ErrorStatus.InvalidIndex)
         End Sub
@@ -668,19 +539,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Return New Point3d(Verts(index).Pt.X, Verts(index).Pt.Y, Elevation)
         End Function
 
-        Public Sub SetPointAt(ByVal index As Integer, ByVal pt As Point2d)
-            CheckIndex(index)
-            Dim v As Vertex = Verts(index)
-            v.Pt = pt
-            Verts(index) = v
-        End Sub
-
-        Public Function GetBulgeAt(ByVal index As Integer) As Double
-            CheckIndex(index)
-            Return Verts(index).Bulge
-        End Function
-
-        Public Shadows Property Closed As Boolean
+        Public Property Closed As Boolean
             Get
                 Return _closed
             End Get
@@ -689,27 +548,17 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             End Set
         End Property
 
-        Public Overrides ReadOnly Property StartPoint As Point3d
+        Public ReadOnly Property StartPoint As Point3d
             Get
                 If Verts.Count = 0 Then Throw New Runtime.Exception(ErrorStatus.InvalidIndex)
                 Return GetPoint3dAt(0)
             End Get
         End Property
 
-        Public Overrides ReadOnly Property EndPoint As Point3d
+        Public ReadOnly Property EndPoint As Point3d
             Get
                 If Verts.Count = 0 Then Throw New Runtime.Exception(ErrorStatus.InvalidIndex)
                 Return If(_closed, GetPoint3dAt(0), GetPoint3dAt(Verts.Count - 1))
-            End Get
-        End Property
-
-        Public ReadOnly Property Length As Double
-            Get
-                Dim s As Double = 0
-                For Each g As Seg In Segments()
-                    s += g.Length
-                Next
-                Return s
             End Get
         End Property
 
@@ -758,7 +607,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         ''' One polyline at the given distance: positive to the right of the drawing direction (outside
         ''' of a counterclockwise loop), negative to the left. Straight pieces meet at their crossing.
         ''' </summary>
-        Public Overrides Function GetOffsetCurves(ByVal offsetDist As Double) As DBObjectCollection
+        Public Function GetOffsetCurves(ByVal offsetDist As Double) As DBObjectCollection
             Dim n As Integer = Verts.Count
             If n < 2 Then Throw New Runtime.Exception(ErrorStatus.InvalidInput)
             Dim segCount As Integer = If(_closed, n, n - 1)
@@ -799,34 +648,14 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Return New Point2d(a1.X + dx1 * t, a1.Y + dy1 * t)
         End Function
 
-        Public Overrides Sub Explode(ByVal entitySet As DBObjectCollection)
-            For Each s As Seg In Segments()
-                Dim e As Entity
-                If s.IsArc Then
-                    e = New Arc(s.C, s.R, s.A0, s.A0 + s.Sweep)
-                Else
-                    e = New Line(s.P1, s.P2)
-                End If
-                e._layer = _layer
-                e._linetype = _linetype
-                e._color = _color
-                e.LinetypeScale = LinetypeScale
-                entitySet.Add(e)
-            Next
-        End Sub
     End Class
 
     Public Enum Poly2dType
         SimplePoly = 0
-        FitCurvePoly = 1
-        QuadSplinePoly = 2
-        CubicSplinePoly = 3
     End Enum
 
     Public Enum Poly3dType
         SimplePoly = 0
-        QuadSplinePoly = 1
-        CubicSplinePoly = 2
     End Enum
 
     ''' <summary>Base of the old-style polylines, whose vertices are objects of their own.</summary>
@@ -854,13 +683,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Next
         End Sub
 
-        Protected Function AppendVertexObject(ByVal v As DBObject) As ObjectId
-            Touch()
-            VertexObjects.Add(v)
-            If _db IsNot Nothing Then Return _db.AddObject(v, ObjectId)
-            Return ObjectId.Null
-        End Function
-
         Friend MustOverride Function PositionOf(ByVal v As DBObject) As Point3d
 
         Friend IsClosedLoop As Boolean
@@ -883,19 +705,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Return res
         End Function
 
-        Public Overrides ReadOnly Property StartPoint As Point3d
-            Get
-                Return VertexPoints()(0)
-            End Get
-        End Property
-
-        Public Overrides ReadOnly Property EndPoint As Point3d
-            Get
-                Dim p As List(Of Point3d) = VertexPoints()
-                Return p(p.Count - 1)
-            End Get
-        End Property
-
         ''' <summary>Ids of the vertices (the polyline must be in a database).</summary>
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
             Dim res As New List(Of ObjectId)
@@ -909,19 +718,12 @@ Namespace Autodesk.AutoCAD.DatabaseServices
     Public Class Polyline2d
         Inherits PolylineWithVertices
 
-        Public Sub New()
-        End Sub
-
         Public Sub New(ByVal type As Poly2dType, ByVal vertices As Point3dCollection, ByVal elevation As Double, ByVal closed As Boolean, ByVal startWidth As Double, ByVal endWidth As Double, ByVal bulges As DoubleCollection)
             For Each p As Point3d In vertices
                 VertexObjects.Add(New Vertex2d(p, 0, startWidth, endWidth, 0))
             Next
             IsClosedLoop = closed
         End Sub
-
-        Public Function AppendVertex(ByVal vertexToAppend As Vertex2d) As ObjectId
-            Return AppendVertexObject(vertexToAppend)
-        End Function
 
         Friend Overrides Function PositionOf(ByVal v As DBObject) As Point3d
             Return CType(v, Vertex2d).Position
@@ -942,9 +744,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Property StartWidth As Double
         Public Property EndWidth As Double
 
-        Public Sub New()
-        End Sub
-
         Public Sub New(ByVal point As Point3d, ByVal bulge As Double, ByVal startWidth As Double, ByVal endWidth As Double, ByVal tangent As Double)
             Position = point
             Me.Bulge = bulge
@@ -956,19 +755,12 @@ Namespace Autodesk.AutoCAD.DatabaseServices
     Public Class Polyline3d
         Inherits PolylineWithVertices
 
-        Public Sub New()
-        End Sub
-
         Public Sub New(ByVal type As Poly3dType, ByVal vertices As Point3dCollection, ByVal closed As Boolean)
             For Each p As Point3d In vertices
                 VertexObjects.Add(New PolylineVertex3d(p))
             Next
             IsClosedLoop = closed
         End Sub
-
-        Public Function AppendVertex(ByVal vertexToAppend As PolylineVertex3d) As ObjectId
-            Return AppendVertexObject(vertexToAppend)
-        End Function
 
         Friend Overrides Function PositionOf(ByVal v As DBObject) As Point3d
             Return CType(v, PolylineVertex3d).Position
@@ -986,9 +778,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
 
         Public Property Position As Point3d
 
-        Public Sub New()
-        End Sub
-
         Public Sub New(ByVal point As Point3d)
             Position = point
         End Sub
@@ -1005,12 +794,10 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         TextRight = 2
         TextAlign = 3
         TextMid = 4
-        TextFit = 5
     End Enum
 
     Public Enum TextVerticalMode
         TextBase = 0
-        TextBottom = 1
         TextVerticalMid = 2
         TextTop = 3
     End Enum
@@ -1026,19 +813,9 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Property TextString As String = ""
         Public Property Rotation As Double
         Public Property WidthFactor As Double = 1
-        Public Property Oblique As Double
         Public Property HorizontalMode As TextHorizontalMode
         Public Property VerticalMode As TextVerticalMode
         Public Property Normal As Vector3d = Vector3d.ZAxis
-
-        Public Property TextStyleId As ObjectId
-            Get
-                Return _styleId
-            End Get
-            Set(ByVal value As ObjectId)
-                _styleId = value
-            End Set
-        End Property
 
         ''' <summary>Name of the text style, or "" when none is set.</summary>
         Public ReadOnly Property TextStyleName As String
@@ -1103,29 +880,22 @@ Namespace Autodesk.AutoCAD.DatabaseServices
 
         Public Property Tag As String = ""
         Public Property Prompt As String = ""
-        Public Property Constant As Boolean
-        Public Property Invisible As Boolean
-        Public Property Preset As Boolean
-        Public Property Verifiable As Boolean
     End Class
 
     Public Class AttributeReference
         Inherits DBText
 
         Public Property Tag As String = ""
-        Public Property Invisible As Boolean
 
         ''' <summary>Takes tag, default text and text properties of the definition, placed by the block transform.</summary>
         Public Sub SetAttributeFromBlock(ByVal attDef As AttributeDefinition, ByVal blockTransform As Matrix3d)
             Tag = attDef.Tag
             TextString = attDef.TextString
-            Invisible = attDef.Invisible
             _layer = attDef._layer
             _linetype = attDef._linetype
             _color = attDef._color
             _styleId = attDef._styleId
             WidthFactor = attDef.WidthFactor
-            Oblique = attDef.Oblique
             HorizontalMode = attDef.HorizontalMode
             VerticalMode = attDef.VerticalMode
             Height = attDef.Height
@@ -1146,15 +916,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Property Contents As String = ""
         Public Property Rotation As Double
         Public Property Width As Double
-
-        Public Property TextStyleId As ObjectId
-            Get
-                Return _styleId
-            End Get
-            Set(ByVal value As ObjectId)
-                _styleId = value
-            End Set
-        End Property
 
         Public Overrides Sub SetDatabaseDefaults(ByVal db As Database)
             MyBase.SetDatabaseDefaults(db)
@@ -1217,12 +978,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             End Get
         End Property
 
-        Public ReadOnly Property DynamicBlockTableRecord As ObjectId
-            Get
-                Return _btrId
-            End Get
-        End Property
-
         ''' <summary>Name of the referenced block.</summary>
         Public ReadOnly Property Name As String
             Get
@@ -1279,7 +1034,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Function
 
         ''' <summary>Copies of the block's entities placed by BlockTransform (attribute references are not included).</summary>
-        Public Overrides Sub Explode(ByVal entitySet As DBObjectCollection)
+        Public Sub Explode(ByVal entitySet As DBObjectCollection)
             Dim m As Matrix3d = BlockTransform
             For Each e As Entity In BlockEntities()
                 Dim c As Entity = CType(e.CloneDetached(), Entity)
@@ -1350,12 +1105,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             End Get
         End Property
 
-        Default Public ReadOnly Property Item(ByVal index As Integer) As ObjectId
-            Get
-                Return _owner.Attributes()(index).ObjectId
-            End Get
-        End Property
-
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
             Dim res As New List(Of ObjectId)
             For Each a As AttributeReference In _owner.Attributes()
@@ -1394,23 +1143,14 @@ Namespace Autodesk.AutoCAD.DatabaseServices
 
 #Region "Hatch, multiline, leader, dimensions, viewport"
     Public Enum HatchPatternType
-        UserDefined = 0
         PreDefined = 1
-        CustomDefined = 2
     End Enum
 
     <Flags>
     Public Enum HatchLoopTypes
         [Default] = 0
-        External = 1
         Polyline = 2
-        Derived = 4
         Textbox = 8
-        Outermost = 16
-        NotClosed = 32
-        SelfIntersecting = 64
-        TextIsland = 128
-        Duplicate = 256
     End Enum
 
     ''' <summary>A hatch keeps its boundary loops as point lists taken from the boundary entities.</summary>
@@ -1422,17 +1162,14 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Property Normal As Vector3d = Vector3d.ZAxis
         Public Property Elevation As Double
         Public Property PatternScale As Double = 1
-        Public Property PatternAngle As Double
         Public Property Associative As Boolean
         Public ReadOnly Property PatternName As String = ""
-        Public ReadOnly Property PatternType As HatchPatternType
 
         Protected Friend Overrides Sub CopyLists()
             Loops = New List(Of Point3d())(Loops)
         End Sub
 
         Public Sub SetHatchPattern(ByVal patType As HatchPatternType, ByVal patName As String)
-            _PatternType = patType
             _PatternName = patName
         End Sub
 
@@ -1470,22 +1207,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Sub EvaluateHatch(ByVal underEstimateNumLines As Boolean)
         End Sub
 
-        ''' <summary>Area enclosed by the loops (the shoelace formula; all loops counted as outer).</summary>
-        Public ReadOnly Property Area As Double
-            Get
-                Dim total As Double = 0
-                For Each l As Point3d() In Loops
-                    Dim s As Double = 0
-                    For i As Integer = 0 To l.Length - 1
-                        Dim a As Point3d = l(i), b As Point3d = l((i + 1) Mod l.Length)
-                        s += a.X * b.Y - b.X * a.Y
-                    Next
-                    total += Math.Abs(s) / 2
-                Next
-                Return total
-            End Get
-        End Property
-
         Friend Overrides Function Segments() As List(Of Seg)
             Dim res As New List(Of Seg)
             For Each l As Point3d() In Loops
@@ -1519,7 +1240,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Property Normal As Vector3d = Vector3d.ZAxis
         Public Property Justification As MlineJustification = MlineJustification.Top
         Public Property Scale As Double = 1
-        Public Property IsClosed As Boolean
 
         Protected Friend Overrides Sub CopyLists()
             Verts = New List(Of Point3d)(Verts)
@@ -1545,17 +1265,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Touch()
             Verts.Add(newVertex)
         End Sub
-
-        Public ReadOnly Property NumberOfVertices As Integer
-            Get
-                Return Verts.Count
-            End Get
-        End Property
-
-        Public Function VertexAt(ByVal index As Integer) As Point3d
-            If index < 0 OrElse index >= Verts.Count Then Throw New Runtime.Exception(ErrorStatus.InvalidIndex)
-            Return Verts(index)
-        End Function
 
         Friend Overrides Function Segments() As List(Of Seg)
             Dim res As New List(Of Seg)
@@ -1589,28 +1298,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Verts.Add(vertex)
             Return True
         End Function
-
-        Public ReadOnly Property NumVertices As Integer
-            Get
-                Return Verts.Count
-            End Get
-        End Property
-
-        Public Function VertexAt(ByVal index As Integer) As Point3d
-            Return Verts(index)
-        End Function
-
-        Public Overrides ReadOnly Property StartPoint As Point3d
-            Get
-                Return Verts(0)
-            End Get
-        End Property
-
-        Public Overrides ReadOnly Property EndPoint As Point3d
-            Get
-                Return Verts(Verts.Count - 1)
-            End Get
-        End Property
 
         Public Overrides Sub SetDatabaseDefaults(ByVal db As Database)
             MyBase.SetDatabaseDefaults(db)
@@ -1650,7 +1337,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Dimasz = db.Dimasz
         End Sub
 
-        Public MustOverride ReadOnly Property Measurement As Double
     End Class
 
     Public Class RotatedDimension
@@ -1660,14 +1346,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Property XLine2Point As Point3d
         Public Property DimLinePoint As Point3d
         Public Property Rotation As Double
-
-        ''' <summary>Distance between the extension line points measured along the dimension's rotation.</summary>
-        Public Overrides ReadOnly Property Measurement As Double
-            Get
-                Dim v As Vector3d = XLine1Point.GetVectorTo(XLine2Point)
-                Return Math.Abs(v.X * Math.Cos(Rotation) + v.Y * Math.Sin(Rotation))
-            End Get
-        End Property
 
         Friend Overrides Function ExtentPoints() As List(Of Point3d)
             Return New List(Of Point3d) From {XLine1Point, XLine2Point, DimLinePoint}

@@ -40,10 +40,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Return Find(key) IsNot Nothing
         End Function
 
-        Public Function Has(ByVal id As ObjectId) As Boolean
-            Return Ids.Contains(id) AndAlso Not id.IsErased
-        End Function
-
         ''' <summary>The record's id; throws eKeyNotFound when the table has no such name.</summary>
         Default Public ReadOnly Property Item(ByVal key As String) As ObjectId
             Get
@@ -139,21 +135,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             End Get
         End Property
 
-        Public ReadOnly Property LayoutId As ObjectId
-            Get
-                Return _layoutId
-            End Get
-        End Property
-
-        Public ReadOnly Property HasAttributeDefinitions As Boolean
-            Get
-                For Each e As Entity In Entities()
-                    If TypeOf e Is AttributeDefinition Then Return True
-                Next
-                Return False
-            End Get
-        End Property
-
         Friend Function Entities() As List(Of Entity)
             Dim res As New List(Of Entity)
             For Each id As ObjectId In EntityIds
@@ -184,9 +165,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
 
         Public Property Color As Color = Color.FromColorIndex(ColorMethod.ByAci, 7)
         Public Property IsPlottable As Boolean = True
-        Public Property IsOff As Boolean
-        Public Property IsFrozen As Boolean
-        Public Property IsLocked As Boolean
 
         Public Property LinetypeObjectId As ObjectId
             Get
@@ -209,31 +187,11 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Friend Dashes As New List(Of Double)
 
         Public Property AsciiDescription As String = ""
-        Public Property Comments As String = ""
 
         Protected Friend Overrides Sub CopyLists()
             Dashes = New List(Of Double)(Dashes)
         End Sub
 
-        Public ReadOnly Property NumDashes As Integer
-            Get
-                Return Dashes.Count
-            End Get
-        End Property
-
-        Public ReadOnly Property PatternLength As Double
-            Get
-                Dim s As Double = 0
-                For Each d As Double In Dashes
-                    s += Math.Abs(d)
-                Next
-                Return s
-            End Get
-        End Property
-
-        Public Function DashLengthAt(ByVal index As Integer) As Double
-            Return Dashes(index)
-        End Function
     End Class
 
     Public Class TextStyleTable
@@ -244,11 +202,8 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Inherits SymbolTableRecord
 
         Public Property FileName As String = ""
-        Public Property BigFontFileName As String = ""
         Public Property Font As FontDescriptor
         Public Property XScale As Double = 1
-        Public Property TextSize As Double
-        Public Property ObliquingAngle As Double
     End Class
 
     Public Class DimStyleTable
@@ -266,7 +221,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Property Dimexo As Double = 0.0625
         Public Property Dimasz As Double = 0.18
         Public Property Dimtxt As Double = 0.18
-        Public Property Dimscale As Double = 1
         Public Property Dimtxsty As ObjectId
     End Class
 #End Region
@@ -297,10 +251,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Return Entries.ContainsKey(entryName) AndAlso Not Entries(entryName).IsErased
         End Function
 
-        Public Function Contains(ByVal id As ObjectId) As Boolean
-            Return Entries.ContainsValue(id) AndAlso Not id.IsErased
-        End Function
-
         Public ReadOnly Property Count As Integer
             Get
                 Return Entries.Count
@@ -313,24 +263,11 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Return Entries(entryName)
         End Function
 
-        Public Function SetAt(ByVal searchKey As String, ByVal newValue As DBObject) As ObjectId
-            CheckWrite()
-            Touch()
-            Return SetAtInternal(searchKey, newValue)
-        End Function
-
         Friend Function SetAtInternal(ByVal key As String, ByVal value As DBObject) As ObjectId
             If value._db Is Nothing Then _db.AddObject(value, ObjectId)
             Entries(key) = value.ObjectId
             Return value.ObjectId
         End Function
-
-        Public Sub Remove(ByVal key As String)
-            CheckWrite()
-            If Not Entries.ContainsKey(key) Then Throw New Runtime.Exception(ErrorStatus.KeyNotFound, key)
-            Touch()
-            Entries.Remove(key)
-        End Sub
 
         Friend Sub Rename(ByVal oldKey As String, ByVal newKey As String)
             If Entries.ContainsKey(newKey) AndAlso Not String.Equals(oldKey, newKey, StringComparison.OrdinalIgnoreCase) Then Throw New Runtime.Exception(ErrorStatus.DuplicateKey, newKey)
@@ -476,12 +413,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             End Get
         End Property
 
-        Public ReadOnly Property LayoutCount As Integer
-            Get
-                Return _db.LayoutDictionaryObject().Count
-            End Get
-        End Property
-
         ''' <summary>ObjectId.Null when there is no layout of that name.</summary>
         Public Function GetLayoutId(ByVal name As String) As ObjectId
             Dim d As DBDictionary = _db.LayoutDictionaryObject()
@@ -506,21 +437,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             d.Touch()
             Return _db.AddLayoutInternal(newName, btr, d.Count)
         End Function
-
-        Public Sub DeleteLayout(ByVal name As String)
-            Dim id As ObjectId = GetLayoutId(name)
-            If id.IsNull OrElse String.Equals(name, "Model", StringComparison.OrdinalIgnoreCase) Then Throw New Runtime.Exception(ErrorStatus.KeyNotFound, name)
-            If String.Equals(CurrentLayout, name, StringComparison.OrdinalIgnoreCase) Then CurrentLayout = "Model"
-            Dim lay As Layout = _db.Obj(Of Layout)(id)
-            Dim btr As BlockTableRecord = _db.Obj(Of BlockTableRecord)(lay.BlockTableRecordId)
-            Dim d As DBDictionary = _db.LayoutDictionaryObject()
-            d.Touch()
-            d.Entries.Remove(name)
-            lay.Touch()
-            lay._erased = True
-            btr.Touch()
-            btr._erased = True
-        End Sub
 
         ''' <summary>
         ''' Name of the current layout. Making a paper-space layout current gives its block the name

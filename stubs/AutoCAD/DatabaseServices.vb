@@ -11,20 +11,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
     Public Enum OpenMode
         ForRead = 0
         ForWrite = 1
-        ForNotify = 2
     End Enum
-
-    Public Structure Handle
-        Public ReadOnly Property Value As Long
-
-        Public Sub New(ByVal value As Long)
-            Me.Value = value
-        End Sub
-
-        Public Overrides Function ToString() As String
-            Return Value.ToString("X")
-        End Function
-    End Structure
 
     Public Structure ObjectId
         Friend ReadOnly Db As Database
@@ -47,29 +34,11 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             End Get
         End Property
 
-        Public ReadOnly Property IsValid As Boolean
-            Get
-                Return Not IsNull AndAlso Db.Lookup(H) IsNot Nothing
-            End Get
-        End Property
-
         Public ReadOnly Property IsErased As Boolean
             Get
                 If IsNull Then Return False
                 Dim o As DBObject = Db.Lookup(H)
                 Return o Is Nothing OrElse o.IsErased
-            End Get
-        End Property
-
-        Public ReadOnly Property Handle As Handle
-            Get
-                Return New Handle(H)
-            End Get
-        End Property
-
-        Public ReadOnly Property Database As Database
-            Get
-                Return Db
             End Get
         End Property
 
@@ -129,18 +98,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             End Get
         End Property
 
-        Public ReadOnly Property Database As Database
-            Get
-                Return _db
-            End Get
-        End Property
-
-        Public ReadOnly Property Handle As Handle
-            Get
-                Return New Handle(_handle)
-            End Get
-        End Property
-
         Public ReadOnly Property IsErased As Boolean
             Get
                 Return _erased
@@ -150,12 +107,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public ReadOnly Property IsWriteEnabled As Boolean
             Get
                 Return _db Is Nothing OrElse _writeEnabled
-            End Get
-        End Property
-
-        Public ReadOnly Property IsNewObject As Boolean
-            Get
-                Return _db Is Nothing
             End Get
         End Property
 
@@ -263,14 +214,12 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Dimstyle As ObjectId
         Public Cmlstyle As ObjectId
         Public Celtype As ObjectId
-        Public Ltscale As Double = 1
         Public Celtscale As Double = 1
         Public Textsize As Double = 2.5
         Public TileMode As Boolean = True
         Public CurrentLayout As String = "Model"
         Public Insunits As Integer = 0
         Public Lunits As Integer = 2
-        Public Ucsorg As Point3d = Point3d.Origin
         Public Ucsxdir As Vector3d = Vector3d.XAxis
         Public Ucsydir As Vector3d = Vector3d.YAxis
         Public Dimasz As Double = 0.18
@@ -309,28 +258,9 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             End Get
         End Property
 
-        Public ReadOnly Property NumberOfActiveTransactions As Integer
-            Get
-                Return _stack.Count
-            End Get
-        End Property
-
-        Public Function GetObject(ByVal id As ObjectId, ByVal mode As OpenMode) As DBObject
-            Return id.GetObject(mode)
-        End Function
-
-        Public Function GetObject(ByVal id As ObjectId, ByVal mode As OpenMode, ByVal openErased As Boolean) As DBObject
-            Return id.GetObject(mode, openErased)
-        End Function
-
         ' Graphics: the stand-in draws nothing on screen, so flushing has nothing to do.
-        Public Sub EnableGraphicsFlush(ByVal doEnable As Boolean)
-        End Sub
 
         Public Sub QueueForGraphicsFlush()
-        End Sub
-
-        Public Sub FlushGraphics()
         End Sub
 
         ''' <summary>Whether an active transaction has the object open already (an object open for write stays so).</summary>
@@ -491,30 +421,14 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Sub New()
         End Sub
 
-        Public Sub New(ByVal ids As ObjectId())
-            _items.AddRange(ids)
-        End Sub
-
         Public Function Add(ByVal value As ObjectId) As Integer
             _items.Add(value)
             Return _items.Count - 1
         End Function
 
-        Public Sub Remove(ByVal value As ObjectId)
-            _items.Remove(value)
-        End Sub
-
         Public Sub RemoveAt(ByVal index As Integer)
             _items.RemoveAt(index)
         End Sub
-
-        Public Sub Clear()
-            _items.Clear()
-        End Sub
-
-        Public Function Contains(ByVal value As ObjectId) As Boolean
-            Return _items.Contains(value)
-        End Function
 
         Public ReadOnly Property Count As Integer
             Get
@@ -546,14 +460,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Return _items.Count - 1
         End Function
 
-        Public Sub Remove(ByVal value As DBObject)
-            _items.Remove(value)
-        End Sub
-
-        Public Sub Clear()
-            _items.Clear()
-        End Sub
-
         Public ReadOnly Property Count As Integer
             Get
                 Return _items.Count
@@ -578,8 +484,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         NotApplicable = 0
         Ignore = 1
         Replace = 2
-        XrefMangleName = 3
-        MangleName = 4
     End Enum
 
     Public Structure IdPair
@@ -602,22 +506,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             _pairs.Add(pair)
         End Sub
 
-        Default Public ReadOnly Property Item(ByVal key As ObjectId) As IdPair
-            Get
-                For Each p As IdPair In _pairs
-                    If p.Key = key Then Return p
-                Next
-                Throw New Runtime.Exception(ErrorStatus.KeyNotFound)
-            End Get
-        End Property
-
-        Public Function Contains(ByVal key As ObjectId) As Boolean
-            For Each p As IdPair In _pairs
-                If p.Key = key Then Return True
-            Next
-            Return False
-        End Function
-
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
             Return _pairs.GetEnumerator()
         End Function
@@ -634,10 +522,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Sub New(ByVal typeCode As Integer, ByVal value As Object)
             Me.TypeCode = CShort(typeCode)
             Me.Value = value
-        End Sub
-
-        Public Sub New(ByVal typeCode As Integer)
-            Me.New(typeCode, Nothing)
         End Sub
 
         Public Overrides Function ToString() As String
@@ -658,54 +542,17 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Function
     End Class
 
-    Public Class ResultBuffer
-        Implements IEnumerable, IDisposable
-
-        Private ReadOnly _items As New List(Of TypedValue)
-
-        Public Sub New(ParamArray values As TypedValue())
-            _items.AddRange(values)
-        End Sub
-
-        Public Sub Add(ByVal value As TypedValue)
-            _items.Add(value)
-        End Sub
-
-        Public Function AsArray() As TypedValue()
-            Return _items.ToArray()
-        End Function
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return _items.GetEnumerator()
-        End Function
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-        End Sub
-    End Class
-
     Public Enum DxfCode
-        Invalid = -9999
         [Operator] = -4
         Start = 0
         Text = 1
         BlockName = 2
-        AttributeTag = 2
-        ShapeName = 2
-        SymbolTableName = 2
         LayerName = 8
-        LinetypeName = 6
         TextStyleName = 7
         Color = 62
-        ViewportVisibility = 67
-        XCoordinate = 10
         Elevation = 38
-        Thickness = 39
-        Real = 40
         Angle = 50
         Int16 = 70
-        Int32 = 90
-        Handle = 5
-        ExtendedDataRegAppName = 1001
     End Enum
 
     Public NotInheritable Class SymbolUtilityServices
@@ -714,10 +561,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
 
         Public Shared Function GetBlockModelSpaceId(ByVal db As Database) As ObjectId
             Return db.BlockTableObject().Item(BlockTableRecord.ModelSpace)
-        End Function
-
-        Public Shared Function GetBlockPaperSpaceId(ByVal db As Database) As ObjectId
-            Return db.BlockTableObject().Item(BlockTableRecord.PaperSpace)
         End Function
 
         ''' <summary>The block name a drawing file gets when inserted: its file name without folder and extension.</summary>
@@ -740,14 +583,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Next
         End Sub
 
-        Public Shared Function IsSymbolNameValid(ByVal name As String, ByVal allowVerticalBar As Boolean) As Boolean
-            Try
-                ValidateSymbolName(name, allowVerticalBar)
-                Return True
-            Catch ex As Runtime.Exception
-                Return False
-            End Try
-        End Function
     End Class
 
     ''' <summary>
@@ -810,15 +645,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
 
     Public Enum FindFileHint
         [Default] = 0
-        FontFile = 1
-        CompiledShapeFile = 2
-        TrueTypeFontFile = 3
-        EmbeddedImageFile = 4
-        XRefDrawing = 5
-        PatternFile = 6
-        ArxApplication = 7
-        FontMapFile = 8
-        UnderlayFile = 9
     End Enum
 
 End Namespace

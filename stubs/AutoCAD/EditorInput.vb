@@ -52,15 +52,13 @@ Namespace Autodesk.AutoCAD.EditorInput
     End Class
 
     Public Class PromptEntityResult
-        Friend Sub New(status As PromptStatus, objectId As ObjectId, pickedPoint As Point3d)
+        Friend Sub New(status As PromptStatus, objectId As ObjectId)
             Me.Status = status
             Me.ObjectId = objectId
-            Me.PickedPoint = pickedPoint
         End Sub
 
         Public ReadOnly Property Status As PromptStatus
         Public ReadOnly Property ObjectId As ObjectId
-        Public ReadOnly Property PickedPoint As Point3d
     End Class
 
     Public Class PromptIntegerResult
@@ -171,7 +169,7 @@ Namespace Autodesk.AutoCAD.EditorInput
         Public Function GetEntity(options As PromptEntityOptions) As PromptEntityResult
             Do
                 Dim line As String = Ask(options.Message)
-                If line Is Nothing Then Return New PromptEntityResult(PromptStatus.Cancel, ObjectId.Null, Nothing)
+                If line Is Nothing Then Return New PromptEntityResult(PromptStatus.Cancel, ObjectId.Null)
                 Dim pt As Point3d
                 If Not ParsePoint(line, pt) Then
                     WriteMessage(vbLf & "Point or option keyword required.")
@@ -195,7 +193,7 @@ Namespace Autodesk.AutoCAD.EditorInput
                         Function(c) If(c.Value, pickedType Is c.Key, c.Key.IsAssignableFrom(pickedType))) Then
                     WriteMessage(options.RejectMessage)
                 Else
-                    Return New PromptEntityResult(PromptStatus.OK, picked, pt)
+                    Return New PromptEntityResult(PromptStatus.OK, picked)
                 End If
             Loop
         End Function

@@ -13,12 +13,6 @@ Namespace Autodesk.AutoCAD.Geometry
             Me.Y = y
         End Sub
 
-        Public Shared ReadOnly Property Origin As Point2d
-            Get
-                Return New Point2d(0, 0)
-            End Get
-        End Property
-
         Public Function GetVectorTo(ByVal pt As Point2d) As Vector2d
             Return New Vector2d(pt.X - X, pt.Y - Y)
         End Function
@@ -26,14 +20,6 @@ Namespace Autodesk.AutoCAD.Geometry
         Public Function GetDistanceTo(ByVal pt As Point2d) As Double
             Return GetVectorTo(pt).Length
         End Function
-
-        Public Shared Operator =(ByVal a As Point2d, ByVal b As Point2d) As Boolean
-            Return a.X = b.X AndAlso a.Y = b.Y
-        End Operator
-
-        Public Shared Operator <>(ByVal a As Point2d, ByVal b As Point2d) As Boolean
-            Return Not a = b
-        End Operator
 
         Public Overrides Function ToString() As String
             Return "(" & X.ToString(CultureInfo.InvariantCulture) & "," & Y.ToString(CultureInfo.InvariantCulture) & ")"
@@ -90,10 +76,6 @@ Namespace Autodesk.AutoCAD.Geometry
             Return GetVectorTo(pt).Length
         End Function
 
-        Public Function GetDistanceTo(ByVal pt As Point3d) As Double
-            Return DistanceTo(pt)
-        End Function
-
         Public Function Add(ByVal v As Vector3d) As Point3d
             Return New Point3d(X + v.X, Y + v.Y, Z + v.Z)
         End Function
@@ -102,28 +84,8 @@ Namespace Autodesk.AutoCAD.Geometry
             Return m.Apply(Me)
         End Function
 
-        Public Function IsEqualTo(ByVal pt As Point3d) As Boolean
-            Return DistanceTo(pt) <= Tolerance.EqualPoint
-        End Function
-
-        Public Function Convert2d() As Point2d
-            Return New Point2d(X, Y)
-        End Function
-
         Public Shared Operator +(ByVal p As Point3d, ByVal v As Vector3d) As Point3d
             Return p.Add(v)
-        End Operator
-
-        Public Shared Operator -(ByVal p As Point3d, ByVal v As Vector3d) As Point3d
-            Return New Point3d(p.X - v.X, p.Y - v.Y, p.Z - v.Z)
-        End Operator
-
-        Public Shared Operator -(ByVal a As Point3d, ByVal b As Point3d) As Vector3d
-            Return b.GetVectorTo(a)
-        End Operator
-
-        Public Shared Operator *(ByVal m As Matrix3d, ByVal p As Point3d) As Point3d
-            Return m.Apply(p)
         End Operator
 
         Public Shared Operator =(ByVal a As Point3d, ByVal b As Point3d) As Boolean
@@ -208,16 +170,6 @@ Namespace Autodesk.AutoCAD.Geometry
             Return a
         End Function
 
-        Public Function GetAngleTo(ByVal v As Vector3d) As Double
-            Dim l As Double = Length * v.Length
-            If l = 0 Then Return 0
-            Return Math.Acos(Math.Max(-1.0, Math.Min(1.0, DotProduct(v) / l)))
-        End Function
-
-        Public Shared Operator +(ByVal a As Vector3d, ByVal b As Vector3d) As Vector3d
-            Return New Vector3d(a.X + b.X, a.Y + b.Y, a.Z + b.Z)
-        End Operator
-
         Public Shared Operator -(ByVal a As Vector3d, ByVal b As Vector3d) As Vector3d
             Return New Vector3d(a.X - b.X, a.Y - b.Y, a.Z - b.Z)
         End Operator
@@ -226,20 +178,8 @@ Namespace Autodesk.AutoCAD.Geometry
             Return New Vector3d(a.X * s, a.Y * s, a.Z * s)
         End Operator
 
-        Public Shared Operator *(ByVal s As Double, ByVal a As Vector3d) As Vector3d
-            Return a * s
-        End Operator
-
         Public Shared Operator /(ByVal a As Vector3d, ByVal s As Double) As Vector3d
             Return New Vector3d(a.X / s, a.Y / s, a.Z / s)
-        End Operator
-
-        Public Shared Operator =(ByVal a As Vector3d, ByVal b As Vector3d) As Boolean
-            Return a.X = b.X AndAlso a.Y = b.Y AndAlso a.Z = b.Z
-        End Operator
-
-        Public Shared Operator <>(ByVal a As Vector3d, ByVal b As Vector3d) As Boolean
-            Return Not a = b
         End Operator
 
         Public Overrides Function ToString() As String
@@ -258,14 +198,7 @@ Namespace Autodesk.AutoCAD.Geometry
             Me.Z = z
         End Sub
 
-        Public Sub New(ByVal factor As Double)
-            Me.New(factor, factor, factor)
-        End Sub
     End Structure
-
-    Public Class Tolerance
-        Public Shared EqualPoint As Double = 0.0000000001
-    End Class
 
     ''' <summary>A 4x4 affine transformation, row-major, applied to column vectors.</summary>
     Public Structure Matrix3d
@@ -286,20 +219,6 @@ Namespace Autodesk.AutoCAD.Geometry
             Return a
         End Function
 
-        Public Sub New(ByVal data As Double())
-            Dim a(3, 3) As Double
-            For i As Integer = 0 To 15
-                a(i \ 4, i Mod 4) = data(i)
-            Next
-            _m = a
-        End Sub
-
-        Default Public ReadOnly Property Item(ByVal row As Integer, ByVal column As Integer) As Double
-            Get
-                Return M(row, column)
-            End Get
-        End Property
-
         Public Shared ReadOnly Property Identity As Matrix3d
             Get
                 Return New Matrix3d()
@@ -309,13 +228,6 @@ Namespace Autodesk.AutoCAD.Geometry
         Public Shared Function Displacement(ByVal v As Vector3d) As Matrix3d
             Dim a As Double(,) = IdentityArray()
             a(0, 3) = v.X : a(1, 3) = v.Y : a(2, 3) = v.Z
-            Return FromArray(a)
-        End Function
-
-        Public Shared Function Scaling(ByVal factor As Double, ByVal center As Point3d) As Matrix3d
-            Dim a As Double(,) = IdentityArray()
-            a(0, 0) = factor : a(1, 1) = factor : a(2, 2) = factor
-            a(0, 3) = center.X * (1 - factor) : a(1, 3) = center.Y * (1 - factor) : a(2, 3) = center.Z * (1 - factor)
             Return FromArray(a)
         End Function
 
@@ -339,79 +251,10 @@ Namespace Autodesk.AutoCAD.Geometry
             Return Displacement(center.GetVectorTo(Point3d.Origin).Negate()) * r * Displacement(center.GetVectorTo(Point3d.Origin))
         End Function
 
-        Public Shared Function Mirroring(ByVal pt As Point3d) As Matrix3d
-            Return Scaling(-1, pt)
-        End Function
-
-        ''' <summary>The transformation from world coordinates into a system with the given origin and axes.</summary>
-        Public Shared Function AlignCoordinateSystem(ByVal fromOrigin As Point3d, ByVal fromX As Vector3d, ByVal fromY As Vector3d, ByVal fromZ As Vector3d,
-                                                     ByVal toOrigin As Point3d, ByVal toX As Vector3d, ByVal toY As Vector3d, ByVal toZ As Vector3d) As Matrix3d
-            Dim fromM As Matrix3d = FromAxes(fromOrigin, fromX, fromY, fromZ)
-            Dim toM As Matrix3d = FromAxes(toOrigin, toX, toY, toZ)
-            Return toM * fromM.Inverse()
-        End Function
-
-        Private Shared Function FromAxes(ByVal o As Point3d, ByVal x As Vector3d, ByVal y As Vector3d, ByVal z As Vector3d) As Matrix3d
-            Dim a As Double(,) = IdentityArray()
-            a(0, 0) = x.X : a(1, 0) = x.Y : a(2, 0) = x.Z
-            a(0, 1) = y.X : a(1, 1) = y.Y : a(2, 1) = y.Z
-            a(0, 2) = z.X : a(1, 2) = z.Y : a(2, 2) = z.Z
-            a(0, 3) = o.X : a(1, 3) = o.Y : a(2, 3) = o.Z
-            Return FromArray(a)
-        End Function
-
         Private Shared Function FromArray(ByVal a As Double(,)) As Matrix3d
             Dim r As New Matrix3d()
             r._m = a
             Return r
-        End Function
-
-        Public Function Inverse() As Matrix3d
-            ' Gauss-Jordan elimination on the 4x4 matrix.
-            Dim a(3, 7) As Double
-            For i As Integer = 0 To 3
-                For j As Integer = 0 To 3
-                    a(i, j) = M(i, j)
-                Next
-                a(i, i + 4) = 1
-            Next
-            For col As Integer = 0 To 3
-                Dim piv As Integer = col
-                For r As Integer = col + 1 To 3
-                    If Math.Abs(a(r, col)) > Math.Abs(a(piv, col)) Then piv = r
-                Next
-                If Math.Abs(a(piv, col)) < 1.0E-300 Then Throw New Autodesk.AutoCAD.Runtime.Exception(Autodesk.AutoCAD.Runtime.ErrorStatus.InvalidInput)
-                For j As Integer = 0 To 7
-                    Dim tmp As Double = a(col, j) : a(col, j) = a(piv, j) : a(piv, j) = tmp
-                Next
-                Dim d As Double = a(col, col)
-                For j As Integer = 0 To 7
-                    a(col, j) /= d
-                Next
-                For r As Integer = 0 To 3
-                    If r <> col Then
-                        Dim f As Double = a(r, col)
-                        For j As Integer = 0 To 7
-                            a(r, j) -= f * a(col, j)
-                        Next
-                    End If
-                Next
-            Next
-            Dim res(3, 3) As Double
-            For i As Integer = 0 To 3
-                For j As Integer = 0 To 3
-                    res(i, j) = a(i, j + 4)
-                Next
-            Next
-            Return FromArray(res)
-        End Function
-
-        Public Function PostMultiplyBy(ByVal other As Matrix3d) As Matrix3d
-            Return Me * other
-        End Function
-
-        Public Function PreMultiplyBy(ByVal other As Matrix3d) As Matrix3d
-            Return other * Me
         End Function
 
         ''' <summary>Uniform scale of the transformation (length of the transformed X axis).</summary>
@@ -484,20 +327,12 @@ Namespace Autodesk.AutoCAD.Geometry
             _items.Insert(index, value)
         End Sub
 
-        Public Sub RemoveAt(ByVal index As Integer)
-            _items.RemoveAt(index)
-        End Sub
-
         Public Sub Clear()
             _items.Clear()
         End Sub
 
         Public Function Contains(ByVal value As Point3d) As Boolean
             Return _items.Contains(value)
-        End Function
-
-        Public Function IndexOf(ByVal value As Point3d) As Integer
-            Return _items.IndexOf(value)
         End Function
 
         Public ReadOnly Property Count As Integer
@@ -519,9 +354,6 @@ Namespace Autodesk.AutoCAD.Geometry
             Return _items.GetEnumerator()
         End Function
 
-        Public Function ToArray() As Point3d()
-            Return _items.ToArray()
-        End Function
     End Class
 
     Public Class Vector3dCollection

@@ -13,21 +13,17 @@ Namespace Autodesk.AutoCAD.Runtime
         WasErased
         NotOpenForWrite
         NoActiveTransactions
-        WrongDatabase
         FileNotFound
         FilerError
         UndefinedLineType
         InvalidSymbolTableName
-        InvalidKey
         NotApplicable
-        CannotBeErasedByCaller
         NoDatabase
         AlreadyInDb
         NotInDatabase
         WrongObjectType
         InvalidIndex
         OutOfRange
-        LockViolation
     End Enum
 
     Public Class Exception
@@ -48,30 +44,8 @@ Namespace Autodesk.AutoCAD.Runtime
 
     <Flags>
     Public Enum CommandFlags
-        Modal = 0
-        Transparent = 1
-        UsePickSet = 2
-        Redraw = 4
-        NoPerspective = 8
-        NoMultiple = 16
-        NoTileMode = 32
-        NoPaperSpace = 64
-        NoOem = 256
-        Undefined = 512
-        InProgress = 1024
-        Defun = 2048
-        NoNewStack = 65536
-        NoInternalLock = 131072
-        DocReadLock = 524288
-        DocExclusiveLock = 1048576
-        Session = 2097152
-        Interruptible = 4194304
         NoHistory = 8388608
         NoUndoMarker = 16777216
-        NoBlockEditor = 33554432
-        NoActionRecording = 67108864
-        ActionMacro = 134217728
-        NoInferConstraint = 1073741824
     End Enum
 
     ''' <summary>Marks a method as a command; the host finds commands by this attribute.</summary>
@@ -81,10 +55,6 @@ Namespace Autodesk.AutoCAD.Runtime
 
         Public ReadOnly Property GlobalName As String
         Public ReadOnly Property Flags As CommandFlags
-
-        Public Sub New(ByVal globalName As String)
-            Me.New(globalName, CommandFlags.Modal)
-        End Sub
 
         Public Sub New(ByVal globalName As String, ByVal flags As CommandFlags)
             Me.GlobalName = globalName
@@ -108,10 +78,6 @@ Namespace Autodesk.AutoCAD.Runtime
             _title = displayString
             _pos = 0
             Console.WriteLine(_title)
-        End Sub
-
-        Public Sub Start()
-            Start("")
         End Sub
 
         Public Sub MeterProgress()

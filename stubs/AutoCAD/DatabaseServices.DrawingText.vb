@@ -184,22 +184,10 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Function
 
         ''' <summary>
-        ''' Writes model space, then each paper-space layout that holds entities (as a Layout section),
-        ''' and, with includeBlocks, first the block definitions (Block sections).
+        ''' Writes model space, then each paper-space layout that holds entities (as a Layout section).
         ''' </summary>
-        Public Shared Sub Write(ByVal db As Database, ByVal writer As IO.TextWriter, Optional ByVal includeBlocks As Boolean = False)
+        Public Shared Sub Write(ByVal db As Database, ByVal writer As IO.TextWriter)
             Dim bt As BlockTable = db.BlockTableObject()
-            If includeBlocks Then
-                For Each r As SymbolTableRecord In bt.Records()
-                    Dim btr As BlockTableRecord = CType(r, BlockTableRecord)
-                    If btr.IsLayout OrElse btr.Name.StartsWith("*") Then Continue For
-                    writer.WriteLine("Block" & vbTab & "Name=" & Escape(btr.Name) & If(btr.Origin = Point3d.Origin, "", vbTab & "Origin=" & Pt(btr.Origin)))
-                    For Each e As Entity In btr.Entities()
-                        writer.WriteLine(EntityLine(e))
-                    Next
-                    writer.WriteLine("EndBlock")
-                Next
-            End If
             Dim model As BlockTableRecord = db.Obj(Of BlockTableRecord)(bt.Item(BlockTableRecord.ModelSpace))
             For Each e As Entity In model.Entities()
                 writer.WriteLine(EntityLine(e))

@@ -74,15 +74,9 @@ Partial Public Class Dlg_TDVeTracDoc
             ZENLATO_TD.V1_LayerStyle()
             ' Row heights by header position, read from the file as V3_DauTracDoc reads them.
             Dim RowHeight(12) As String
-            Dim xnr As New XmlTextReader(ConfigFile) With {.XmlResolver = Nothing}
-            Do While xnr.Read()
-                If xnr.NodeType = XmlNodeType.Element Then
-                    For k = 1 To 12
-                        If xnr.Name = "TD_Header_H" & k & "Height" Then RowHeight(k) = xnr.ReadInnerXml()
-                    Next
-                End If
-            Loop
-            xnr.Close()
+            For k = 1 To 12
+                RowHeight(k) = Ulti.ViewXML("TD_Header_H" & k & "Height")
+            Next
 
             Dim iRow_i, nRow As Integer
             ' STT in the dialog is 1-based and grid rows are 0-based; the end stops at the last

@@ -41,9 +41,19 @@ Public Class Host
         Return Nothing
     End Function
 
-    ''' <summary>Collects the plug-in's commands: the methods marked with CommandMethod.</summary>
+    ''' <summary>
+    ''' Collects the plug-in's commands: the methods marked with CommandMethod. An assembly the plug-in needs that is not
+    ''' found otherwise is loaded from the plug-in's folder, as AutoCAD does for an assembly it loads.
+    ''' </summary>
     Public Shared Sub Load(plugIn As Assembly)
         Start()
+        Dim plugInDir As String = IO.Path.GetDirectoryName(plugIn.Location)
+        AddHandler AppDomain.CurrentDomain.AssemblyResolve,
+            Function(sender As Object, e As ResolveEventArgs) As Assembly
+                Dim path As String = IO.Path.Combine(plugInDir, New AssemblyName(e.Name).Name & ".dll")
+                If IO.File.Exists(path) Then Return Assembly.LoadFrom(path)
+                Return Nothing
+            End Function
         For Each t As Type In plugIn.GetTypes
             For Each m As MethodInfo In t.GetMethods(BindingFlags.Public Or BindingFlags.Static Or BindingFlags.Instance)
                 For Each a As CommandMethodAttribute In m.GetCustomAttributes(GetType(CommandMethodAttribute), False)

@@ -52,6 +52,16 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Return New Seg With {.P1 = a, .P2 = b}
         End Function
 
+        ''' <summary>Straight segments through the points in turn, and back to the first when closed (3 points or more).</summary>
+        Public Shared Function Chain(ByVal p As List(Of Point3d), ByVal closed As Boolean) As List(Of Seg)
+            Dim res As New List(Of Seg)
+            For i As Integer = 0 To p.Count - 2
+                res.Add(Line(p(i), p(i + 1)))
+            Next
+            If closed AndAlso p.Count > 2 Then res.Add(Line(p(p.Count - 1), p(0)))
+            Return res
+        End Function
+
         Public Shared Function Arc(ByVal c As Point3d, ByVal r As Double, ByVal a0 As Double, ByVal sweep As Double) As Seg
             Return New Seg With {.IsArc = True, .C = c, .R = r, .A0 = a0, .Sweep = sweep,
                                  .P1 = New Point3d(c.X + r * Math.Cos(a0), c.Y + r * Math.Sin(a0), c.Z),
@@ -696,13 +706,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Function
 
         Friend Overrides Function Segments() As List(Of Seg)
-            Dim p As List(Of Point3d) = VertexPoints()
-            Dim res As New List(Of Seg)
-            For i As Integer = 0 To p.Count - 2
-                res.Add(Seg.Line(p(i), p(i + 1)))
-            Next
-            If IsClosedLoop AndAlso p.Count > 2 Then res.Add(Seg.Line(p(p.Count - 1), p(0)))
-            Return res
+            Return Seg.Chain(VertexPoints(), IsClosedLoop)
         End Function
 
         ''' <summary>Ids of the vertices (the polyline must be in a database).</summary>
@@ -1267,11 +1271,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Sub
 
         Friend Overrides Function Segments() As List(Of Seg)
-            Dim res As New List(Of Seg)
-            For i As Integer = 0 To Verts.Count - 2
-                res.Add(Seg.Line(Verts(i), Verts(i + 1)))
-            Next
-            Return res
+            Return Seg.Chain(Verts, False)
         End Function
 
         Public Overrides Sub TransformBy(ByVal transform As Matrix3d)
@@ -1305,11 +1305,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Sub
 
         Friend Overrides Function Segments() As List(Of Seg)
-            Dim res As New List(Of Seg)
-            For i As Integer = 0 To Verts.Count - 2
-                res.Add(Seg.Line(Verts(i), Verts(i + 1)))
-            Next
-            Return res
+            Return Seg.Chain(Verts, False)
         End Function
 
         Public Overrides Sub TransformBy(ByVal transform As Matrix3d)

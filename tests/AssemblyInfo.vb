@@ -22,11 +22,7 @@ Public Class Setup
     End Sub
 
     Private Sub Restore() Implements IDisposable.Dispose
-        If found Is Nothing Then
-            Registry.CurrentUser.OpenSubKey("SOFTWARE\ZENLATO", True).DeleteValue("InstallDir", False)
-        Else
-            Registry.SetValue(Key, "InstallDir", found)
-        End If
+        DrawingTest.PutBack("InstallDir", found)
         MyBase.Dispose()
     End Sub
 End Class

@@ -20,11 +20,7 @@ Public Class CommandTests
         Try
             Return Host.RunCommand(command)
         Finally
-            If old Is Nothing Then
-                Registry.CurrentUser.OpenSubKey("SOFTWARE\ZENLATO", True).DeleteValue(valueName, False)
-            Else
-                Registry.SetValue(ZenKey, valueName, old)
-            End If
+            DrawingTest.PutBack(valueName, old)
         End Try
     End Function
 

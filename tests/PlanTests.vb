@@ -9,42 +9,21 @@ Imports Autodesk.AutoCAD.DatabaseServices
 ''' it (False, so the trial limits hold), opens Dlg_BDVeBinhDo / Dlg_BDUpdate behind the DRW check, presses OK and reads
 ''' the drawing in the host's text form. Run H: H1 (0,0) - H2 (30,0) - H3 (65.5,0) - H4 (65.5,40), the last pipe a box
 ''' culvert 2000x1500; run K: K1, K2... 10 m apart on y = 100, the first pipe a box of two cells 2x2000x1500.
-''' app.config, the registry values and the support copy of ZENLATO.mln are put back after each test.
+''' The support copy of ZENLATO.mln is put back after each test too (see DrawingTest).
 ''' </summary>
 Public Class PlanTests
-    Implements IDisposable
+    Inherits DrawingTest
 
-    Private Const Key As String = "HKEY_CURRENT_USER\SOFTWARE\ZENLATO"
-    Private ReadOnly _Config As String = (Registry.GetValue(Key, "InstallDir", "") & "\app.config").Replace("\", "/")
-    Private ReadOnly _ConfigText As Byte() = IO.File.ReadAllBytes(_Config)
-    Private ReadOnly _Saved As New Dictionary(Of String, Object)
-    Private ReadOnly _Book As String = IO.Path.Combine(IO.Path.GetTempPath, "PlanTests.xlsx")
     Private _Mln As String
 
     Public Sub New()
-        For Each name In {"RecentFile", "SheetName", "SheetManhole", "LIC", "DRW"}
-            _Saved(name) = Registry.GetValue(Key, name, Nothing)
-        Next
-        Registry.SetValue(Key, "RecentFile", _Book)
-        Registry.SetValue(Key, "SheetName", "Cong")
         Registry.SetValue(Key, "SheetManhole", "HoGa")
-        Ulti.WriteVTDinWindowsVersion("LIC", "False")
-        Host.Start()
         _Mln = HostSide.SupportPath.Split(";"c)(0).Replace("\", "/") & "/ZENLATO.mln"
         If IO.File.Exists(_Mln) Then _Mln = Nothing
-        Application.DocumentManager.MdiActiveDocument = New Document(New Database(True, False))
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
-        IO.File.WriteAllBytes(_Config, _ConfigText)
-        For Each v In _Saved
-            If v.Value Is Nothing Then
-                Registry.CurrentUser.OpenSubKey("SOFTWARE\ZENLATO", True).DeleteValue(v.Key, False)
-            Else
-                Registry.SetValue(Key, v.Key, v.Value)
-            End If
-        Next
-        IO.File.Delete(_Book)
+    Public Overrides Sub Dispose()
+        MyBase.Dispose()
         If _Mln IsNot Nothing Then IO.File.Delete(_Mln)
     End Sub
 
@@ -83,30 +62,9 @@ Public Class PlanTests
         XlsxFile.Write(_Book, ("Cong", rows.ToArray), ("HoGa", manholes.ToArray))
     End Sub
 
-    Private Shared Function Ctl(Of T As Control)(f As Form, name As String) As T
-        Return CType(f.Controls.Find(name, True)(0), T)
-    End Function
-
-    ''' <summary>Opens the dialog (as its command does once the checks pass), lets type() fill it and presses OK.</summary>
-    Private Shared Sub Run(Of T As {Form, New})(Optional type As Action(Of T) = Nothing)
-        Using w = FormWatch.Watch(Of T)(Sub(f)
-                                            If type IsNot Nothing Then type(f)
-                                            Ctl(Of Button)(f, "OK_Button").PerformClick()
-                                        End Sub)
-            Using f As New T
-                f.ShowDialog()
-            End Using
-            Assert.Equal(1, w.Count)
-            Assert.Empty(w.Others)
-        End Using
-    End Sub
-
     ''' <summary>The drawing's entities of one type as the host writes them: field name to value.</summary>
-    Private Shared Function Entities(type As String) As List(Of Dictionary(Of String, String))
-        Dim sw As New IO.StringWriter
-        DrawingText.Write(Application.DocumentManager.MdiActiveDocument.Database, sw)
-        Return sw.ToString.Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries).Where(Function(l) l.StartsWith(type & vbTab)) _
-            .Select(Function(l) l.Split(vbTab).Skip(1).ToDictionary(Function(p) p.Substring(0, p.IndexOf("="c)), Function(p) p.Substring(p.IndexOf("="c) + 1))).ToList
+    Private Shared Overloads Function Entities(type As String) As List(Of Dictionary(Of String, String))
+        Return Entities().Where(Function(e) e("") = type).ToList
     End Function
 
     ''' <summary>The blocks named name: "P2-P3" of a pipe label or HG of a level tag, to P1 or "CD1/CD2".</summary>
@@ -131,7 +89,7 @@ Public Class PlanTests
         Dim manholes = Entities("BlockReference").Where(Function(b) b("Layer") = "ZENLATO_MB_Ho ga").ToList
         Assert.Equal(17, manholes.Count)
         Assert.Contains(manholes, Function(b) b("Name") = "b" AndAlso b("Position") = "10,100,0")
-        Assert.Contains(manholes, Function(b) b("Position") = "65.5,40,0" AndAlso Math.Abs(Double.Parse(b("Rotation"), Globalization.CultureInfo.InvariantCulture) - Math.PI / 2) < 0.000001)
+        Assert.Contains(manholes, Function(b) b("Position") = "65.5,40,0" AndAlso Math.Abs(Double.Parse(b("Rotation"), Inv) - Math.PI / 2) < 0.000001)
         Assert.DoesNotContain(manholes, Function(b) b("Position") = "140,100,0")
         ' Trial: D-L labels without slope, length in "0.0"; a box is labelled with its size.
         Dim pipes = Labels("ZENLATO_BD_P")
@@ -148,11 +106,7 @@ Public Class PlanTests
     <Fact>
     Public Sub DrawPlanning_SavedStartRow_RunStartsThere()
         Book(1)
-        Dim doc As New Xml.XmlDocument
-        doc.Load(_Config)
-        doc.DocumentElement.SelectSingleNode("BD_Start").InnerText = "2"
-        doc.DocumentElement.SelectSingleNode("BD_End").InnerText = "4"
-        doc.Save(_Config)
+        SetConfig(("BD_Start", "2"), ("BD_End", "4"))
         Dim start As Decimal
         Run(Of Dlg_BDVeBinhDo)(Sub(f) start = Ctl(Of NumericUpDown)(f, "tbStart").Value)
         Assert.Equal(2D, start)

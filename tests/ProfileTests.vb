@@ -1,31 +1,17 @@
-Imports System.Globalization
-Imports System.Xml
-Imports Microsoft.Win32
 Imports AlneNex
 Imports AcadHost
 Imports Autodesk.AutoCAD.ApplicationServices
 Imports Autodesk.AutoCAD.DatabaseServices
 
 ''' <summary>
-''' Longitudinal profiles: each test writes its own workbook (three runs M1..M4, N1..N4, P1..P13), sets LIC as
-''' Welcome writes it (False, so the trial limits hold), opens the dialogs behind the DRW check, types into them,
-''' and reads the drawing in the host's text form. app.config and the registry values are put back after each test.
+''' Longitudinal profiles from a workbook of three runs M1..M4, N1..N4, P1..P13, drawn through the dialogs (see
+''' DrawingTest) and read in the host's text form.
 ''' Pick point 100,200; TD_TLN 0.5 and manholes 1 m wide, so pipe M1-M2 (30 m) spans 62 units.
 ''' </summary>
 Public Class ProfileTests
-    Implements IDisposable
-
-    Private Const Key As String = "HKEY_CURRENT_USER\SOFTWARE\ZENLATO"
-    Private Shared ReadOnly Inv As CultureInfo = CultureInfo.InvariantCulture
-    Private ReadOnly _Config As String = Registry.GetValue(Key, "InstallDir", "") & "\app.config"
-    Private ReadOnly _ConfigText As Byte() = IO.File.ReadAllBytes(_Config.Replace("\", "/"))
-    Private ReadOnly _Saved As New Dictionary(Of String, Object)
-    Private ReadOnly _Book As String = IO.Path.Combine(IO.Path.GetTempPath, "ProfileTests.xlsx")
+    Inherits DrawingTest
 
     Public Sub New()
-        For Each name In {"RecentFile", "SheetName", "LIC", "DRW"}
-            _Saved(name) = Registry.GetValue(Key, name, Nothing)
-        Next
         Dim rows As New List(Of Object()) From {New Object() {"STT"}, New Object() {"-"}, New Object() {"-"}}
         For k = 0 To 17
             ' Run M: 30, 40, 25 m from design level 12.30; run N: 3 x 20 m from 8.60; run P: 12 x 10 m from 9.00.
@@ -34,95 +20,15 @@ Public Class ProfileTests
             Dim length As Double = If(k < 3, {30.0, 40.0, 25.0}(j), If(k < 6, 20.0, 10.0))
             Dim total As Double = If(k < 3, {30.0, 70.0, 95.0}(j), length * (j + 1))
             Dim top As Double = If(k < 3, 12.3, If(k < 6, 8.6, 9.0)) - 0.2 * j
-            rows.Add(New Object() {k + 1, run & (j + 1), run & (j + 2), "Ha", "Ha", top - 1.7, 0, top - 1.7, 0, top, top - 0.2,
-                                   top - 1.7, top - 1.85, top, top - 0.2, top - 0.3, top - 0.5, top - 1.8, top - 2.0, 600, length, total, 0.5,
-                                   0, 0, 0, 0, 1.0, 1.0, 0.05, 1, "BTCT 004", top - 2, 400, top - 2, 0, "H1", "H1", length + 1, total + j + 1, 0,
-                                   0, 0, 0, 0, "600", 0, 0, "T", "T", 0, 0, "T", "T"})
+            rows.Add(PipeRow(k + 1, run, j, length, total, top))
         Next
         XlsxFile.Write(_Book, ("Cong", rows.ToArray))
-        Registry.SetValue(Key, "RecentFile", _Book)
-        Registry.SetValue(Key, "SheetName", "Cong")
-        Ulti.WriteVTDinWindowsVersion("LIC", "False")
-        Host.Start()
-        Application.DocumentManager.MdiActiveDocument = New Document(New Database(True, False))
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
-        IO.File.WriteAllBytes(_Config.Replace("\", "/"), _ConfigText)
-        For Each v In _Saved
-            If v.Value Is Nothing Then
-                Registry.CurrentUser.OpenSubKey("SOFTWARE\ZENLATO", True).DeleteValue(v.Key, False)
-            Else
-                Registry.SetValue(Key, v.Key, v.Value)
-            End If
-        Next
-        IO.File.Delete(_Book)
-        Host.Answers.Clear()
-        HostSide.CommandQueue.Clear()
+    Public Overrides Sub Dispose()
+        MyBase.Dispose()
         Application.SetSystemVariable("TILEMODE", 1)
     End Sub
-
-    Private Sub SetConfig(ParamArray values() As (Name As String, Value As String))
-        Dim doc As New XmlDocument
-        doc.Load(_Config.Replace("\", "/"))
-        For Each v In values
-            doc.DocumentElement.SelectSingleNode(v.Name).InnerText = v.Value
-        Next
-        doc.Save(_Config.Replace("\", "/"))
-    End Sub
-
-    Private Function Config(name As String) As String
-        Dim doc As New XmlDocument
-        doc.Load(_Config.Replace("\", "/"))
-        Return doc.DocumentElement.SelectSingleNode(name).InnerText
-    End Function
-
-    Private Shared Function Ctl(Of T As Control)(f As Form, name As String) As T
-        Return CType(f.Controls.Find(name, True)(0), T)
-    End Function
-
-    ''' <summary>Opens the profile dialog (as the command does once DRW passes), lets type() fill it, presses OK and answers the point prompt.</summary>
-    Private Shared Sub Draw(Optional type As Action(Of Dlg_TDVeTracDoc) = Nothing)
-        Host.Answers.Enqueue("100,200")
-        Using w = FormWatch.Watch(Of Dlg_TDVeTracDoc)(Sub(f)
-                                                          If type IsNot Nothing Then type(f)
-                                                          f.AcceptButton.PerformClick()
-                                                      End Sub)
-            Using f As New Dlg_TDVeTracDoc
-                f.ShowDialog()
-            End Using
-            Assert.Equal(1, w.Count)
-            Assert.Empty(w.Others)
-        End Using
-    End Sub
-
-    ''' <summary>The drawing as the host writes it: one entity a line, the type name under the key "" and its fields.</summary>
-    Private Shared Function Entities() As List(Of Dictionary(Of String, String))
-        Dim sw As New IO.StringWriter
-        DrawingText.Write(Application.DocumentManager.MdiActiveDocument.Database, sw)
-        Dim list As New List(Of Dictionary(Of String, String))
-        For Each line In sw.ToString.Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries)
-            If line.StartsWith("#") Then Continue For
-            Dim parts As String() = line.Split(vbTab)
-            Dim e As New Dictionary(Of String, String) From {{"", parts(0)}}
-            For Each p In parts.Skip(1)
-                e(p.Substring(0, p.IndexOf("="c))) = p.Substring(p.IndexOf("="c) + 1)
-            Next
-            list.Add(e)
-        Next
-        Return list
-    End Function
-
-    ''' <summary>"x,y" rounded to 0.01, in invariant culture.</summary>
-    Private Shared Function XY(point As String) As String
-        Dim v = point.Split(","c).Select(Function(s) Math.Round(Double.Parse(s, Inv), 2).ToString(Inv)).ToArray
-        Return v(0) & "," & v(1)
-    End Function
-
-    ''' <summary>Where the drawing has the text: the positions "x,y" of every DBText with it, in drawing order.</summary>
-    Private Shared Function TextAt(text As String) As String
-        Return String.Join(" ", Entities.Where(Function(e) e("") = "DBText" AndAlso e("TextString") = text).Select(Function(e) XY(e("Position"))))
-    End Function
 
     Private Shared Function OnLayer(layer As String) As List(Of Dictionary(Of String, String))
         Return Entities.Where(Function(e) e.ContainsKey("Layer") AndAlso e("Layer") = layer).ToList
@@ -194,28 +100,18 @@ Public Class ProfileTests
         End Using
         Assert.Equal("ZENLATO_SettingHeader", String.Join(" ", HostSide.CommandQueue))
         HostSide.CommandQueue.Clear()
-        Using w = FormWatch.Watch(Of Dlg_TDDauTracDoc)(Sub(f)
-                                                           Ctl(Of TextBox)(f, "tbTD_Offset").Text = "300"
-                                                           Ctl(Of ComboBox)(f, "tbDTD_TextCase").SelectedIndex = 0
-                                                           Ctl(Of TextBox)(f, "TbDTDRow1").Text = "16"
-                                                           f.AcceptButton.PerformClick()
-                                                       End Sub)
-            Using f As New Dlg_TDDauTracDoc
-                f.ShowDialog()
-            End Using
-        End Using
+        Run(Of Dlg_TDDauTracDoc)(Sub(f)
+                                     Ctl(Of TextBox)(f, "tbTD_Offset").Text = "300"
+                                     Ctl(Of ComboBox)(f, "tbDTD_TextCase").SelectedIndex = 0
+                                     Ctl(Of TextBox)(f, "TbDTDRow1").Text = "16"
+                                 End Sub)
         Assert.Equal("ZENLATO_DrawProfiles", String.Join(" ", HostSide.CommandQueue))
         HostSide.CommandQueue.Clear()
         Host.Answers.Enqueue("12.5,34")
-        Using w = FormWatch.Watch(Of Dlg_TDXref)(Sub(f)
-                                                     Ctl(Of CheckBox)(f, "CbVeDuongThietKe").Checked = False
-                                                     Ctl(Of Button)(f, "btnXrefClick").PerformClick()
-                                                     f.AcceptButton.PerformClick()
-                                                 End Sub)
-            Using f As New Dlg_TDXref
-                f.ShowDialog()
-            End Using
-        End Using
+        Run(Of Dlg_TDXref)(Sub(f)
+                               Ctl(Of CheckBox)(f, "CbVeDuongThietKe").Checked = False
+                               Ctl(Of Button)(f, "btnXrefClick").PerformClick()
+                           End Sub)
         Assert.Equal("ZENLATO_DrawProfiles", String.Join(" ", HostSide.CommandQueue))
         HostSide.CommandQueue.Clear()
         Assert.Equal("5 300 0 16 False 12.5 34", String.Join(" ", Config("TD_MSSFixed"),

@@ -44,12 +44,13 @@ Public Class PlanTests
         Return r
     End Function
 
-    ''' <summary>Writes the workbook: run H, then run K of kPipes pipes; pipe H2-H3 is length23 long; the manhole
-    ''' sheet lists every manhole but those in missing, with level H2 given by h2.</summary>
-    Private Sub Book(kPipes As Integer, Optional length23 As Double = 35.5, Optional h2 As Double = 5.1, Optional missing As String = "")
+    ''' <summary>Writes the workbook: run H, then run K of kPipes pipes; pipe H2-H3 is length23 long, H3-H4 a box of size
+    ''' box; the manhole sheet lists every manhole but those in missing, with level H2 given by h2.</summary>
+    Private Sub Book(kPipes As Integer, Optional length23 As Double = 35.5, Optional h2 As Object = 5.1, Optional missing As String = "",
+                     Optional box As String = "2000x1500")
         Dim rows As New List(Of Object()) From {New Object() {"STT"}, New Object() {"-"}, New Object() {"-"},
             Pipe(1, "H1", "H2", 0, 0, 30, 0, 600, 30, 0.25), Pipe(2, "H2", "H3", 30, 0, 65.5, 0, 600, length23, 0.2),
-            Pipe(3, "H3", "H4", 65.5, 0, 65.5, 40, 1500, 40, 0.15, "2000x1500")}
+            Pipe(3, "H3", "H4", 65.5, 0, 65.5, 40, 1500, 40, 0.15, box)}
         Dim manholes As New List(Of Object()) From {New Object() {"HoGa"}, New Object() {"-"}}
         For k = 1 To kPipes
             rows.Add(Pipe(3 + k, "K" & k, "K" & (k + 1), 10 * k, 100, 10 * k + 10, 100, 400, 10, 0.3, If(k = 1, "2x2000x1500", Nothing)))
@@ -104,6 +105,14 @@ Public Class PlanTests
     End Sub
 
     <Fact>
+    Public Sub DrawPlanning_BoxSizeWithCapitalX_DrawnAsBox()
+        Book(1, box:="2000X1500")
+        Run(Of Dlg_BDVeBinhDo)()
+        Assert.Equal("2.2", Entities("Mline")(2)("Scale"))
+        Assert.Equal("2000X1500;L40.0", Labels("ZENLATO_BD_P")("H3-H4"))
+    End Sub
+
+    <Fact>
     Public Sub DrawPlanning_SavedStartRow_RunStartsThere()
         Book(1)
         SetConfig(("BD_Start", "2"), ("BD_End", "4"))
@@ -137,6 +146,18 @@ Public Class PlanTests
         Assert.Equal("D600;L36.2;i0.20", pipes("H2-H3"))
         Assert.Equal("2000x1500;L40.0;i0.15", pipes("H3-H4"))
         Assert.Equal("D400;L10.0", pipes("K3-K4"))
+    End Sub
+
+    <Fact>
+    Public Sub UpdatePlanning_LevelNotANumber_ShowsError202()
+        Book(1)
+        Run(Of Dlg_BDVeBinhDo)()
+        Book(1, h2:="n/a")
+        Using errors = FormWatch.Watch(Of Dlg_Error)()
+            Run(Of Dlg_BDUpdate)(Sub(f) Ctl(Of CheckBox)(f, "CbUpdateHG").Checked = True)
+            Assert.Equal(1, errors.Count)
+        End Using
+        Assert.Equal("5.1/3.2", Labels("ZENLATO_BD_M")("H2"))
     End Sub
 
     <Fact>

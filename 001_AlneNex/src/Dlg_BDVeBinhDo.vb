@@ -358,9 +358,9 @@ Public Class Dlg_BDVeBinhDo
                 values = GetCellValue(i, Col_KichThuocCongHop)
                 ' A numeric size means a round pipe, whose mline width is diameter/1000 plus twice
                 ' the wall thickness: D500 with wall 0.05 gives 0.6. Text sizes are split on
-                ' lowercase "x" only.
+                ' "x" or "X".
                 If Not IsNumeric(values) Then
-                    sizeParts = values.Split("x")
+                    sizeParts = values.Split("x"c, "X"c)
                     ' With three or more parts, the first part is the cell count and the
                     ' second-to-last is the cell width. "2x2000x1500" with wall 0.1 gives
                     ' 2*2000/1000 + 0.2 = 4.2.
@@ -373,8 +373,8 @@ Public Class Dlg_BDVeBinhDo
                         AddMline(Point_ud, Point_uc, CDbl((Dan_Mien * CongHop_Rong / 1000) + (GetCellValue(i, Col_BeDayCong) * 2)), "ZENLATO_MB_Cong thoat nuoc")
                     Else
                         ' With two parts the first is the width. A non-numeric size with no "x"
-                        ' has no second-to-last part and raises an exception that this Catch does
-                        ' not handle.
+                        ' (an empty cell) has no second-to-last part and raises an exception that
+                        ' this Catch does not handle.
                         CongHop_Rong = CDbl(sizeParts(sizeParts.Count - 2))
                         Point_ud = New Point3d(GetCellValue(i, Col_XHGD), GetCellValue(i, Col_YHGD), 0)
                         Point_uc = New Point3d(GetCellValue(i, Col_XHGC), GetCellValue(i, Col_YHGC), 0)

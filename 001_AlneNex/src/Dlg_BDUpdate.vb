@@ -38,8 +38,8 @@ Public Class Dlg_BDUpdate
         DBExcelAct.DataSource = GetExcelData.LoadDataActiveSheet() ' bình đồ từ cad có ghi chú zenlato_pipeNote, zenlato_mahole, zenlato_pipe
         WriteConfigBD() ' ghi thông tin form
         ZENLATO_BD.BD_GetDataXML() ' zenlato_config.xml - xoay ghi chú
-        ' Any error in this block still resets DRW and closes with OK, the same as success. The
-        ' grids and ZENLATO_BD globals are released only when no error occurs.
+        ' An error in this block releases the grids and ZENLATO_BD globals too, shows error 202,
+        ' resets DRW and closes with Cancel.
         Try
 
             ZENLATO_TD.V1_LayerStyle()
@@ -63,8 +63,12 @@ Public Class Dlg_BDUpdate
             Me.Close()
 
         Catch ex As System.Exception
+            DBExcelAct.DataSource = Nothing
+            DBExcelMah.DataSource = Nothing
+            ZENLATO_BD.BD_ReleaseVar()
+            M_General.ZENLATOError(M_General.Err202)
             Call WriteVTDinWindowsVersion("DRW", CStr(False))
-            DialogResult = DialogResult.OK
+            DialogResult = DialogResult.Cancel
             Me.Close()
         End Try
     End Sub

@@ -53,13 +53,14 @@ Public Class CommandTests
     End Sub
 
     <Fact>
-    Public Sub Unregister_RemovesEntry()
+    Public Sub Unregister_RemovesEntry_AgainIsNoError()
         Using about = FormWatch.Watch(Of Dlg_About)()
             Host.RunCommand("ZENLATO_Register")
         End Using
         IO.File.Delete(FontsCopy())
         Assert.Null(Host.RunCommand("ZENLATO_Unregister"))
         Assert.Null(Registry.CurrentUser.OpenSubKey(AppsKey & "\ZENLATOStorm"))
+        Assert.Null(Host.RunCommand("ZENLATO_Unregister"))
     End Sub
 
     <Theory>

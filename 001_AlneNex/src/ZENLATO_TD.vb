@@ -44,6 +44,7 @@ Public Class ZENLATO_TD
                 ' the name is compared under Option Compare Text.
                 If _AppKeyName = ApplicationName Then
                     aKey.Close()
+                    gKey.Close()
                     ' An existing entry is left untouched, so a moved assembly keeps its old
                     ' LOADER path until ZENLATO_Unregister is run and registration is repeated.
                     ' The About dialog only shows on first registration.
@@ -64,7 +65,9 @@ Public Class ZENLATO_TD
             subKey.SetValue("MANAGED", 1, RegistryValueKind.DWord)
 
             ' Close the Registry 
+            subKey.Close()
             aKey.Close()
+            gKey.Close()
 
             Dim _FormAbout As New Dlg_About
             _FormAbout.ShowDialog()
@@ -86,11 +89,12 @@ Public Class ZENLATO_TD
             Dim gKey As RegistryKey = Registry.CurrentUser.OpenSubKey(key)
             Dim aKey As RegistryKey = gKey.OpenSubKey("Applications", True)
 
-            ' Delete the key 
-            aKey.DeleteSubKeyTree(ApplicationName)
+            ' Delete the key; an entry that is not there is no error.
+            aKey.DeleteSubKeyTree(ApplicationName, False)
 
             ' Close the Registry 
             aKey.Close()
+            gKey.Close()
         Catch acEx As Autodesk.AutoCAD.Runtime.Exception
 
         End Try

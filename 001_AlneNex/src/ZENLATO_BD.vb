@@ -149,8 +149,8 @@ Public Class ZENLATO_BD
                 MsgBox("Ch­ưa vẽ bình đồ", MsgBoxStyle.OkOnly, "Warning!")
                 Exit Sub
             End If
-            Dim aTypes(2) As Integer
-            Dim aValues(2) As Object
+            Dim aTypes(3) As Integer
+            Dim aValues(3) As Object
 
             ' These are DXF group codes: 0 is the entity type, 67 is the space (0 means model
             ' space), 2 is the block name and 8 is the layer.
@@ -160,14 +160,16 @@ Public Class ZENLATO_BD
             aValues(1) = 0
             aTypes(2) = 2 'block name
             aValues(2) = BlockName
-            aTypes(2) = 8
-            aValues(2) = "ZENLATO_MB_Cao do ho ga"
+            aTypes(3) = 8
+            aValues(3) = "ZENLATO_MB_Cao do ho ga"
 
             Dim FilterType As Object
             Dim FilterData As Object
             FilterType = aTypes
             FilterData = aValues
-            Dim ssname As Object = Nothing
+            Dim ssname As Object = acadApp.AcadApplication.ActiveDocument.SelectionSets.Add(BlockName)
+            ' Mode 5 selects every entity in the drawing that passes the filter.
+            ssname.Select(5, , , FilterType, FilterData)
             Dim BlockPipeName As String = ""
             Dim AttrCollection As Object = Nothing
             For Each MyEntity In ssname
@@ -186,29 +188,30 @@ Public Class ZENLATO_BD
                         Next
                         'Update Pipe
                         For xRow = 4 To eRow
-                            ' Every matching row is read, so the last match wins. If nothing
-                            ' matches, the values from the previous block are kept.
+                            ' Every matching row is written, so the last match wins. If nothing
+                            ' matches, the block keeps its values.
                             If Ulti.GetCellValue(xRow, 2) = BlockPipeName Then
                                 ' Values are rounded to 3 decimals first and then formatted with
                                 ' BD_Precision. For example, 12.3456 becomes 12.346, which shows
                                 ' as "12.3" with "0.0".
                                 BD_PhamViCongThoat = Math.Round(CDbl(Ulti.GetCellValue(xRow, 3)), 3)
                                 BD_CaoDoDayCong = Math.Round(CDbl(Ulti.GetCellValue(xRow, 10)), 3)
+
+                                'UPDATE BLOCK
+                                For y = LBound(AttrCollection) To UBound(AttrCollection)
+                                    Dim tagValue As Object = CType(AttrCollection(y), Object).TagString
+                                    If tagValue = "CD1" Then
+                                        CType(AttrCollection(y), Object).TextString = Format(BD_PhamViCongThoat, BD_Precision)
+                                    ElseIf tagValue = "CD2" Then
+                                        CType(AttrCollection(y), Object).TextString = Format(BD_CaoDoDayCong, BD_Precision)
+                                    End If
+                                Next
                             End If
                         Next
                     End If
-
-                    'UPDATE BLOCK
-                    For y = LBound(AttrCollection) To UBound(AttrCollection)
-                        Dim tagValue As Object = CType(AttrCollection(y), Object).TagString
-                        If tagValue = "CD1" Then
-                            CType(AttrCollection(y), Object).TextString = Format(BD_PhamViCongThoat, BD_Precision)
-                        ElseIf tagValue = "CD2" Then
-                            CType(AttrCollection(y), Object).TextString = Format(BD_CaoDoDayCong, BD_Precision)
-                        End If
-                    Next
                 End If
             Next
+            ssname.Delete()
             'update caodo
             acadApp.AcadApplication.ActiveDocument.SendCommand("ATTSYNC" & vbCr & "n" & vbCr & "ZENLATO_BD_M" & vbCr)
 
@@ -263,13 +266,14 @@ Public Class ZENLATO_BD
             Dim FilterData As Object
             FilterType = aTypes
             FilterData = aValues
-            Dim ssname As Object = Nothing
+            Dim ssname As Object = acadApp.AcadApplication.ActiveDocument.SelectionSets.Add(BlockName)
             ' Mode 5 selects every entity in the drawing that passes the filter.
             ssname.Select(5, , , FilterType, FilterData)
 
             ' An empty selection means no references were found under these names, so the method
             ' stops before changing anything.
             If ssname.Count = 0 Then
+                ssname.Delete()
                 MsgBox("Không cập nhật được cao độ hố ga, tên Block đã bị thay đổi", MsgBoxStyle.OkOnly, "ZENLATO Error: không nhận Block")
                 Exit Sub
             End If
@@ -299,21 +303,22 @@ Public Class ZENLATO_BD
                             If Ulti.GetCellValue(xRow, 1) = BlockPipeName Then
                                 BD_PhamViCongThoat = Math.Round(CDbl(Ulti.GetCellValue(xRow, 2)), 3)
                                 BD_CaoDoDayCong = Math.Round(CDbl(Ulti.GetCellValue(xRow, 9)), 3)
+                                For y = LBound(AttrCollection) To UBound(AttrCollection)
+                                    Dim tagValue As Object = CType(AttrCollection(y), Object).TagString
+                                    If tagValue = "CDTK" Then
+                                        CType(AttrCollection(y), Object).TextString = Format(BD_PhamViCongThoat, BD_Precision)
+                                    ElseIf tagValue = "CDDHG" Then
+                                        CType(AttrCollection(y), Object).TextString = Format(BD_CaoDoDayCong, BD_Precision)
+                                    End If
+
+                                Next
                             End If
                         Next
 
                     End If
-                    For y = LBound(AttrCollection) To UBound(AttrCollection)
-                        Dim tagValue As Object = CType(AttrCollection(y), Object).TagString
-                        If tagValue = "CDTK" Then
-                            CType(AttrCollection(y), Object).TextString = Format(BD_PhamViCongThoat, BD_Precision)
-                        ElseIf tagValue = "CDDHG" Then
-                            CType(AttrCollection(y), Object).TextString = Format(BD_CaoDoDayCong, BD_Precision)
-                        End If
-
-                    Next
                 End If
             Next
+            ssname.Delete()
             MsgBox("Đã cập nhật xong bình đồ", MsgBoxStyle.OkOnly, "ZENLATO Alert")
         End If
 
@@ -353,9 +358,8 @@ Public Class ZENLATO_BD
                                 ' The lookup runs once for every attribute, not only for HG. It
                                 ' stops at the first matching row.
                                 For i As Integer = iStart To iEnd
-                                    ' Every cell in column 1 from row 3 to 58 must hold a value,
-                                    ' because an empty cell's Value is Nothing.
-                                    s = Excel.ActiveWorkbook.ActiveSheet.Cells(i, 1).Value.ToString
+                                    ' An empty cell's Value is Nothing, which CStr reads as "".
+                                    s = CStr(Excel.ActiveWorkbook.ActiveSheet.Cells(i, 1).Value)
                                     If s = maHo Then
                                         BD_CaoDoDayCong = CDbl(Ulti.GetCellValue(i, 2))
                                         BD_CaoDoHoGa = CDbl(Ulti.GetCellValue(i, 15))

@@ -117,6 +117,7 @@ Module M_General
                     End If
             End Select
         End While
+        xootr.Close()
         Return AtDownload
     End Function
 #End Region

@@ -148,6 +148,7 @@ Public Class Welcome
                 Found = False
             Else
                 Found = True
+                rk.Close()
             End If
         End If
         RegistryKeyExists = Found
@@ -163,42 +164,42 @@ Public Class Welcome
         HKCU = Registry.CurrentUser
         If Not HKCU Is Nothing Then
             If RegistryKeyExists("SOFTWARE\Microsoft\Office\12.0") = True Then
-                My.Computer.Registry.CurrentUser.CreateSubKey("Software\Microsoft\Office\12.0\Excel\Security\Trusted Locations\LocationZENLATO")
+                My.Computer.Registry.CurrentUser.CreateSubKey("Software\Microsoft\Office\12.0\Excel\Security\Trusted Locations\LocationZENLATO").Close()
                 My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Microsoft\Office\12.0\Excel\Security\Trusted Locations\LocationZENLATO", "Path", PathStr)
                 My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Microsoft\Office\12.0\Excel\Security\Trusted Locations\LocationZENLATO", "Description", "Cho phép chạy ứng dụng ZENLATO")
                 My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Microsoft\Office\12.0\Excel\Security\Trusted Locations\LocationZENLATO", "AllowSubFolders", "1", Microsoft.Win32.RegistryValueKind.DWord)
             End If
 
             If RegistryKeyExists("SOFTWARE\Microsoft\Office\13.0") = True Then
-                My.Computer.Registry.CurrentUser.CreateSubKey("Software\Microsoft\Office\13.0\Excel\Security\Trusted Locations\LocationZENLATO")
+                My.Computer.Registry.CurrentUser.CreateSubKey("Software\Microsoft\Office\13.0\Excel\Security\Trusted Locations\LocationZENLATO").Close()
                 My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Microsoft\Office\13.0\Excel\Security\Trusted Locations\LocationZENLATO", "Path", PathStr)
                 My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Microsoft\Office\13.0\Excel\Security\Trusted Locations\LocationZENLATO", "Description", "Cho phép chạy ứng dụng ZENLATO")
                 My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Microsoft\Office\13.0\Excel\Security\Trusted Locations\LocationZENLATO", "AllowSubFolders", "1", Microsoft.Win32.RegistryValueKind.DWord)
             End If
 
             If RegistryKeyExists("SOFTWARE\Microsoft\Office\14.0") = True Then
-                My.Computer.Registry.CurrentUser.CreateSubKey("Software\Microsoft\Office\14.0\Excel\Security\Trusted Locations\LocationZENLATO")
+                My.Computer.Registry.CurrentUser.CreateSubKey("Software\Microsoft\Office\14.0\Excel\Security\Trusted Locations\LocationZENLATO").Close()
                 My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Microsoft\Office\14.0\Excel\Security\Trusted Locations\LocationZENLATO", "Path", PathStr)
                 My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Microsoft\Office\14.0\Excel\Security\Trusted Locations\LocationZENLATO", "Description", "Cho phép chạy ứng dụng ZENLATO")
                 My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Microsoft\Office\14.0\Excel\Security\Trusted Locations\LocationZENLATO", "AllowSubFolders", "1", Microsoft.Win32.RegistryValueKind.DWord)
             End If
 
             If RegistryKeyExists("SOFTWARE\Microsoft\Office\15.0") = True Then
-                My.Computer.Registry.CurrentUser.CreateSubKey("Software\Microsoft\Office\15.0\Excel\Security\Trusted Locations\LocationZENLATO")
+                My.Computer.Registry.CurrentUser.CreateSubKey("Software\Microsoft\Office\15.0\Excel\Security\Trusted Locations\LocationZENLATO").Close()
                 My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Microsoft\Office\15.0\Excel\Security\Trusted Locations\LocationZENLATO", "Path", PathStr)
                 My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Microsoft\Office\15.0\Excel\Security\Trusted Locations\LocationZENLATO", "Description", "Cho phép chạy ứng dụng ZENLATO")
                 My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Microsoft\Office\15.0\Excel\Security\Trusted Locations\LocationZENLATO", "AllowSubFolders", "1", Microsoft.Win32.RegistryValueKind.DWord)
             End If
 
             If RegistryKeyExists("SOFTWARE\Microsoft\Office\16.0") = True Then
-                My.Computer.Registry.CurrentUser.CreateSubKey("Software\Microsoft\Office\16.0\Excel\Security\Trusted Locations\LocationZENLATO")
+                My.Computer.Registry.CurrentUser.CreateSubKey("Software\Microsoft\Office\16.0\Excel\Security\Trusted Locations\LocationZENLATO").Close()
                 My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Microsoft\Office\16.0\Excel\Security\Trusted Locations\LocationZENLATO", "Path", PathStr)
                 My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Microsoft\Office\16.0\Excel\Security\Trusted Locations\LocationZENLATO", "Description", "Cho phép chạy ứng dụng ZENLATO")
                 My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Microsoft\Office\16.0\Excel\Security\Trusted Locations\LocationZENLATO", "AllowSubFolders", "1", Microsoft.Win32.RegistryValueKind.DWord)
             End If
 
             If RegistryKeyExists("SOFTWARE\Microsoft\Office\17.0") = True Then
-                My.Computer.Registry.CurrentUser.CreateSubKey("Software\Microsoft\Office\17.0\Excel\Security\Trusted Locations\LocationZENLATO")
+                My.Computer.Registry.CurrentUser.CreateSubKey("Software\Microsoft\Office\17.0\Excel\Security\Trusted Locations\LocationZENLATO").Close()
                 My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Microsoft\Office\17.0\Excel\Security\Trusted Locations\LocationZENLATO", "Path", PathStr)
                 My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Microsoft\Office\17.0\Excel\Security\Trusted Locations\LocationZENLATO", "Description", "Cho phép chạy ứng dụng ZENLATO")
                 My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Microsoft\Office\17.0\Excel\Security\Trusted Locations\LocationZENLATO", "AllowSubFolders", "1", Microsoft.Win32.RegistryValueKind.DWord)

@@ -127,6 +127,21 @@ Public Class ProfileTests
     End Sub
 
     <Fact>
+    Public Sub EmptyCell_DialogClosesAndDrwIsReset()
+        ' Row 2 of run M has no slope, so row 6 (diameter and slope) cannot be written.
+        Dim rows As New List(Of Object()) From {New Object() {"STT"}, New Object() {"-"}, New Object() {"-"}}
+        For j = 0 To 2
+            rows.Add(PipeRow(j + 1, "M", j, {30.0, 40.0, 25.0}(j), {30.0, 70.0, 95.0}(j), 12.3 - 0.2 * j))
+        Next
+        rows(4)(22) = Nothing
+        XlsxFile.Write(_Book, ("Cong", rows.ToArray))
+        SetConfig(("TD_Start", "1"), ("TD_End", "3"), ("TD_Item", "1"))
+        Ulti.WriteVTDinWindowsVersion("DRW", "True")
+        Draw()
+        Assert.False(Ulti.ReadVTDinWindowsVersion("DRW"))
+    End Sub
+
+    <Fact>
     Public Sub Runs_SplitWhereChainBreaks_ShortRunsSkipped()
         ' Rows 2-6: M2-M3-M4 (2 pipes) then N1..N4 (3 pipes); with at least 3 pipes only N is drawn, at the pick point.
         SetConfig(("TD_Start", "2"), ("TD_End", "6"), ("TD_Item", "3"), ("TD_MSSFixed", "5"))

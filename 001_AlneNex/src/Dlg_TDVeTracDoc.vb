@@ -46,7 +46,7 @@ Partial Public Class Dlg_TDVeTracDoc
             WriteVTDinWindowsVersion("DRW", False)
             Me.DialogResult = System.Windows.Forms.DialogResult.OK
             Me.Close()
-        Catch ex As Autodesk.AutoCAD.Runtime.Exception
+        Catch ex As System.Exception
             WriteVTDinWindowsVersion("DRW", False)
             Me.DialogResult = System.Windows.Forms.DialogResult.OK
             Me.Close()

@@ -142,6 +142,24 @@ Public Class ProfileTests
     End Sub
 
     <Fact>
+    Public Sub SegmentsBand_ShortPartlessAndOpenCells_AllRowsDrawn()
+        ' Row 6 shows the pipe segments (L): "AB" is quantity only, the closing "-" ends nothing, and the part with
+        ' no distance is left out.
+        Dim rows As New List(Of Object()) From {New Object() {"STT"}, New Object() {"-"}, New Object() {"-"}}
+        Dim cells = {"AB", "10:BTCT 002-30:BTCT 003-", "BTCT 005-25:BTCT 006"}
+        For j = 0 To 2
+            rows.Add(PipeRow(j + 1, "M", j, {30.0, 40.0, 25.0}(j), {30.0, 70.0, 95.0}(j), 12.3 - 0.2 * j))
+            rows(j + 3)(31) = cells(j)
+        Next
+        XlsxFile.Write(_Book, ("Cong", rows.ToArray))
+        SetConfig(("TD_Start", "1"), ("TD_End", "3"), ("TD_Item", "1"), ("TD_Header_Header", "ABCDELGHIJKF"))
+        Draw()
+        Assert.Equal({"AB", "002", "003", "006"}, {"AB", "002", "003", "006"}.Where(Function(t) TextAt(t) <> "").ToArray)
+        Assert.Equal("", TextAt("005"))
+        Assert.Equal(12, OnLayer("ZENLATO_TD_Cong thoat nuoc").Count)
+    End Sub
+
+    <Fact>
     Public Sub Runs_SplitWhereChainBreaks_ShortRunsSkipped()
         ' Rows 2-6: M2-M3-M4 (2 pipes) then N1..N4 (3 pipes); with at least 3 pipes only N is drawn, at the pick point.
         SetConfig(("TD_Start", "2"), ("TD_End", "6"), ("TD_Item", "3"), ("TD_MSSFixed", "5"))

@@ -16,7 +16,8 @@ Partial Public Class Dlg_TDVeTracDoc
         ' the caller.
         Try
             'L_Offset: do cao tu Diem_Top cua trang bat dau Ve khung Trac Doc
-            Dim Cao_DaoNen, Cao_HaNen, ChieuCaoHG As Double
+            Dim Cao_DaoNen, Cao_HaNen As Double
+            Dim ChieuCaoHG As String
             Dim R_i As Integer
             Dim Left_ChieuCao As Double
             Dim L_LengthTemp, R_RongHGC, R_RongHGD As Double
@@ -36,9 +37,8 @@ Partial Public Class Dlg_TDVeTracDoc
             'Vi du vay: Dao noi nen: 6.58 ; Ha nen: 5.74 => ChieuCaoHG: 6.58- 5.74 = 0.74m
             'Neu chieu cao he gia tim cach tinh moi phai + them be day he gia.
             If M_General.TD_ConfigChieuCaoHG = 1 Then
-                ' Format returns text that is turned back into a Double, so the value is rounded
-                ' to TD_Precision but loses trailing zeros when Trim makes it text again: with a
-                ' two-decimal format, 0.80 is written as 0.8.
+                ' Format keeps the text, so the value is written with TD_Precision's decimals: with
+                ' a two-decimal format, 0.80 is written as 0.80.
                 ChieuCaoHG = Format(Cao_DaoNen - Cao_HaNen, M_General.TD_Precision)
             ElseIf M_General.TD_ConfigChieuCaoHG = 2 Then
                 ChieuCaoHG = Format(Cao_DaoNen - Cao_HaNen + M_General.TD_BeDayBanDayHG, M_General.TD_Precision)
@@ -380,20 +380,20 @@ Partial Public Class Dlg_TDVeTracDoc
                 Str_DotCong_SoLuong = ""
                 DotCong = CStr(GetCellValue(R_i, Col_DotCong))
 
-                ' Any "-" in the cell starts a new part, including one inside a label.
-                Str_DotCong = DotCong.Split("-")
+                ' Any "-" in the cell starts a new part, including one inside a label. Empty parts,
+                ' as after a closing "-", are dropped.
+                Str_DotCong = DotCong.Split(New Char() {"-"c}, StringSplitOptions.RemoveEmptyEntries)
                 If Str_DotCong.Count > 1 Then
                     For i = 0 To Str_DotCong.Count - 1
                         Prt_DotCong = Str_DotCong(i).Split(":")
-                        ' Each part must contain ":"; without it this index throws
-                        ' IndexOutOfRangeException, which the Catch does not handle, so later rows
-                        ' get no text or lines.
+                        ' A part without ":" has no distance and is skipped.
+                        If Prt_DotCong.Count < 2 Then Continue For
                         Str_DotCong_SoLuong = Prt_DotCong(1)
                         Distance = CDbl(Prt_DotCong(0))
-                        ' Text shorter than three characters, empty included, gives Mid a negative
-                        ' length and throws ArgumentException, also outside the Catch. Example:
-                        ' part "12.5:AB007" gives distance 12.5, label "AB", quantity "007".
-                        DotCong = Mid(Str_DotCong_SoLuong, 1, Len(Str_DotCong_SoLuong) - 3)
+                        ' Text of three characters or fewer, empty included, is all quantity and no
+                        ' label. Example: part "12.5:AB007" gives distance 12.5, label "AB", quantity
+                        ' "007".
+                        DotCong = Mid(Str_DotCong_SoLuong, 1, Max(Len(Str_DotCong_SoLuong) - 3, 0))
                         SoLuong = Strings.Right(Str_DotCong_SoLuong, 3)
                         ' Only the first part gets half the start width and only the last half the
                         ' end width, so the sub-segments line up with the other bands only when
@@ -439,7 +439,7 @@ Partial Public Class Dlg_TDVeTracDoc
                     Str_DotCong_SoLuong = DotCong
                     'Chieu dai TEM cua doan dang xu ly: lien ket voi The thep noi va The gia co
                     Distance = CDbl(GetCellValue(R_i, Col_Length) + OffsetThepNoi / 2 + OffsetGiaCo / 2)
-                    DotCong = Mid(Str_DotCong_SoLuong, 1, Len(Str_DotCong_SoLuong) - 3)
+                    DotCong = Mid(Str_DotCong_SoLuong, 1, Max(Len(Str_DotCong_SoLuong) - 3, 0))
                     SoLuong = Strings.Right(Str_DotCong_SoLuong, 3)
                     P_Text = New Point3d(P_Temp.X + Distance / M_General.TD_TLN / 2, P_Temp.Y + OffTemp / 2 + M_General.TD_Text_Height, 0)
                     'Xac dinh truong hop ve

@@ -160,6 +160,24 @@ Public Class ProfileTests
     End Sub
 
     <Fact>
+    Public Sub ConnectingSections_RoundPipeBesideBoxIsDrawn()
+        ' At M2 a D600 pipe comes in; at M3 and M4 a 1000x800 box and a D600 pipe at the same level.
+        Dim rows As New List(Of Object()) From {New Object() {"STT"}, New Object() {"-"}, New Object() {"-"}}
+        For j = 0 To 2
+            rows.Add(PipeRow(j + 1, "M", j, {30.0, 40.0, 25.0}(j), {30.0, 70.0, 95.0}(j), 12.3 - 0.2 * j))
+        Next
+        rows(4)(6) = 600
+        For Each c In {(5, 6, 46, 48, 7, 8, 49), (32, 33, 50, 52, 34, 35, 53)}
+            rows(5)(c.Item1) = 9.0 : rows(5)(c.Item2) = 800 : rows(5)(c.Item3) = 1000 : rows(5)(c.Item4) = "1000x800"
+            rows(5)(c.Item5) = 9.0 : rows(5)(c.Item6) = 600 : rows(5)(c.Item7) = "T"
+        Next
+        XlsxFile.Write(_Book, ("Cong", rows.ToArray))
+        SetConfig(("TD_Start", "1"), ("TD_End", "3"), ("TD_Item", "1"))
+        Draw()
+        Assert.Equal("162 244 296", String.Join(" ", OnLayer("ZENLATO_TD_Cong bang").Where(Function(e) e("") = "Ellipse").Select(Function(e) XY(e("Center")).Split(","c)(0))))
+    End Sub
+
+    <Fact>
     Public Sub Runs_SplitWhereChainBreaks_ShortRunsSkipped()
         ' Rows 2-6: M2-M3-M4 (2 pipes) then N1..N4 (3 pipes); with at least 3 pipes only N is drawn, at the pick point.
         SetConfig(("TD_Start", "2"), ("TD_End", "6"), ("TD_Item", "3"), ("TD_MSSFixed", "5"))

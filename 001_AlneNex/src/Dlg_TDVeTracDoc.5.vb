@@ -121,11 +121,11 @@ Partial Public Class Dlg_TDVeTracDoc
                 DK2_HopNoiTiep = GetCellValue(i, M_General.Col_DKCV2)
                 DKHGD = GetCellValue(i, M_General.Col_DKCVHGC)
                 DKRHGD = GetCellValue(i, M_General.Col_DKCRHGC)
-                ' A non-numeric size is read as a box "AxB" and the part after the last lower-case
-                ' 'x' is used, e.g. "2000x1500" prints 1.5.
+                ' A non-numeric size is read as a box "AxB" and the part after the last 'x' or 'X'
+                ' is used, e.g. "2000x1500" prints 1.5; an empty size prints 0.
                 If Not IsNumeric(DKHGD) Then
-                    words_x = DKHGD.Split("x"c)
-                    TD_DKHGD = words_x(words_x.Count - 1)
+                    words_x = DKHGD.Split("x"c, "X"c)
+                    TD_DKHGD = Val(words_x(words_x.Count - 1))
                     ed.WriteMessage("Hộp " & DKHGD & ":" & TD_DKHGD / 1000 & ControlChars.NewLine)
                 Else
                     TD_DKHGD = GetCellValue(i, M_General.Col_DKCVHGC)
@@ -136,8 +136,8 @@ Partial Public Class Dlg_TDVeTracDoc
                 End If
 
                 If Not IsNumeric(DKRHGD) Then
-                    words_x = DKRHGD.Split("x"c)
-                    TD_DKHGD = words_x(words_x.Count - 1)
+                    words_x = DKRHGD.Split("x"c, "X"c)
+                    TD_DKHGD = Val(words_x(words_x.Count - 1))
                     ed.WriteMessage("Hộp " & DKRHGD & ":" & TD_DKHGD / 1000 & ControlChars.NewLine)
                 Else
                     TD_DKHGD = GetCellValue(i, M_General.Col_DKCRHGC)
@@ -254,10 +254,11 @@ Partial Public Class Dlg_TDVeTracDoc
                 DK2 = GetCellValue(i, Col_DKCV2)
                 If Not DK2 = 0 Then
                     TempDDCNoiTiep = GetCellValue(i, Col_CDDCV2)
-                    ' The second round pipe is drawn only when its rounded level or its diameter
-                    ' differs from TempDDC and DK1; equal values would stack a second ellipse and
-                    ' label on the first. Decimals are Len(TD_Precision) - 2, e.g. "0.00" gives 2.
-                    If Math.Round(TempDDC, Len(M_General.TD_Precision) - 2) <> Math.Round(TempDDCNoiTiep, Len(M_General.TD_Precision) - 2) Or DK1 <> DK2 Then
+                    ' The second round pipe is drawn when the first section is a box, or when its
+                    ' rounded level or its diameter differs from TempDDC and DK1; equal values would
+                    ' stack a second ellipse and label on the first. Decimals are
+                    ' Len(TD_Precision) - 2, e.g. "0.00" gives 2.
+                    If Math.Round(TempDDC, Len(M_General.TD_Precision) - 2) <> Math.Round(TempDDCNoiTiep, Len(M_General.TD_Precision) - 2) Or DK1 <> DK2 Or L1 <> "T" Then
                         TD_Path = M_General.PatchIns & "\ZENLATO_TD_PType2.dwg"
                         NameTD = "ZENLATO_TD_PType2"
                         HopNoiTiep = "D" & DK2
@@ -329,7 +330,7 @@ Partial Public Class Dlg_TDVeTracDoc
             DK2 = GetCellValue(i, Col_DKCRHGC)
             If Not DK2 = 0 Then
                 TempDDCNoiTiep = GetCellValue(i, Col_CDDCRHGC)
-                If Math.Round(TempDDC, Len(M_General.TD_Precision) - 2) <> Math.Round(TempDDCNoiTiep, Len(M_General.TD_Precision) - 2) Or DK1 <> DK2 Then
+                If Math.Round(TempDDC, Len(M_General.TD_Precision) - 2) <> Math.Round(TempDDCNoiTiep, Len(M_General.TD_Precision) - 2) Or DK1 <> DK2 Or L1 <> "T" Then
                     TD_Path = M_General.PatchIns & "\ZENLATO_TD_PType2.dwg"
                     NameTD = "ZENLATO_TD_PType2"
                     HopNoiTiep = "D" & Format(DK2, "0")

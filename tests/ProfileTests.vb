@@ -127,6 +127,20 @@ Public Class ProfileTests
     End Sub
 
     <Fact>
+    Public Sub HeaderDialog_DecimalOffsetAndLengthTyped()
+        ' Offset and row length typed key by key, through a trailing decimal point.
+        Run(Of Dlg_TDDauTracDoc)(Sub(f)
+                                     For Each box In {("tbTD_Offset", "212.5"), ("tbDTD_Length", "45.5")}
+                                         Ctl(Of TextBox)(f, box.Item1).Text = ""
+                                         For Each c In box.Item2
+                                             Ctl(Of TextBox)(f, box.Item1).Text &= c
+                                         Next
+                                     Next
+                                 End Sub)
+        Assert.Equal("212.5 45.5", Config("TD_Offset") & " " & Config("TD_Header_Length"))
+    End Sub
+
+    <Fact>
     Public Sub EmptyCell_DialogClosesAndDrwIsReset()
         ' Row 2 of run M has no slope, so row 6 (diameter and slope) cannot be written.
         Dim rows As New List(Of Object()) From {New Object() {"STT"}, New Object() {"-"}, New Object() {"-"}}

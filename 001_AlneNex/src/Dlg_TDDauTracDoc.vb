@@ -421,10 +421,10 @@ Public Class Dlg_TDDauTracDoc
     End Sub
 
     ''' <summary>
-    ''' A parsable entry is rewritten in Double's own format, for example "0250" becomes "250". Text
-    ''' that does not parse is left as typed.
+    ''' When the box is left, a parsable entry is rewritten in Double's own format, for example
+    ''' "0250" becomes "250". Text that does not parse is left as typed.
     ''' </summary>
-    Private Sub tbTD_Offset_TextChanged(sender As Object, e As EventArgs) Handles tbTD_Offset.TextChanged
+    Private Sub tbTD_Offset_Leave(sender As Object, e As EventArgs) Handles tbTD_Offset.Leave
         Dim value As Double
         If Double.TryParse(tbTD_Offset.Text, value) Then
             tbTD_Offset.Text = value
@@ -434,7 +434,7 @@ Public Class Dlg_TDDauTracDoc
     ''' <summary>
     ''' Same normalisation as the spacing box, for example "45.0" becomes "45".
     ''' </summary>
-    Private Sub tbDTD_Length_TextChanged(sender As Object, e As EventArgs) Handles tbDTD_Length.TextChanged
+    Private Sub tbDTD_Length_Leave(sender As Object, e As EventArgs) Handles tbDTD_Length.Leave
         Dim value As Double
         If Double.TryParse(tbDTD_Length.Text, value) Then
             tbDTD_Length.Text = value

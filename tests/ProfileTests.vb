@@ -141,6 +141,13 @@ Public Class ProfileTests
     End Sub
 
     <Fact>
+    Public Sub XrefDialog_BadFlagInFile_OKStillSaves()
+        SetConfig(("TD_DrawDuongTK", ""))
+        Run(Of Dlg_TDXref)(Sub(f) Ctl(Of TextBox)(f, "tbXrefX").Text = "7")
+        Assert.Equal("7", Config("TD_XrefX"))
+    End Sub
+
+    <Fact>
     Public Sub EmptyCell_DialogClosesAndDrwIsReset()
         ' Row 2 of run M has no slope, so row 6 (diameter and slope) cannot be written.
         Dim rows As New List(Of Object()) From {New Object() {"STT"}, New Object() {"-"}, New Object() {"-"}}

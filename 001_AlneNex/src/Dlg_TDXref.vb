@@ -66,7 +66,7 @@ Public Class Dlg_TDXref
                     If (reader.Name = "TD_DrawDuongTK") Then
                         ' CBool accepts the "True"/"False" text written by WriteConfigXref. Other
                         ' text throws, which stops loading the remaining keys and skips the
-                        ' pairing below.
+                        ' pairing below; the reader is still closed.
                         CbVeDuongThietKe.Checked = CBool(reader.ReadInnerXml.ToString)
                     End If
                     If (reader.Name = "TD_DrawDuongTN") Then
@@ -106,7 +106,6 @@ Public Class Dlg_TDXref
                     End If
                 End If
             Loop
-            reader.Close()
 
             ' Setting a radio button to False does not check its sibling, so the partner is set
             ' here explicitly to keep exactly one of each pair checked.
@@ -133,6 +132,8 @@ Public Class Dlg_TDXref
             End If
 
         Catch ex As Exception
+        Finally
+            If reader IsNot Nothing Then reader.Close()
         End Try
     End Sub
 

@@ -84,6 +84,33 @@ Public Class EditHeaderTests
     End Sub
 
     <Fact>
+    Public Sub RowDialogs_SettingMissingFromFile_OKReturnsCancel()
+        Dim doc As New Xml.XmlDocument
+        doc.Load(_Config)
+        For Each name In {"TD_ConfigChieuDai", "TD_ConfigLoaiCong", "TD_BeDayBTLot"}
+            doc.DocumentElement.RemoveChild(doc.DocumentElement.SelectSingleNode(name))
+        Next
+        doc.Save(_Config)
+        Dim result As DialogResult
+        Using f As New Dlg_editHeader
+            f.Show()
+            ' The names typed in the header dialog stay, since nothing was saved.
+            Ctl(Of TextBox)(f, "tbHeaderName9").Text = "X"
+            Ctl(Of TextBox)(f, "tbHeaderName12").Text = "Y"
+            RowDialog(Of Dlg_TD_ConfigChieuDai)(f, "btnConfigChieuDai", Sub(d) Ctl(Of RadioButton)(d, "Rb_ChieuDai3").Checked = True, "OK_Button")
+            RowDialog(Of dlg_TD_ConfigDotCong)(f, "btnConfigDotCong", Sub(d) Ctl(Of RadioButton)(d, "Rb_LoaiCong2").Checked = True, "OK_Button")
+            Assert.Equal("X Y", Ctl(Of TextBox)(f, "tbHeaderName9").Text & " " & Ctl(Of TextBox)(f, "tbHeaderName12").Text)
+            Using w = FormWatch.Watch(Of Dlg_TD_ConfigChieuCaoHG)(Sub(d)
+                                                                      Ctl(Of Button)(d, "OK_Button").PerformClick()
+                                                                      result = d.DialogResult
+                                                                  End Sub)
+                Ctl(Of Button)(f, "btnConfigChieuCaoHG").PerformClick()
+            End Using
+        End Using
+        Assert.Equal(DialogResult.Cancel, result)
+    End Sub
+
+    <Fact>
     Public Sub Cancel_ChangesNothing()
         Using f As New Dlg_editHeader
             f.Show()

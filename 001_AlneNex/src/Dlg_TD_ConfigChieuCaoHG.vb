@@ -17,7 +17,7 @@ Public Class Dlg_TD_ConfigChieuCaoHG
             End If
 
             ' Save runs only after all four nodes are found. A missing node or any load or save
-            ' error is dropped here, nothing is written, and the dialog still closes with OK.
+            ' error writes nothing, and the dialog then closes with Cancel.
             configDoc.DocumentElement.SelectSingleNode("TD_ConfigChieuCaoHG").InnerText = CauHinh
             ' CStr here and CDbl in Load both use the current culture, so 0.25 is stored as "0.25"
             ' or "0,25" and reads back only under the same culture.
@@ -26,11 +26,11 @@ Public Class Dlg_TD_ConfigChieuCaoHG
             configDoc.DocumentElement.SelectSingleNode("TD_ShowBTLot").InnerText = CStr(Cb_ShowBetongLot.Checked)
             configDoc.DocumentElement.SelectSingleNode("TD_BeDayBTLot").InnerText = CStr(Num_HBetongLot.Value)
             configDoc.Save(M_General.ConfigFile)
+            Me.DialogResult = DialogResult.OK
         Catch Ex As Exception
-
+            Me.DialogResult = DialogResult.Cancel
         End Try
 
-        Me.DialogResult = DialogResult.OK
         Me.Close()
     End Sub
 

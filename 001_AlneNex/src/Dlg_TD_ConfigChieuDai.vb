@@ -25,15 +25,15 @@ Public Class Dlg_TD_ConfigChieuDai
                 _ChieuDai = "3"
                 _HeaderName = "Khoảng cách - Khoảng cách cộng dồn theo tim hố ga (m)"
             End If
-            ' If either element is missing, SelectSingleNode returns Nothing and the exception is
-            ' swallowed before Save, so the file stays unchanged while the dialog still returns
-            ' OK.
+            ' If either element is missing, SelectSingleNode returns Nothing and the exception
+            ' skips Save, so the file stays unchanged and the dialog returns Cancel.
             xmlDoc.DocumentElement.SelectSingleNode("TD_ConfigChieuDai").InnerText = _ChieuDai
             xmlDoc.DocumentElement.SelectSingleNode("TD_Header_Name9").InnerText = _HeaderName
             xmlDoc.Save(ConfigFile)
-        Catch ex As Exception
+            Me.DialogResult = System.Windows.Forms.DialogResult.OK
+        Catch ex As System.Exception
+            Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
         End Try
-        Me.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.Close()
     End Sub
 

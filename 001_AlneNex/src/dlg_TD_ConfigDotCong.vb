@@ -29,14 +29,15 @@ Public Class dlg_TD_ConfigDotCong
                 strName = "Loại cống"
             End If
             ' Both elements must already exist under the root, since SelectSingleNode does not
-            ' create them.
+            ' create them; otherwise nothing is saved and the dialog returns Cancel.
             xmlTDConfigDoc.DocumentElement.SelectSingleNode("TD_ConfigLoaiCong").InnerText = strValue
             xmlTDConfigDoc.DocumentElement.SelectSingleNode("TD_Header_Name12").InnerText = strName
             xmlTDConfigDoc.Save(strTDTemplateFile)
+            Me.DialogResult = Windows.Forms.DialogResult.OK
         Catch Ex As Exception
+            Me.DialogResult = Windows.Forms.DialogResult.Cancel
         End Try
 
-        Me.DialogResult = Windows.Forms.DialogResult.OK
         Me.Close()
     End Sub
 

@@ -455,14 +455,22 @@ Namespace Autodesk.AutoCAD.DatabaseServices
 #Region "Drawing files and blocks"
         ''' <summary>
         ''' Reads a drawing file. The stand-in reads its plain text form (see DrawingText.Read).
-        ''' Throws eFileNotFound when the file is missing.
+        ''' Throws eFileNotFound when the file is missing. As in AutoCAD, the file stays open with the given
+        ''' sharing until CloseInput(True) or Dispose.
         ''' </summary>
         Public Sub ReadDwgFile(ByVal fileName As String, ByVal fileSharing As IO.FileShare, ByVal allowCPConversion As Boolean, ByVal password As String)
             Dim f As String = fileName.Replace("\"c, IO.Path.DirectorySeparatorChar)
             If Not IO.File.Exists(f) Then Throw New Runtime.Exception(ErrorStatus.FileNotFound, fileName)
             BuildDefaults()
             DrawingText.Read(Me, f)
+            _input = New IO.FileStream(f, IO.FileMode.Open, IO.FileAccess.Read, fileSharing)
             Filename = fileName
+        End Sub
+
+        Private _input As IO.Stream
+
+        Public Sub CloseInput(ByVal closeFile As Boolean)
+            If closeFile AndAlso _input IsNot Nothing Then _input.Dispose()
         End Sub
 
         ''' <summary>
@@ -619,8 +627,9 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Sub
 #End Region
 
-        ''' <summary>Nothing to release: the stand-in's database is plain managed memory.</summary>
+        ''' <summary>Releases the file ReadDwgFile opened; the drawing itself is plain managed memory.</summary>
         Public Sub Dispose() Implements IDisposable.Dispose
+            CloseInput(True)
         End Sub
     End Class
 

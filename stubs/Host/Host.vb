@@ -129,6 +129,7 @@ Public Class Host
         If drawingPath IsNot Nothing Then
             Dim db As New Database(False, True)
             db.ReadDwgFile(drawingPath, IO.FileShare.Read, True, "")
+            db.CloseInput(True)
             Application.DocumentManager.MdiActiveDocument = New Document(db) With {.Name = IO.Path.GetFileName(drawingPath)}
         End If
 

@@ -248,7 +248,13 @@ Partial Public Class Ulti
         End If
         Dim P3 As Point3d = ppr.Value
 
-        Dim _cirArc As New CircularArc3d(P1, P2, P3)
+        Dim _cirArc As CircularArc3d
+        Try
+            _cirArc = New CircularArc3d(P1, P2, P3)
+        Catch
+            Application.SetSystemVariable("osmode", iSnap)
+            Throw
+        End Try
         Dim newArc As Arc = Nothing
 
         'We need to calculate the needed angle to rotate the arc to the right angle plane.
@@ -359,7 +365,7 @@ Partial Public Class Ulti
             'Note: AllowUI - to determine whether to allow the LAYOUTADD
             'method to display the UI
             Dim oLayouts As LayoutManager = LayoutManager.Current
-            Dim Id As ObjectId = oLayouts.CreateLayout("ZENLATO")
+            Dim Id As ObjectId = oLayouts.CreateLayout("ZENLATO Layout")
 
             'Change layout by the new one
             Dim oLayout As Layout = trans.GetObject(Id, OpenMode.ForRead)
@@ -379,7 +385,9 @@ Partial Public Class Ulti
         ' The transaction is started outside the Try and handed to the Using below, which disposes
         ' it whether or not the renames commit.
         Dim trans As Transaction = db.TransactionManager.StartTransaction
-        Dim _layouts As New SortedList(Of String, String)
+        ' Longer keys first, then the higher number: "ZENLATO Layout50" comes first and the unnumbered
+        ' "ZENLATO Layout" last, so each layout moves to a name the one before it has already freed.
+        Dim _layouts As New SortedList(Of String, String)(Comparer(Of String).Create(Function(a, b) If(a.Length = b.Length, String.CompareOrdinal(b, a), b.Length - a.Length)))
 
         ' Each key maps to the next number. For example, "ZENLATO Layout3" becomes "ZENLATO
         ' Layout4", and the unnumbered "ZENLATO Layout" becomes "ZENLATO Layout1". That covers
@@ -409,8 +417,10 @@ Partial Public Class Ulti
                                                         OpenMode.ForWrite),  _
                                                         Layout)
                         'Handle Events - at the beginning of renaming a layout and the end...
+                        RemoveHandler lm.LayoutRenamed, AddressOf lm_LayoutRenamed
                         AddHandler lm.LayoutRenamed, AddressOf lm_LayoutRenamed
 
+                        RemoveHandler lm.LayoutToBeRenamed, AddressOf lm_LayoutToBeRenamed
                         AddHandler lm.LayoutToBeRenamed, AddressOf _
                                     lm_LayoutToBeRenamed
                         'Set the New layout name
@@ -457,7 +467,7 @@ Partial Public Class Ulti
         Dim Name As String = ""
 
         Try
-            SymbolUtilityServices.ValidateSymbolName(Name, False)
+            SymbolUtilityServices.ValidateSymbolName(e.NewName, False)
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             Application.DocumentManager.MdiActiveDocument.Editor. _

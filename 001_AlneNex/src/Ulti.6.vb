@@ -156,6 +156,8 @@ Partial Public Class Ulti
                         ' TryCast gives Nothing for non-Polyline entities, and TypeOf Nothing Is
                         ' Polyline is False, so those are skipped.
                         If TypeOf (SPL) Is Polyline Then
+                            ' Each picked polyline lists and measures only its own crossings.
+                            Pnt3dColl.Clear() : Pnt3dCollCopy.Clear() : sLISTDouble.Clear() : sLISTObjID.Clear()
                             Dim pSP As Point3d = SPL.StartPoint
                             Dim pEP As Point3d = SPL.EndPoint
                             Dim eExt As Extents3d = CType(SPL, Entity).GeometricExtents
@@ -181,7 +183,7 @@ Partial Public Class Ulti
                                                 SPL.IntersectWith(sObj, Intersect.OnBothOperands, Pnt3dColl, 0, 0)
                                                 If Pnt3dColl.Count > 0 Then
                                                     For p As Integer = 0 To Pnt3dColl.Count - 1
-                                                        ' Pnt3dCollCopy is shared by every picked polyline,
+                                                        ' Pnt3dCollCopy holds this polyline's crossings,
                                                         ' so a point already found is never listed or
                                                         ' coloured again.
                                                         If Pnt3dCollCopy.Contains(Pnt3dColl(p)) = False Then
@@ -256,6 +258,7 @@ Partial Public Class Ulti
         subEnt = ed.SelectAll(selFil)
         Application.SetSystemVariable("TILEMODE", 0)
         doc.Editor.SwitchToPaperSpace()
+        If subEnt.Status <> PromptStatus.OK Then Exit Sub
         Using acTrans As Transaction = db.TransactionManager.StartTransaction()
             For Each sSelect As ObjectId In subEnt.Value.GetObjectIds
                 Dim acLWPline As Polyline = TryCast(acTrans.GetObject(sSelect, OpenMode.ForRead, False), Polyline)

@@ -384,10 +384,11 @@ Partial Public Class Ulti
             insSource.ReadDwgFile(FileName, System.IO.FileShare.Read, True, "")
 
             db.Insert(blockName, insSource, True)
-            insSource.Dispose()
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             Exit Sub
+        Finally
+            insSource.Dispose()
         End Try
     End Sub
     '============================================================================================
@@ -461,7 +462,7 @@ Partial Public Class Ulti
                     ' must match "Flip1" exactly, including case.
                     If prop.PropertyName.Equals("Flip1") Then
                         Dim allowed() As Object = prop.GetAllowedValues()
-                        If allowed.Length > 0 AndAlso flipState < allowed.Length Then
+                        If allowed.Length > 0 AndAlso flipState >= 0 AndAlso flipState < allowed.Length Then
                             ' The entered integer picks a position in the allowed-values list
                             ' rather than being a value itself: 1 selects the second allowed
                             ' value, whatever that value is.

@@ -87,6 +87,8 @@ Partial Public Class Ulti
             End Using
 
         Catch Ex As Exception
+        Finally
+            ObDB.Dispose()
         End Try
     End Sub
 
@@ -271,8 +273,9 @@ Partial Public Class Ulti
                         idcol.Add(btr.ObjectId)
                         Bs.Purge(idcol)
                         ' Placed copies are erased first so no remaining reference points at the
-                        ' removed definition.
-                        btr.Erase(True)
+                        ' removed definition. Purge drops the id while something else, such as a
+                        ' reference inside another block, still uses it; the definition then stays.
+                        If idcol.Count > 0 Then btr.Erase(True)
                         trans.Commit()
                     Catch Ex As Exception
                         MessageBox.Show(Ex.StackTrace)

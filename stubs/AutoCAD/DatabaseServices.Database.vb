@@ -627,10 +627,20 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Sub
 #End Region
 
-        ''' <summary>Releases the file ReadDwgFile opened; the drawing itself is plain managed memory.</summary>
+        ''' <summary>Releases the drawing and the file ReadDwgFile opened: a disposed database starts no more
+        ''' transactions, so disposing the open drawing's database leaves that drawing unusable.</summary>
         Public Sub Dispose() Implements IDisposable.Dispose
             CloseInput(True)
+            _disposed = True
         End Sub
+
+        Private _disposed As Boolean
+
+        Public ReadOnly Property IsDisposed As Boolean
+            Get
+                Return _disposed
+            End Get
+        End Property
     End Class
 
 End Namespace

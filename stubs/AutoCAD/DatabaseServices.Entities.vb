@@ -882,7 +882,17 @@ Namespace Autodesk.AutoCAD.DatabaseServices
     Public Class AttributeDefinition
         Inherits DBText
 
-        Public Property Tag As String = ""
+        Private _tag As String = ""
+
+        ''' <summary>Kept in capitals, as AutoCAD keeps attribute tags.</summary>
+        Public Property Tag As String
+            Get
+                Return _tag
+            End Get
+            Set(ByVal value As String)
+                _tag = If(value, "").ToUpperInvariant()
+            End Set
+        End Property
         Public Property Prompt As String = ""
     End Class
 

@@ -246,6 +246,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Sub
 
         Public Function StartTransaction() As Transaction
+            If Db.IsDisposed Then Throw New ObjectDisposedException("Database")
             Dim tr As New Transaction(Me)
             _stack.Add(tr)
             Return tr

@@ -32,7 +32,7 @@ Partial Public Class Ulti
         Dim doc As Document = Application.DocumentManager.MdiActiveDocument
         Dim ed As Editor = doc.Editor
 
-        Using db As Database = HostApplicationServices.WorkingDatabase
+        Dim db As Database = HostApplicationServices.WorkingDatabase
         Using tr As Transaction = db.TransactionManager.StartTransaction
             Try
                 Dim bt As BlockTable = doc.Database.BlockTableId.GetObject(OpenMode.ForRead)
@@ -70,7 +70,6 @@ Partial Public Class Ulti
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
 
             End Try
-        End Using
         End Using
         Return nObjId
 

@@ -243,7 +243,7 @@ Partial Public Class Ulti
 
 
         Public Shared Sub PurgeBlock(ByVal BlockName As String)
-            Using Bs As Database = HostApplicationServices.WorkingDatabase
+            Dim Bs As Database = HostApplicationServices.WorkingDatabase
                 Using trans As Transaction = Bs.TransactionManager.StartTransaction()
                     Dim Ed As Editor = Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument.Editor
                     Try
@@ -281,7 +281,6 @@ Partial Public Class Ulti
                         MessageBox.Show(Ex.StackTrace)
                     End Try
                 End Using
-            End Using
         End Sub
 
 End Class

@@ -1,0 +1,60 @@
+Imports AlneNex
+Imports AcadHost
+Imports Autodesk.AutoCAD.ApplicationServices
+Imports Autodesk.AutoCAD.DatabaseServices
+Imports Autodesk.AutoCAD.Geometry
+
+''' <summary>
+''' The drawing helpers of Ulti as the profile job calls them (run M1..M4 of the sheet, picked at 100,200), and, where no
+''' job calls them, as a job would: on a new drawing, read back in the host's text form or from the drawing itself.
+''' </summary>
+Public Class UltiDrawingTests
+    Inherits DrawingTest
+
+    Public Sub New()
+        ' Run M: 30, 40, 25 m from design level 12.30; the end manhole M4 has a pipe in (D400) at 9.90.
+        Dim rows As New List(Of Object()) From {New Object() {"STT"}, New Object() {"-"}, New Object() {"-"}}
+        For j = 0 To 2
+            rows.Add(PipeRow(j + 1, "M", j, {30.0, 40.0, 25.0}(j), {30.0, 70.0, 95.0}(j), 12.3 - 0.2 * j))
+        Next
+        XlsxFile.Write(_Book, ("Cong", rows.ToArray))
+        SetConfig(("TD_Start", "1"), ("TD_End", "3"), ("TD_MSSFixed", "5"))
+    End Sub
+
+    Private Shared ReadOnly Property Db As Database
+        Get
+            Return Application.DocumentManager.MdiActiveDocument.Database
+        End Get
+    End Property
+
+    ''' <summary>The lines of model space, read from the drawing.</summary>
+    Private Shared Function Lines() As List(Of Line)
+        Using tr As Transaction = Db.TransactionManager.StartTransaction
+            Dim bt As BlockTable = tr.GetObject(Db.BlockTableId, OpenMode.ForRead)
+            Dim ms As BlockTableRecord = tr.GetObject(bt(BlockTableRecord.ModelSpace), OpenMode.ForRead)
+            Return ms.Cast(Of ObjectId).Select(Function(id) tr.GetObject(id, OpenMode.ForRead)).OfType(Of Line).ToList
+        End Using
+    End Function
+
+    ''' <summary>The section block loaded into the drawing as the profile job loads it.</summary>
+    Private Shared Sub LoadSection()
+        Ulti.InsertBlockATT(New Point3d(0, 0, 0), Microsoft.Win32.Registry.GetValue(Key, "InstallDir", "") & "\dwg\ZENLATO_TD_PType1.dwg", "ZENLATO_TD_PType1", 1, "9.900", "D400", "0")
+    End Sub
+
+    <Fact>
+    Public Sub AddInsertBlockATT_DrawingStaysUsable()
+        LoadSection()
+        Assert.False(Ulti.AddInsertBlockATT(New Point3d(5, 5, 0), "ZENLATO_TD_PType1", 1, 0, "0").IsNull)
+        Ulti.AddLine(New Point3d(0, 0, 0), New Point3d(10, 0, 0), "0")
+        Assert.Single(Lines())
+    End Sub
+
+    <Fact>
+    Public Sub PurgeBlock_DrawingStaysUsable()
+        LoadSection()
+        Ulti.PurgeBlock("ZENLATO_TD_PType1")
+        Ulti.AddLine(New Point3d(0, 0, 0), New Point3d(10, 0, 0), "0")
+        Assert.Single(Lines())
+        Assert.DoesNotContain(Entities(), Function(e) e("") = "BlockReference")
+    End Sub
+End Class

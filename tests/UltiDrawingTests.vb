@@ -36,6 +36,25 @@ Public Class UltiDrawingTests
         End Using
     End Function
 
+    <Fact>
+    Public Sub Profile_DistanceRowGridLines_OnFrameLayer()
+        ' Header row 1 shows the distances (H): a grid line at each of the 4 manholes, on the frame layer.
+        SetConfig(("TD_Header_Header", "HBCDEFGAIJKL"))
+        Draw()
+        Dim grid = Entities().Where(Function(e) e("") = "Line").ToList
+        Assert.Equal(4, grid.Count)
+        Assert.All(grid, Sub(l) Assert.Equal("ZENLATO_TD_Khung trac doc", l("Layer")))
+    End Sub
+
+    <Fact>
+    Public Sub AddLineLTS_KeepsLayerAndLinetypeScale()
+        Ulti.AddLayer("ZENLATO_TD_Duong giong", 8, "Continuous", True)
+        Ulti.AddLineLTS(New Point3d(0, 0, 0), New Point3d(10, 0, 0), 2.5, "ZENLATO_TD_Duong giong")
+        Dim l As Line = Lines().Single
+        Assert.Equal("ZENLATO_TD_Duong giong", l.Layer)
+        Assert.Equal(2.5, l.LinetypeScale)
+    End Sub
+
     ''' <summary>The section block loaded into the drawing as the profile job loads it.</summary>
     Private Shared Sub LoadSection()
         Ulti.InsertBlockATT(New Point3d(0, 0, 0), Microsoft.Win32.Registry.GetValue(Key, "InstallDir", "") & "\dwg\ZENLATO_TD_PType1.dwg", "ZENLATO_TD_PType1", 1, "9.900", "D400", "0")

@@ -153,8 +153,8 @@ Partial Public Class Ulti
                 Dim ms As BlockTableRecord = _
                     trans.GetObject(btr(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
                 Dim ln As New Line(Pt1, Pt2)
-                ln.Layer = Layer
                 ln.SetDatabaseDefaults()
+                ln.Layer = Layer
                 ms.AppendEntity(ln)
                 trans.AddNewlyCreatedDBObject(ln, True)
                 trans.Commit()
@@ -172,9 +172,9 @@ Partial Public Class Ulti
                 Dim ms As BlockTableRecord = _
                     trans.GetObject(btr(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
                 Dim ln As New Line(Pt1, Pt2)
+                ln.SetDatabaseDefaults()
                 ln.Layer = Layer
                 ln.LinetypeScale = LTS
-                ln.SetDatabaseDefaults()
                 ms.AppendEntity(ln)
                 trans.AddNewlyCreatedDBObject(ln, True)
                 trans.Commit()

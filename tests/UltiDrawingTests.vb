@@ -47,6 +47,14 @@ Public Class UltiDrawingTests
     End Sub
 
     <Fact>
+    Public Sub Profile_SectionAtEndManhole_GetsLevelAndSize()
+        Draw()
+        Dim section = Entities().Single(Function(e) e("") = "BlockReference" AndAlso e("Name") = "ZENLATO_TD_PType1")
+        Assert.Equal("9.90", section("Attr.CAO_DO"))
+        Assert.Equal("D400", section("Attr.DUONG_KINH"))
+    End Sub
+
+    <Fact>
     Public Sub AddLineLTS_KeepsLayerAndLinetypeScale()
         Ulti.AddLayer("ZENLATO_TD_Duong giong", 8, "Continuous", True)
         Ulti.AddLineLTS(New Point3d(0, 0, 0), New Point3d(10, 0, 0), 2.5, "ZENLATO_TD_Duong giong")

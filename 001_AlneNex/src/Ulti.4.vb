@@ -341,10 +341,10 @@ Partial Public Class Ulti
                     bref.AttributeCollection.AppendAttribute(attref)
                     tr.AddNewlyCreatedDBObject(attref, True)
 
-                    ' Tags are compared case-sensitively here, and values are paired with tags by
-                    ' position in the two lists.
-                    If listTags.Contains(attdef.Tag) Then
-                        Dim index As Integer = listTags.BinarySearch(attdef.Tag)
+                    ' Tags are compared case-insensitively (Option Compare Text), as the drawing keeps
+                    ' them in capitals, and values are paired with tags by position in the two lists.
+                    If listTags.Exists(Function(t) t = attdef.Tag) Then
+                        Dim index As Integer = listTags.FindIndex(Function(t) t = attdef.Tag)
 
                         If index >= 0 Then
                             ' AttributeReference derives from DBText, so the text and alignment

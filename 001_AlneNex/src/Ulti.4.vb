@@ -112,14 +112,14 @@ Partial Public Class Ulti
                 If Not acBlkTbl.Has(BlockName) Then
                     ' No default drawing and no document, as ReadDwgFile expects before it fills
                     ' the database.
-                    Dim acTmpDb As New Database(False, True)
+                    Using acTmpDb As New Database(False, True)
                     ' The file is opened with read sharing, so other programs can still read it.
                     acTmpDb.ReadDwgFile(FileName, IO.FileShare.Read, True, "")
                     ' Copies the whole file's drawing into this database as one block definition
                     ' named BlockName. The file's contents become the block, not a block inside
                     ' the file.
                     db.Insert(BlockName, acTmpDb, True)
-                    acTmpDb.Dispose()
+                    End Using
                 End If
 
 
@@ -186,10 +186,10 @@ Partial Public Class Ulti
 
                 ' if not already loaded, load now
                 If Not acBlkTbl.Has(BlockName) Then
-                    Dim acTmpDb As New Database(False, True)
+                    Using acTmpDb As New Database(False, True)
                     acTmpDb.ReadDwgFile(FileName, IO.FileShare.Read, True, "")
                     db.Insert(BlockName, acTmpDb, True)
-                    acTmpDb.Dispose()
+                    End Using
 
                 End If
 
@@ -273,10 +273,10 @@ Partial Public Class Ulti
 
                 ' if not already loaded, load now
                 If Not acBlkTbl.Has(BlockName) Then
-                    Dim acTmpDb As New Database(False, True)
+                    Using acTmpDb As New Database(False, True)
                     acTmpDb.ReadDwgFile(FileName, IO.FileShare.Read, True, "")
                     db.Insert(BlockName, acTmpDb, True)
-                    acTmpDb.Dispose()
+                    End Using
 
                 End If
 

@@ -84,4 +84,10 @@ Public Class UltiDrawingTests
         Assert.Single(Lines())
         Assert.DoesNotContain(Entities(), Function(e) e("") = "BlockReference")
     End Sub
+
+    <Fact>
+    Public Sub ExcelClose_NoWorkbookConnected()
+        ' The plug-in reads the workbook itself, so no Excel is connected here.
+        Ulti.ExcelClose()
+    End Sub
 End Class

@@ -557,13 +557,14 @@ Partial Public Class Ulti
     End Sub
     Public Shared Sub ExcelClose()
         ReleaseComObject(Excel)
+        Excel = Nothing
     End Sub
     Public Shared Function GetCellValue(ByVal row As Integer, ByVal column As Integer)
         Return Excel.ActiveWorkbook.ActiveSheet.Cells(row, column).Value
     End Function
     Public Shared Sub ReleaseComObject(ByVal obj As Object)
         Try
-            Runtime.InteropServices.Marshal.ReleaseComObject(obj)
+            If obj IsNot Nothing Then Runtime.InteropServices.Marshal.ReleaseComObject(obj)
             obj = Nothing
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             obj = Nothing

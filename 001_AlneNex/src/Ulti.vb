@@ -14,6 +14,7 @@ Partial Public Class Ulti
 
     Public Shared Sub UpdateXML(ByVal NodeName As String, ByVal Value As String)
         On Error Resume Next
+        If File.Exists(M_General.ConfigFile) = False Then CreateXML()
         If File.Exists(M_General.ConfigFile) = True Then
             Dim xmlDoc As New XmlDocument
             xmlDoc.XmlResolver = Nothing
@@ -21,8 +22,6 @@ Partial Public Class Ulti
 
             xmlDoc.DocumentElement.SelectSingleNode(NodeName).InnerText = Value
             xmlDoc.Save(M_General.ConfigFile)
-        Else
-            CreateXML()
         End If
     End Sub
     Public Shared Function ViewXML(ByVal NodeName As String) As String

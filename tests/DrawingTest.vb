@@ -62,6 +62,22 @@ Public MustInherit Class DrawingTest
                              0, 0, 0, 0, "600", 0, 0, "T", "T", 0, 0, "T", "T"}
     End Function
 
+    ''' <summary>The sheet's three header rows and run M1..M4: 30, 40, 25 m from design level 12.30.</summary>
+    Protected Shared Function RunM() As List(Of Object())
+        Dim rows As New List(Of Object()) From {New Object() {"STT"}, New Object() {"-"}, New Object() {"-"}}
+        For j = 0 To 2
+            rows.Add(PipeRow(j + 1, "M", j, {30.0, 40.0, 25.0}(j), {30.0, 70.0, 95.0}(j), 12.3 - 0.2 * j))
+        Next
+        Return rows
+    End Function
+
+    ''' <summary>The open drawing's database.</summary>
+    Protected Shared ReadOnly Property Db As Database
+        Get
+            Return Application.DocumentManager.MdiActiveDocument.Database
+        End Get
+    End Property
+
     Protected Sub SetConfig(ParamArray values() As (Name As String, Value As String))
         Dim doc As New XmlDocument
         doc.Load(_Config)

@@ -12,10 +12,7 @@ Public Class EditHeaderTests
     Inherits DrawingTest
 
     Public Sub New()
-        Dim rows As New List(Of Object()) From {New Object() {"STT"}, New Object() {"-"}, New Object() {"-"}}
-        For j = 0 To 2
-            rows.Add(PipeRow(j + 1, "M", j, {30.0, 40.0, 25.0}(j), {30.0, 70.0, 95.0}(j), 12.3 - 0.2 * j))
-        Next
+        Dim rows = RunM()
         XlsxFile.Write(_Book, ("Cong", rows.ToArray))
     End Sub
 

@@ -25,12 +25,6 @@ Public Class LayoutBlockTests
         Application.SetSystemVariable("TILEMODE", 1)
     End Sub
 
-    Private Shared ReadOnly Property Db As Database
-        Get
-            Return Application.DocumentManager.MdiActiveDocument.Database
-        End Get
-    End Property
-
     Private Shared Function LayoutNames() As List(Of String)
         Dim names As New List(Of String)
         Using tr As Transaction = Db.TransactionManager.StartTransaction()

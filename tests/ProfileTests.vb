@@ -150,10 +150,7 @@ Public Class ProfileTests
     <Fact>
     Public Sub EmptyCell_DialogClosesAndDrwIsReset()
         ' Row 2 of run M has no slope, so row 6 (diameter and slope) cannot be written.
-        Dim rows As New List(Of Object()) From {New Object() {"STT"}, New Object() {"-"}, New Object() {"-"}}
-        For j = 0 To 2
-            rows.Add(PipeRow(j + 1, "M", j, {30.0, 40.0, 25.0}(j), {30.0, 70.0, 95.0}(j), 12.3 - 0.2 * j))
-        Next
+        Dim rows = RunM()
         rows(4)(22) = Nothing
         XlsxFile.Write(_Book, ("Cong", rows.ToArray))
         SetConfig(("TD_Start", "1"), ("TD_End", "3"), ("TD_Item", "1"))
@@ -183,10 +180,7 @@ Public Class ProfileTests
     <Fact>
     Public Sub ConnectingSections_RoundPipeBesideBoxIsDrawn()
         ' At M2 a D600 pipe comes in; at M3 and M4 a 1000x800 box and a D600 pipe at the same level.
-        Dim rows As New List(Of Object()) From {New Object() {"STT"}, New Object() {"-"}, New Object() {"-"}}
-        For j = 0 To 2
-            rows.Add(PipeRow(j + 1, "M", j, {30.0, 40.0, 25.0}(j), {30.0, 70.0, 95.0}(j), 12.3 - 0.2 * j))
-        Next
+        Dim rows = RunM()
         rows(4)(6) = 600
         For Each c In {(5, 6, 46, 48, 7, 8, 49), (32, 33, 50, 52, 34, 35, 53)}
             rows(5)(c.Item1) = 9.0 : rows(5)(c.Item2) = 800 : rows(5)(c.Item3) = 1000 : rows(5)(c.Item4) = "1000x800"

@@ -13,19 +13,10 @@ Public Class UltiDrawingTests
 
     Public Sub New()
         ' Run M: 30, 40, 25 m from design level 12.30; the end manhole M4 has a pipe in (D400) at 9.90.
-        Dim rows As New List(Of Object()) From {New Object() {"STT"}, New Object() {"-"}, New Object() {"-"}}
-        For j = 0 To 2
-            rows.Add(PipeRow(j + 1, "M", j, {30.0, 40.0, 25.0}(j), {30.0, 70.0, 95.0}(j), 12.3 - 0.2 * j))
-        Next
+        Dim rows = RunM()
         XlsxFile.Write(_Book, ("Cong", rows.ToArray))
         SetConfig(("TD_Start", "1"), ("TD_End", "3"), ("TD_MSSFixed", "5"))
     End Sub
-
-    Private Shared ReadOnly Property Db As Database
-        Get
-            Return Application.DocumentManager.MdiActiveDocument.Database
-        End Get
-    End Property
 
     ''' <summary>The lines of model space, read from the drawing.</summary>
     Private Shared Function Lines() As List(Of Line)

@@ -134,6 +134,11 @@ Public MustInherit Class DrawingTest
         Return list
     End Function
 
+    ''' <summary>The drawing's entities of one type as the host writes them: field name to value.</summary>
+    Protected Shared Function Entities(type As String) As List(Of Dictionary(Of String, String))
+        Return Entities().Where(Function(e) e("") = type).ToList
+    End Function
+
     ''' <summary>"x,y" rounded to 0.01, in invariant culture.</summary>
     Protected Shared Function XY(point As String) As String
         Dim v = point.Split(","c).Select(Function(s) Math.Round(Double.Parse(s, Inv), 2).ToString(Inv)).ToArray
@@ -142,6 +147,6 @@ Public MustInherit Class DrawingTest
 
     ''' <summary>Where the drawing has the text: the positions "x,y" of every DBText with it, in drawing order.</summary>
     Protected Shared Function TextAt(text As String) As String
-        Return String.Join(" ", Entities.Where(Function(e) e("") = "DBText" AndAlso e("TextString") = text).Select(Function(e) XY(e("Position"))))
+        Return String.Join(" ", Entities("DBText").Where(Function(e) e("TextString") = text).Select(Function(e) XY(e("Position"))))
     End Function
 End Class

@@ -127,7 +127,7 @@ Public Class LayoutBlockTests
             Assert.True(bt.Has("B"))
             Assert.False(bt.Has("C"))
         End Using
-        Assert.Equal(1, Entities.Where(Function(e) e("") = "BlockReference").Count)
+        Assert.Equal(1, Entities("BlockReference").Count)
     End Sub
 
     <Fact>
@@ -136,7 +136,7 @@ Public Class LayoutBlockTests
         IO.File.WriteAllText(file, "Block" & vbTab & "Name=Valve" & vbLf & "Line" & vbTab & "Layer=0" & vbTab & "Start=0,0,0" & vbTab & "End=1,0,0" & vbLf & "EndBlock" & vbLf)
         Try
             Ulti.InsertBlock("Valve", file, New Point3d(5, 5, 0), 2, 0, "0")
-            Assert.Single(Entities.Where(Function(e) e("") = "BlockReference" AndAlso XY(e("Position")) = "5,5"))
+            Assert.Single(Entities("BlockReference").Where(Function(e) XY(e("Position")) = "5,5"))
             Using IO.File.Open(file, IO.FileMode.Open, IO.FileAccess.ReadWrite)
             End Using
         Finally

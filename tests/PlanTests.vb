@@ -63,11 +63,6 @@ Public Class PlanTests
         XlsxFile.Write(_Book, ("Cong", rows.ToArray), ("HoGa", manholes.ToArray))
     End Sub
 
-    ''' <summary>The drawing's entities of one type as the host writes them: field name to value.</summary>
-    Private Shared Overloads Function Entities(type As String) As List(Of Dictionary(Of String, String))
-        Return Entities().Where(Function(e) e("") = type).ToList
-    End Function
-
     ''' <summary>The blocks named name: "P2-P3" of a pipe label or HG of a level tag, to P1 or "CD1/CD2".</summary>
     Private Shared Function Labels(name As String) As Dictionary(Of String, String)
         Return Entities("BlockReference").Where(Function(b) b("Name") = name).ToDictionary(

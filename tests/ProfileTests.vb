@@ -62,7 +62,7 @@ Public Class ProfileTests
         Assert.Equal("False", Config("TD_Layout"))
         ' Row 15 is P9-P10, so run P stops there.
         Assert.Equal("174,-85", TextAt("TRẮC DỌC ĐỌAN CỐNG P1 ÷ P10"))
-        Assert.Equal(3, Entities.Where(Function(e) e("") = "DBText" AndAlso e("TextString").StartsWith("TRẮC DỌC")).Count)
+        Assert.Equal(3, Entities("DBText").Where(Function(e) e("TextString").StartsWith("TRẮC DỌC")).Count)
         Assert.Equal(3, TextAt("Đường kính (mm) - Độ dốc (%)").Split(" "c).Length)
         Assert.Equal("", TextAt("Chiều cao hố ga (m)"))
         Assert.Equal("", TextAt("Tên hố ga"))
@@ -83,7 +83,7 @@ Public Class ProfileTests
         Assert.Equal(5D, start)
         Assert.Equal("5", Config("TD_Start"))
         Assert.Equal("96,305", TextAt("TRẮC DỌC ĐỌAN CỐNG N2 ÷ N3"))
-        Assert.Single(Entities.Where(Function(e) e("") = "DBText" AndAlso e("TextString").StartsWith("TRẮC DỌC")))
+        Assert.Single(Entities("DBText").Where(Function(e) e("TextString").StartsWith("TRẮC DỌC")))
     End Sub
 
     <Fact>
@@ -198,7 +198,7 @@ Public Class ProfileTests
         SetConfig(("TD_Start", "2"), ("TD_End", "6"), ("TD_Item", "3"), ("TD_MSSFixed", "5"))
         Draw()
         Assert.Equal("138,255", TextAt("TRẮC DỌC ĐỌAN CỐNG N1 ÷ N4"))
-        Assert.Single(Entities.Where(Function(e) e("") = "DBText" AndAlso e("TextString").StartsWith("TRẮC DỌC")))
+        Assert.Single(Entities("DBText").Where(Function(e) e("TextString").StartsWith("TRẮC DỌC")))
     End Sub
 
     <Fact>

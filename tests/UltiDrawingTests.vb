@@ -32,7 +32,7 @@ Public Class UltiDrawingTests
         ' Header row 1 shows the distances (H): a grid line at each of the 4 manholes, on the frame layer.
         SetConfig(("TD_Header_Header", "HBCDEFGAIJKL"))
         Draw()
-        Dim grid = Entities().Where(Function(e) e("") = "Line").ToList
+        Dim grid = Entities("Line")
         Assert.Equal(4, grid.Count)
         Assert.All(grid, Sub(l) Assert.Equal("ZENLATO_TD_Khung trac doc", l("Layer")))
     End Sub
@@ -40,7 +40,7 @@ Public Class UltiDrawingTests
     <Fact>
     Public Sub Profile_SectionAtEndManhole_GetsLevelAndSize()
         Draw()
-        Dim section = Entities().Single(Function(e) e("") = "BlockReference" AndAlso e("Name") = "ZENLATO_TD_PType1")
+        Dim section = Entities("BlockReference").Single(Function(e) e("Name") = "ZENLATO_TD_PType1")
         Assert.Equal("9.90", section("Attr.CAO_DO"))
         Assert.Equal("D400", section("Attr.DUONG_KINH"))
     End Sub
@@ -73,7 +73,7 @@ Public Class UltiDrawingTests
         Ulti.PurgeBlock("ZENLATO_TD_PType1")
         Ulti.AddLine(New Point3d(0, 0, 0), New Point3d(10, 0, 0), "0")
         Assert.Single(Lines())
-        Assert.DoesNotContain(Entities(), Function(e) e("") = "BlockReference")
+        Assert.Empty(Entities("BlockReference"))
     End Sub
 
     <Fact>

@@ -106,18 +106,18 @@ Module M_General
         End Try
     End Sub
     Public Function GetURLDownload() As String
-        Dim xootr As System.Xml.XmlReader
-        xootr = New System.Xml.XmlTextReader("http://downloads.example/data/storm/update.xml") With {.XmlResolver = Nothing}
+        Dim reader As System.Xml.XmlReader
+        reader = New System.Xml.XmlTextReader("http://downloads.example/data/storm/update.xml") With {.XmlResolver = Nothing}
         Dim AtDownload As String = ""
-        While xootr.Read()
-            Select Case xootr.NodeType
+        While reader.Read()
+            Select Case reader.NodeType
                 Case System.Xml.XmlNodeType.Element
-                    If (xootr.Name = "Download") Then
-                        AtDownload = xootr.ReadInnerXml.ToString()
+                    If (reader.Name = "Download") Then
+                        AtDownload = reader.ReadInnerXml.ToString()
                     End If
             End Select
         End While
-        xootr.Close()
+        reader.Close()
         Return AtDownload
     End Function
 #End Region

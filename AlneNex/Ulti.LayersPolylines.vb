@@ -90,14 +90,14 @@ Partial Public Class Ulti
                 ' The normal is taken from the current UCS X and Y directions. The major axis runs
                 ' along Y with length Height from the centre, and Ratio is minor over major. Going
                 ' from 0 to 2π draws a closed, full ellipse.
-                Dim ellar As Ellipse = New Ellipse(ptcen, vz, New Vector3d(0, Height, 0), Ratio, 0.0, 2 * Math.PI)
-                ellar.Layer = Lay
+                Dim acEllipse As Ellipse = New Ellipse(ptcen, vz, New Vector3d(0, Height, 0), Ratio, 0.0, 2 * Math.PI)
+                acEllipse.Layer = Lay
                 ' The "Dashed" linetype must already be in the drawing. If the assignment throws
                 ' here, Commit is never reached and no ellipse is added.
-                ellar.Linetype = "Dashed"
-                ellar.LinetypeScale = 2
-                BTR.AppendEntity(ellar)
-                Trans.AddNewlyCreatedDBObject(ellar, True)
+                acEllipse.Linetype = "Dashed"
+                acEllipse.LinetypeScale = 2
+                BTR.AppendEntity(acEllipse)
+                Trans.AddNewlyCreatedDBObject(acEllipse, True)
                 Trans.Commit()
             End Using
         Catch System_Exception As Autodesk.AutoCAD.Runtime.Exception

@@ -202,17 +202,17 @@ Partial Public Class Ulti
             strSupportPath = acadFiles.SupportPath
             ' SupportPath is a single string of folders separated by semicolons.
             Dim varLineRay As String() = strSupportPath.Split(";")
-            Dim varSuppaht As String
+            Dim varSupportPath As String
             Dim FileCu As String = LocationPath & "\dwg\uv-abc.shx"
 
-            For Each varsuppaht In varLineRay
+            For Each varSupportPath In varLineRay
                 ' Only the first matching folder is used, because both branches leave the sub
                 ' after it.
-                If Right(varsuppaht, 6) = "\fonts" Then
-                    If Not File.Exists(varsuppaht & "\uv-abc.shx") Then
+                If Right(varSupportPath, 6) = "\fonts" Then
+                    If Not File.Exists(varSupportPath & "\uv-abc.shx") Then
                         ' FileCopy failures are not AutoCAD runtime exceptions, so the Catch does
                         ' not absorb them.
-                        FileCopy(FileCu, varsuppaht & "\uv-abc.shx")
+                        FileCopy(FileCu, varSupportPath & "\uv-abc.shx")
                     Else
                         Exit Sub
                     End If
@@ -244,14 +244,14 @@ Partial Public Class Ulti
             Dim varLineRay As String() = strSupportPath.Split(";")
 
             Dim FileCu As String = LocationPath & "\dwg\ZENLATO.mln"
-            For Each varsuppaht In varLineRay
-                If Right(varsuppaht, 8) = "\support" Then
-                    If Not File.Exists(varsuppaht & "\ZENLATO.mln") Then
+            For Each varSupportPath In varLineRay
+                If Right(varSupportPath, 8) = "\support" Then
+                    If Not File.Exists(varSupportPath & "\ZENLATO.mln") Then
                         Call DownloadMlineFile(FileCu)
-                        FileCopy(FileCu, varsuppaht & "\ZENLATO.mln")
-                        db.LoadMlineStyleFile("ZENLATO", varsuppaht & "\ZENLATO.mln")
+                        FileCopy(FileCu, varSupportPath & "\ZENLATO.mln")
+                        db.LoadMlineStyleFile("ZENLATO", varSupportPath & "\ZENLATO.mln")
                     Else
-                        db.LoadMlineStyleFile("ZENLATO", varsuppaht & "\ZENLATO.mln")
+                        db.LoadMlineStyleFile("ZENLATO", varSupportPath & "\ZENLATO.mln")
                         Exit Sub
                     End If
                 End If

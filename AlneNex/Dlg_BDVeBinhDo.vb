@@ -353,7 +353,6 @@ Public Class Dlg_BDVeBinhDo
             Dim CongHop_Nhieu As Integer    'So luong mien - Dung voi cong hop
             Dim Point_ud As Point3d
             Dim Point_uc As Point3d
-            Dim Dan_Mien As Integer
             For i = Row_i To Row_N
                 values = GetCellValue(i, Col_KichThuocCongHop)
                 ' A numeric size means a round pipe, whose mline width is diameter/1000 plus twice
@@ -365,12 +364,12 @@ Public Class Dlg_BDVeBinhDo
                     ' second-to-last is the cell width. "2x2000x1500" with wall 0.1 gives
                     ' 2*2000/1000 + 0.2 = 4.2.
                     If sizeParts.Count > 2 Then
-                        Dan_Mien = CInt(sizeParts(0))
+                        CongHop_Nhieu = CInt(sizeParts(0))
                         CongHop_Rong = CDbl(sizeParts(sizeParts.Count - 2))
                         Point_ud = New Point3d(GetCellValue(i, Col_XHGD), GetCellValue(i, Col_YHGD), 0)
                         Point_uc = New Point3d(GetCellValue(i, Col_XHGC), GetCellValue(i, Col_YHGC), 0)
 
-                        AddMline(Point_ud, Point_uc, CDbl((Dan_Mien * CongHop_Rong / 1000) + (GetCellValue(i, Col_BeDayCong) * 2)), "ZENLATO_MB_Cong thoat nuoc")
+                        AddMline(Point_ud, Point_uc, CDbl((CongHop_Nhieu * CongHop_Rong / 1000) + (GetCellValue(i, Col_BeDayCong) * 2)), "ZENLATO_MB_Cong thoat nuoc")
                     Else
                         ' With two parts the first is the width. A non-numeric size with no "x"
                         ' (an empty cell) has no second-to-last part and raises an exception that
@@ -704,8 +703,8 @@ Public Class Dlg_BDVeBinhDo
         Dim iRow_i As Integer
         Dim iRow_N As Integer
 
-        Dim MediumCanh As String
-        Dim twotab As String
+        Dim TenHGD As String
+        Dim TenHGC As String
 
         If BD_DrawAll = True Then
             iRow_N = 0
@@ -718,10 +717,10 @@ Public Class Dlg_BDVeBinhDo
         Dim ed As Editor = Application.DocumentManager.MdiActiveDocument.Editor
         iRow_i = iRow_N - 1
         For stt = iRow_N To nRow
-            MediumCanh = GetCellValue(stt, Col_TenHGD)
-            twotab = CStr(GetCellValue(stt, Col_TenHGC))
-            ed.WriteMessage(MediumCanh & "-" & twotab & vbCrLf)
-            If MediumCanh <> twotab Then
+            TenHGD = GetCellValue(stt, Col_TenHGD)
+            TenHGC = CStr(GetCellValue(stt, Col_TenHGC))
+            ed.WriteMessage(TenHGD & "-" & TenHGC & vbCrLf)
+            If TenHGD <> TenHGC Then
                 i = iRow_i + 1
                 iRow_N = stt
                 n = iRow_N - i + 1

@@ -56,7 +56,7 @@ Public Class dlg_TD_ConfigDotCong
             '  nếu chọn loại 1 thì thể hiện Rb_LoaiCong1.checked = true
             '              loại 2 thì thể hiện Rb_LoaiCong2.checked = true
             '              loại 3 thì thể hiện Rb_LoaiCong3.checked = true
-            Dim _LoaiTrang As String = "3" ' default value
+            Dim _LoaiCong As String = "3" ' default value
             Dim reader As XmlReader
             Dim textReader As XmlTextReader = New XmlTextReader(M_General.ConfigFile)
             textReader.XmlResolver = Nothing
@@ -67,17 +67,17 @@ Public Class dlg_TD_ConfigDotCong
                         If (reader.Name = "TD_ConfigLoaiCong") Then
                             ' If the element is missing, "3" stays; if it is repeated, the last
                             ' one wins.
-                            _LoaiTrang = reader.ReadInnerXml.ToString
+                            _LoaiCong = reader.ReadInnerXml.ToString
                         End If
                 End Select
             Loop
             reader.Close()
             ' Any other value leaves the designer default, Rb_LoaiCong1, checked.
-            If _LoaiTrang = "1" Then
+            If _LoaiCong = "1" Then
                 Rb_LoaiCong1.Checked = True
-            ElseIf _LoaiTrang = "2" Then
+            ElseIf _LoaiCong = "2" Then
                 Rb_LoaiCong2.Checked = True
-            ElseIf _LoaiTrang = "3" Then
+            ElseIf _LoaiCong = "3" Then
                 Rb_LoaiCong3.Checked = True
             End If
         Catch ex As Exception

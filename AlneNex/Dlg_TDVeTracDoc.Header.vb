@@ -14,7 +14,7 @@ Partial Public Class Dlg_TDVeTracDoc
             Dim Pline_Coll As New Autodesk.AutoCAD.Geometry.Point3dCollection
             Dim TextString, TextString1 As String
 
-            Dim White_Array As New Generic.List(Of String)
+            Dim HeaderNames As New Generic.List(Of String)
 
             Dim xnr As Xml.XmlReader = New Xml.XmlTextReader(M_General.ConfigFile) With {.XmlResolver = Nothing}
             Do While (xnr.Read())
@@ -23,7 +23,7 @@ Partial Public Class Dlg_TDVeTracDoc
                         ' The names are added in the order their elements appear in the config
                         ' file. The list is zero-based, so the index from ConvertLetterToNum must
                         ' fall between 0 and the number of names read minus one.
-                        If xnr.Name = "TD_Header_Name" & Nc Then White_Array.Add(xnr.ReadInnerXml().ToString())
+                        If xnr.Name = "TD_Header_Name" & Nc Then HeaderNames.Add(xnr.ReadInnerXml().ToString())
                     Next
                     If xnr.Name = "TD_Header_Check" Then M_General.TD_Header_Check = xnr.ReadInnerXml().ToString()
                     If xnr.Name = "TD_Header_Header" Then M_General.TD_Header_Header = xnr.ReadInnerXml().ToString()
@@ -76,17 +76,17 @@ Partial Public Class Dlg_TDVeTracDoc
             'khung line
             Dim SUMHeaderHeight As Double = 0
             Dim HeaderHeight, Y_HeaderName As Double
-            For HREng As Integer = 1 To 12
+            For k As Integer = 1 To 12
                 ' Mid is one-based. TD_Header_Check needs at least 12 characters of '0' or '1',
                 ' one per header row, and only rows marked '1' are drawn.
-                If Convert.ToInt32(Mid(M_General.TD_Header_Check, HREng, 1)) = 1 Then
+                If Convert.ToInt32(Mid(M_General.TD_Header_Check, k, 1)) = 1 Then
                     ' The config is reopened for each enabled row. If the row has no height
                     ' element, HeaderHeight keeps the previous row's value, which is 0 for the
                     ' first row.
                     xnr = New Xml.XmlTextReader(M_General.ConfigFile) With {.XmlResolver = Nothing}
                     Do While (xnr.Read())
                         If xnr.NodeType = Xml.XmlNodeType.Element Then
-                            If xnr.Name = "TD_Header_H" & HREng & "Height" Then HeaderHeight = Convert.ToDouble(xnr.ReadInnerXml().ToString())
+                            If xnr.Name = "TD_Header_H" & k & "Height" Then HeaderHeight = Convert.ToDouble(xnr.ReadInnerXml().ToString())
                         End If
                     Loop
                     xnr.Close()
@@ -97,14 +97,14 @@ Partial Public Class Dlg_TDVeTracDoc
                     Y_HeaderName = SUMHeaderHeight + HeaderHeight / 2
                     SUMHeaderHeight = SUMHeaderHeight + HeaderHeight
 
-                    TextString = Mid(M_General.TD_Header_Header, HREng, 1)
+                    TextString = Mid(M_General.TD_Header_Header, k, 1)
                     Dim j As Integer = M_General.ConvertLetterToNum(TextString)
 
                     Pline_Point1 = Ulti.PolarPt(Pline_Point1, 0, HeaderHeight)
                     Text_Point = New Geometry.Point3d(M_General.Pick_Point.X - TD_Ngang, M_General.Pick_Point.Y - Y_HeaderName, 0)
 
                     Autodesk.AutoCAD.ApplicationServices.Application.SetSystemVariable("TEXTSTYLE", "ZENLATO_uv-abc")
-                    If M_General.TD_Header_TextCase = False Then TextString1 = White_Array(j) Else TextString1 = UCase(White_Array(j))
+                    If M_General.TD_Header_TextCase = False Then TextString1 = HeaderNames(j) Else TextString1 = UCase(HeaderNames(j))
                     Ulti.AddText(TextString1, Text_Point, "ZENLATO_TD_Dau trac doc", M_General.TD_Text_Height, 0, 0, 3)
 
                     Pline_Point1 = New Geometry.Point3d(M_General.Pick_Point.X - M_General.TD_LengthDauTD - 5, M_General.Pick_Point.Y - SUMHeaderHeight, 0)
@@ -162,7 +162,7 @@ Partial Public Class Dlg_TDVeTracDoc
             Dim CP_TD_Rect_P1, CP_TD_Rect_P2, CP_TD_Rect_P3, CP_TD_Rect_P4 As Geometry.Point3d
 
             TextString = GetCellValue(Row_i, M_General.Col_TenHGD)
-            Dim Col_TenHG As String = GetCellValue(Row_N, M_General.Col_TenHGC)
+            Dim TenHGC As String = GetCellValue(Row_N, M_General.Col_TenHGC)
 
             Autodesk.AutoCAD.ApplicationServices.Application.SetSystemVariable("TEXTSTYLE", "ZENLATO_Arial_Bold")
             'Ve chu tieu de phia tren (Mac dinh)
@@ -171,7 +171,7 @@ Partial Public Class Dlg_TDVeTracDoc
                 ' The title sits 15 units above the top of the profile, which is (Maximum - MSS) /
                 ' TD_TLD above the pick point.
                 Text_Point = New Geometry.Point3d(M_General.Pick_Point.X + SumTD_NgangHG / M_General.TD_TLN / 2 - M_General.TD_LengthDauTD / 2, M_General.Pick_Point.Y + (M_General.Maximum - M_General.MSS) / M_General.TD_TLD + 15, 0)
-                Ulti.AddText("TRẮC DỌC ĐỌAN CỐNG " & TextString & " ÷ " & Col_TenHG, Text_Point, "ZENLATO_TD_Tieu de", M_General.TD_Text_Height * 2, 0, 1, 3)
+                Ulti.AddText("TRẮC DỌC ĐỌAN CỐNG " & TextString & " ÷ " & TenHGC, Text_Point, "ZENLATO_TD_Tieu de", M_General.TD_Text_Height * 2, 0, 1, 3)
 
                 Text_Point = New Geometry.Point3d(M_General.Pick_Point.X + SumTD_NgangHG / M_General.TD_TLN / 2 - M_General.TD_LengthDauTD / 2, M_General.Pick_Point.Y + (M_General.Maximum - M_General.MSS) / M_General.TD_TLD + 8, 0)
                 ' The scale labels print the divisors times 1000, so a TD_TLD of 0.1 shows as
@@ -198,7 +198,7 @@ Partial Public Class Dlg_TDVeTracDoc
 
                 'TEXT_TIEU_DE
                 If SumTD_NgangHG / M_General.TD_TLN < CP_Xref_Length - M_General.TD_LengthDauTD - 15 Then
-                    Col_TenHG = GetCellValue(Row_N, M_General.Col_TenHGC)
+                    TenHGC = GetCellValue(Row_N, M_General.Col_TenHGC)
                 Else
                     For TD_HuongLayHG = Row_i To Row_N
                         Dim TD_HuongLayHG_2 As Integer = TD_HuongLayHG + 1
@@ -206,7 +206,7 @@ Partial Public Class Dlg_TDVeTracDoc
                         ' first page's drawing width. That width is the page less the header
                         ' column and 15 units.
                         If GetCellValue(TD_HuongLayHG, M_General.Col_TotalLength) / M_General.TD_TLN < CP_Xref_Length - M_General.TD_LengthDauTD - 15 And GetCellValue(TD_HuongLayHG_2, M_General.Col_TotalLength) / M_General.TD_TLN > CP_Xref_Length - M_General.TD_LengthDauTD - 15 Then
-                            Col_TenHG = GetCellValue(TD_HuongLayHG, M_General.Col_TenHGC)
+                            TenHGC = GetCellValue(TD_HuongLayHG, M_General.Col_TenHGC)
                         End If
                     Next
                 End If
@@ -218,7 +218,7 @@ Partial Public Class Dlg_TDVeTracDoc
                     Text_Point = New Geometry.Point3d(M_General.Pick_Point.X + SumTD_NgangHG / M_General.TD_TLN / 2 + 5, M_General.Pick_Point.Y + (M_General.Maximum - M_General.MSS) / M_General.TD_TLD + 15, 0)
                 End If
 
-                Ulti.AddText("TRẮC DỌC ĐỌAN CỐNG " & TextString & " ÷ " & Col_TenHG, Text_Point, "ZENLATO_TD_Tieu de", M_General.TD_Text_Height * 2, 0, 1, 3)
+                Ulti.AddText("TRẮC DỌC ĐỌAN CỐNG " & TextString & " ÷ " & TenHGC, Text_Point, "ZENLATO_TD_Tieu de", M_General.TD_Text_Height * 2, 0, 1, 3)
 
                 Text_Point = New Geometry.Point3d(Text_Point.X, Text_Point.Y - 7, 0)
                 Ulti.AddText("Tỷ lệ đứng: 1/" & M_General.TD_TLD * 1000 & "  -  Tỷ lệ ngang: 1/" & M_General.TD_TLN * 1000, Text_Point, "ZENLATO_TD_Tieu de", M_General.TD_Text_Height * 1.5, 0, 1, 3)
@@ -258,17 +258,17 @@ Partial Public Class Dlg_TDVeTracDoc
                             For TD_HuongLayHGT = Row_i To Row_N - 1
                                 Dim TD_HuongLayHGT_2 As Integer = TD_HuongLayHGT + 1
                                 If GetCellValue(TD_HuongLayHGT, M_General.Col_TotalLength) / M_General.TD_TLN < TD_NgangConLai And GetCellValue(TD_HuongLayHGT_2, M_General.Col_TotalLength) / M_General.TD_TLN > TD_NgangConLai Then
-                                    Col_TenHG = GetCellValue(TD_HuongLayHGT, M_General.Col_TenHGC)
+                                    TenHGC = GetCellValue(TD_HuongLayHGT, M_General.Col_TenHGC)
                                 Else
                                     If GetCellValue(Row_N, M_General.Col_TotalLength) / M_General.TD_TLN < TD_NgangConLai Then
-                                        Col_TenHG = GetCellValue(Row_N, M_General.Col_TenHGC)
+                                        TenHGC = GetCellValue(Row_N, M_General.Col_TenHGC)
                                     End If
                                 End If
                             Next
                             Text_Point = New Geometry.Point3d((CP_TD_Rect_P1.X + CP_TD_Rect_P4.X) / 2, M_General.Pick_Point.Y + (M_General.Maximum - M_General.MSS) / M_General.TD_TLD + 15, 0)
                             ' The new page's title starts from the first manhole of the following
                             ' row.
-                            Ulti.AddText("TRẮC DỌC ĐỌAN CỐNG " & GetCellValue(TD_HuongLayHG + 1, M_General.Col_TenHGD) & " ÷ " & Col_TenHG, Text_Point, "ZENLATO_TD_Tieu de", M_General.TD_Text_Height * 2, 0, 1, 2)
+                            Ulti.AddText("TRẮC DỌC ĐỌAN CỐNG " & GetCellValue(TD_HuongLayHG + 1, M_General.Col_TenHGD) & " ÷ " & TenHGC, Text_Point, "ZENLATO_TD_Tieu de", M_General.TD_Text_Height * 2, 0, 1, 2)
 
                             Text_Point = New Geometry.Point3d(Text_Point.X, Text_Point.Y - 7, 0)
                             Ulti.AddText("Tỷ lệ đứng: 1/" & M_General.TD_TLD * 1000 & "  -  Tỷ lệ ngang: 1/" & M_General.TD_TLN * 1000, Text_Point, "ZENLATO_TD_Tieu de", M_General.TD_Text_Height * 1.5, 0, 1, 2)
@@ -363,7 +363,7 @@ Partial Public Class Dlg_TDVeTracDoc
         Try
             Dim TextString As String
             Dim TextPos As Autodesk.AutoCAD.Geometry.Point3d
-            Dim TD_Ngang, CaoDo As Double
+            Dim TD_Ngang, ChieuDai As Double
             Dim beta1, beta2 As Double
             '-----CV_Cao_do
             TD_Ngang = M_General.Pick_Point.X
@@ -374,12 +374,12 @@ Partial Public Class Dlg_TDVeTracDoc
             Ulti.AddText(Trim(TextString), TextPos, "ZENLATO_TD_Text", M_General.TD_Text_Height, Math.PI / 2, 0, 3)
             '----De
             For i = Row_i To Row_N
-                CaoDo = GetCellValue(i, Col_Length) / M_General.TD_TLN
+                ChieuDai = GetCellValue(i, Col_Length) / M_General.TD_TLN
                 beta1 = GetCellValue(i, Col_RongHGD) / M_General.TD_TLN 'Rộng hố ga đầu
                 beta2 = GetCellValue(i, Col_RongHGC) / M_General.TD_TLN 'Rộng hố ga cuối
                 ' The running X adds the scaled length plus half of each end manhole width, so the
                 ' labels sit on the ticks drawn by TD_WriteDDDK.
-                TD_Ngang = TD_Ngang + CaoDo + beta1 / 2 + beta2 / 2
+                TD_Ngang = TD_Ngang + ChieuDai + beta1 / 2 + beta2 / 2
                 TextString = Microsoft.VisualBasic.Format(GetCellValue(i, Col_CDCuoi), M_General.TD_Precision)
                 TextPos = New Geometry.Point3d(TD_Ngang, M_General.Pick_Point.Y - L_Offset + 1, 0)
                 Ulti.AddText(Trim(TextString), TextPos, "ZENLATO_TD_Text", M_General.TD_Text_Height, Math.PI / 2, 0, 3)

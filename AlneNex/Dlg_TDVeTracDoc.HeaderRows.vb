@@ -84,18 +84,18 @@ Partial Public Class Dlg_TDVeTracDoc
             ' V_1 la toa do X y cho phan ben TRAI cua day cong
             Dim R_i As Integer
             Dim V_1, L_LengthTemp, R_RongHGC, R_RongHGD As Double
-            Dim SLDC As String
-            Dim P_SLDC As Point3d
+            Dim CDDC As String
+            Dim P_CDDC As Point3d
             V_1 = M_General.Pick_Point.X
             SetSystemVariable("TEXTSTYLE", "ZENLATO_uv-abc")
             'Toa do X cua day cong
             V_1 = M_General.Pick_Point.X
             'Gia tri Day cong
-            SLDC = Format(GetCellValue(Row_i, Col_CDDCD), M_General.TD_Precision)
-            P_SLDC = New Point3d(V_1, M_General.Pick_Point.Y - L_Of + 1, 0)
+            CDDC = Format(GetCellValue(Row_i, Col_CDDCD), M_General.TD_Precision)
+            P_CDDC = New Point3d(V_1, M_General.Pick_Point.Y - L_Of + 1, 0)
             'ket thuc ve DCD trac doc doan trai
             'AddText(MText, InsertionPoint, Layer_Name, Text_Height, Rotation, Haz: thang or canh bien, Vaz: tren or duoi)
-            Ulti.AddText(SLDC, P_SLDC, "ZENLATO_TD_Text", M_General.TD_Text_Height, PI / 2, 0, 3)
+            Ulti.AddText(CDDC, P_CDDC, "ZENLATO_TD_Text", M_General.TD_Text_Height, PI / 2, 0, 3)
             'Ket thuc xu ly cho doan day cong dau tien
             'Bat dau xu ly cho tung dan hang ga tu doan 2
             'Xu ly doan tu dan hang ga 2 trong group dang xu ly den dan cuoi cung trong Group do
@@ -110,9 +110,9 @@ Partial Public Class Dlg_TDVeTracDoc
                 'Toa do ben TRAI Day Cong Doan
                 V_1 = V_1 + L_LengthTemp + R_RongHGD / 2 + R_RongHGC / 2
                 'Gia tri Day cong
-                SLDC = Format(GetCellValue(R_i, Col_CDDCD), M_General.TD_Precision)
-                P_SLDC = New Point3d(V_1, M_General.Pick_Point.Y - L_Of + 1, 0)
-                Ulti.AddText(SLDC, P_SLDC, "ZENLATO_TD_Text", M_General.TD_Text_Height, PI / 2, 0, 3)
+                CDDC = Format(GetCellValue(R_i, Col_CDDCD), M_General.TD_Precision)
+                P_CDDC = New Point3d(V_1, M_General.Pick_Point.Y - L_Of + 1, 0)
+                Ulti.AddText(CDDC, P_CDDC, "ZENLATO_TD_Text", M_General.TD_Text_Height, PI / 2, 0, 3)
             Next
         Catch Ex As Autodesk.AutoCAD.Runtime.Exception
 
@@ -126,9 +126,9 @@ Partial Public Class Dlg_TDVeTracDoc
         Try
             ' V_1 la toa do X cho phan ben TRAI cua day cong
             Dim V_1, L_LengthTemp, R_RongHGC, R_RongHGD As Double
-            Dim SLDC As String
+            Dim CDDC As String
             Dim R_i As Integer
-            Dim P_SLDC As Point3d
+            Dim P_CDDC As Point3d
             V_1 = M_General.Pick_Point.X
             SetSystemVariable("TEXTSTYLE", "ZENLATO_uv-abc")
             'Xu ly ben PHAI duong Day cong dau tien
@@ -140,9 +140,9 @@ Partial Public Class Dlg_TDVeTracDoc
                 R_RongHGD = CDbl(GetCellValue(R_i, M_General.Col_RongHGD) / M_General.TD_TLN)
                 R_RongHGC = CDbl(GetCellValue(R_i, M_General.Col_RongHGC) / M_General.TD_TLN)
                 V_1 = V_1 + L_LengthTemp + R_RongHGD / 2 + R_RongHGC / 2
-                SLDC = Format(GetCellValue(R_i, Col_CDDCC), M_General.TD_Precision)
-                P_SLDC = New Point3d(V_1, M_General.Pick_Point.Y - L_Of + 1, 0)
-                Ulti.AddText(SLDC, P_SLDC, "ZENLATO_TD_Text", M_General.TD_Text_Height, PI / 2, 0, 3)
+                CDDC = Format(GetCellValue(R_i, Col_CDDCC), M_General.TD_Precision)
+                P_CDDC = New Point3d(V_1, M_General.Pick_Point.Y - L_Of + 1, 0)
+                Ulti.AddText(CDDC, P_CDDC, "ZENLATO_TD_Text", M_General.TD_Text_Height, PI / 2, 0, 3)
             Next
         Catch Ex As Autodesk.AutoCAD.Runtime.Exception
 

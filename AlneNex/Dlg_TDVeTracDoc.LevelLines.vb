@@ -20,8 +20,7 @@ Partial Public Class Dlg_TDVeTracDoc
             Dim st0 As Point3d = New Point3d(M_General.Pick_Point.X, M_General.Pick_Point.Y + (GetCellValue(Row_i, Col_CDTKD) - M_General.MSS) / M_General.TD_TLD, 0)
             TD_DiemDauDuongKTThuNuoc.Add(st0)
 
-            ' Despite its name, Elevation holds the running X position.
-            Dim Elevation As Double = M_General.Pick_Point.X
+            Dim pX As Double = M_General.Pick_Point.X
             Dim TD_LengthCumTemp As Double
             Dim RongHGD As Double
             Dim RongHGC As Double
@@ -34,8 +33,8 @@ Partial Public Class Dlg_TDVeTracDoc
                 RongHGC = GetCellValue(i, Col_RongHGC) / M_General.TD_TLN
                 ' Each row moves X to the next manhole centre: pipe length plus half of each
                 ' manhole width. For length 40, widths 1.2 and 1.0 and TD_TLN 1, X moves 41.1.
-                Elevation = Elevation + TD_LengthCumTemp + RongHGD / 2 + RongHGC / 2
-                stTemp = New Point3d(Elevation, M_General.Pick_Point.Y + (GetCellValue(i, Col_CDTKC) - M_General.MSS) / M_General.TD_TLD, 0)
+                pX = pX + TD_LengthCumTemp + RongHGD / 2 + RongHGC / 2
+                stTemp = New Point3d(pX, M_General.Pick_Point.Y + (GetCellValue(i, Col_CDTKC) - M_General.MSS) / M_General.TD_TLD, 0)
                 TD_DiemDauDuongKTThuNuoc.Add(stTemp)
             Next
             ' Only AutoCAD runtime exceptions are caught here; any other exception reaches the
@@ -70,7 +69,7 @@ Partial Public Class Dlg_TDVeTracDoc
             Call Ulti.AddPline(TD_DiemDauDuongDayTim, "ZENLATO_TD_Duong giong")
             TD_DiemDauDuongDayTim.Clear()
 
-            Dim Elevation As Double = M_General.Pick_Point.X
+            Dim pX As Double = M_General.Pick_Point.X
             Dim TD_LengthCumTemp As Double
             Dim RongHGD As Double
             Dim RongHGC As Double
@@ -82,11 +81,11 @@ Partial Public Class Dlg_TDVeTracDoc
                 RongHGD = GetCellValue(i, Col_RongHGD) / M_General.TD_TLN
                 RongHGC = GetCellValue(i, Col_RongHGC) / M_General.TD_TLN
                 CDDHGCTemp = GetCellValue(i, Col_CDDHGC)
-                Elevation = Elevation + TD_LengthCumTemp + RongHGD / 2 + RongHGC / 2
+                pX = pX + TD_LengthCumTemp + RongHGD / 2 + RongHGC / 2
                 If M_General.TD_Op_HGngoai = True Then
-                    stTemp = New Point3d(Elevation, M_General.Pick_Point.Y + (CDDHGCTemp - M_General.TD_BeDayBTLot - M_General.MSS) / M_General.TD_TLD, 0)
+                    stTemp = New Point3d(pX, M_General.Pick_Point.Y + (CDDHGCTemp - M_General.TD_BeDayBTLot - M_General.MSS) / M_General.TD_TLD, 0)
                 Else
-                    stTemp = New Point3d(Elevation, M_General.Pick_Point.Y + (CDDHGCTemp - M_General.TD_BeDayBanDayHG - M_General.TD_BeDayBTLot - M_General.MSS) / M_General.TD_TLD, 0)
+                    stTemp = New Point3d(pX, M_General.Pick_Point.Y + (CDDHGCTemp - M_General.TD_BeDayBanDayHG - M_General.TD_BeDayBTLot - M_General.MSS) / M_General.TD_TLD, 0)
                 End If
                 ' The second point keeps the same X and drops to Pick_Point.Y, so each guide line
                 ' is vertical down to the base line.
@@ -179,7 +178,7 @@ Partial Public Class Dlg_TDVeTracDoc
         Dim TL_LLong_HTD_Ngang As Double = M_General.TD_TLD / M_General.TD_TLN
         Dim DK1 As Double
         Dim DK2 As Double
-        Dim Elevation As Double = M_General.Pick_Point.X
+        Dim pX As Double = M_General.Pick_Point.X
         Dim TD_LengthCumTemp As Double
         Dim RongHGD As Double
         Dim RongHGC As Double
@@ -192,7 +191,7 @@ Partial Public Class Dlg_TDVeTracDoc
             TD_LengthCumTemp = GetCellValue(i - 1, Col_Length) / M_General.TD_TLN
             RongHGD = GetCellValue(i - 1, Col_RongHGD) / M_General.TD_TLN
             RongHGC = GetCellValue(i - 1, Col_RongHGC) / M_General.TD_TLN
-            Elevation = Elevation + TD_LengthCumTemp + RongHGD / 2 + RongHGC / 2
+            pX = pX + TD_LengthCumTemp + RongHGD / 2 + RongHGC / 2
             L1 = GetCellValue(i, M_General.Col_HopBangDuong_KichThuoc1)
             L2 = GetCellValue(i, M_General.Col_HopBangDuong_KichThuoc2)
             ' With Option Compare Text, "t" also selects the round-pipe branch. Any other value
@@ -206,14 +205,14 @@ Partial Public Class Dlg_TDVeTracDoc
                 HopNoiTiep = L1
                 ' The box is B23 wide and B1 tall, both divided by 1000 before scaling, with its
                 ' bottom edge at the level, e.g. B23 2000 with TD_TLN 1 spans 1.0 each side of X.
-                PointCongbang.Add(New Point3d(Elevation - B23 / 1000 / 2 / M_General.TD_TLN, M_General.Pick_Point.Y + (TempDDC - M_General.MSS) / M_General.TD_TLD, 0))
-                PointCongbang.Add(New Point3d(Elevation + B23 / 1000 / 2 / M_General.TD_TLN, M_General.Pick_Point.Y + (TempDDC - M_General.MSS) / M_General.TD_TLD, 0))
-                PointCongbang.Add(New Point3d(Elevation + B23 / 1000 / 2 / M_General.TD_TLN, M_General.Pick_Point.Y + (TempDDC - M_General.MSS) / M_General.TD_TLD + B1 / 1000 / M_General.TD_TLD, 0))
-                PointCongbang.Add(New Point3d(Elevation - B23 / 1000 / 2 / M_General.TD_TLN, M_General.Pick_Point.Y + (TempDDC - M_General.MSS) / M_General.TD_TLD + B1 / 1000 / M_General.TD_TLD, 0))
+                PointCongbang.Add(New Point3d(pX - B23 / 1000 / 2 / M_General.TD_TLN, M_General.Pick_Point.Y + (TempDDC - M_General.MSS) / M_General.TD_TLD, 0))
+                PointCongbang.Add(New Point3d(pX + B23 / 1000 / 2 / M_General.TD_TLN, M_General.Pick_Point.Y + (TempDDC - M_General.MSS) / M_General.TD_TLD, 0))
+                PointCongbang.Add(New Point3d(pX + B23 / 1000 / 2 / M_General.TD_TLN, M_General.Pick_Point.Y + (TempDDC - M_General.MSS) / M_General.TD_TLD + B1 / 1000 / M_General.TD_TLD, 0))
+                PointCongbang.Add(New Point3d(pX - B23 / 1000 / 2 / M_General.TD_TLN, M_General.Pick_Point.Y + (TempDDC - M_General.MSS) / M_General.TD_TLD + B1 / 1000 / M_General.TD_TLD, 0))
                 Call Ulti.AddPlineClosed(PointCongbang, LayerDD, "Dashed")
                 PointCongbang.Clear()
 
-                PointInsert = New Point3d(Elevation, M_General.Pick_Point.Y + (TempDDC - M_General.MSS) / M_General.TD_TLD, 0)
+                PointInsert = New Point3d(pX, M_General.Pick_Point.Y + (TempDDC - M_General.MSS) / M_General.TD_TLD, 0)
                 ' The block is passed the level formatted with TD_Precision and the size text.
                 Call Ulti.InsertBlockATT(PointInsert, TD_Path, NameTD, 1, Format(TempDDC, M_General.TD_Precision), HopNoiTiep, LayerDD)
             Else
@@ -225,12 +224,12 @@ Partial Public Class Dlg_TDVeTracDoc
                     HopNoiTiep = "D" & DK1
                     ' The centre is raised by the scaled radius so the pipe bottom sits on the
                     ' level line, e.g. DK1 600 with TD_TLD 1 puts it 0.3 above.
-                    PointCenter = New Point3d(Elevation, M_General.Pick_Point.Y + (TempDDC - M_General.MSS) / M_General.TD_TLD + DK1 / 1000 / M_General.TD_TLD / 2, 0)
+                    PointCenter = New Point3d(pX, M_General.Pick_Point.Y + (TempDDC - M_General.MSS) / M_General.TD_TLD + DK1 / 1000 / M_General.TD_TLD / 2, 0)
                     ' Horizontal and vertical sizes use different scales, so a round pipe becomes
                     ' an ellipse. Its width-to-height ratio is TD_TLD / TD_TLN, e.g. 100 / 1000
                     ' gives 0.1.
                     Call Ulti.AddEllipse(PointCenter, TL_LLong_HTD_Ngang, DK1 / 1000 / M_General.TD_TLD / 2, LayerDD)
-                    PointInsert = New Point3d(Elevation, M_General.Pick_Point.Y + (TempDDC - M_General.MSS) / M_General.TD_TLD, 0)
+                    PointInsert = New Point3d(pX, M_General.Pick_Point.Y + (TempDDC - M_General.MSS) / M_General.TD_TLD, 0)
                     Call Ulti.InsertBlockATT(PointInsert, TD_Path, NameTD, 1, Format(TempDDC, M_General.TD_Precision), HopNoiTiep, LayerDD)
                 End If
             End If
@@ -242,13 +241,13 @@ Partial Public Class Dlg_TDVeTracDoc
                 TD_Path = M_General.PatchIns & "\ZENLATO_TD_PType2.dwg"
                 NameTD = "ZENLATO_TD_PType2"
                 HopNoiTiep = L2
-                PointCongbang.Add(New Point3d(Elevation - B23 / 1000 / 2 / M_General.TD_TLN, M_General.Pick_Point.Y + (TempDDCNoiTiep - M_General.MSS) / M_General.TD_TLD, 0))
-                PointCongbang.Add(New Point3d(Elevation + B23 / 1000 / 2 / M_General.TD_TLN, M_General.Pick_Point.Y + (TempDDCNoiTiep - M_General.MSS) / M_General.TD_TLD, 0))
-                PointCongbang.Add(New Point3d(Elevation + B23 / 1000 / 2 / M_General.TD_TLN, M_General.Pick_Point.Y + (TempDDCNoiTiep - M_General.MSS) / M_General.TD_TLD + DK2 / 1000 / M_General.TD_TLD, 0))
-                PointCongbang.Add(New Point3d(Elevation - B23 / 1000 / 2 / M_General.TD_TLN, M_General.Pick_Point.Y + (TempDDCNoiTiep - M_General.MSS) / M_General.TD_TLD + DK2 / 1000 / M_General.TD_TLD, 0))
+                PointCongbang.Add(New Point3d(pX - B23 / 1000 / 2 / M_General.TD_TLN, M_General.Pick_Point.Y + (TempDDCNoiTiep - M_General.MSS) / M_General.TD_TLD, 0))
+                PointCongbang.Add(New Point3d(pX + B23 / 1000 / 2 / M_General.TD_TLN, M_General.Pick_Point.Y + (TempDDCNoiTiep - M_General.MSS) / M_General.TD_TLD, 0))
+                PointCongbang.Add(New Point3d(pX + B23 / 1000 / 2 / M_General.TD_TLN, M_General.Pick_Point.Y + (TempDDCNoiTiep - M_General.MSS) / M_General.TD_TLD + DK2 / 1000 / M_General.TD_TLD, 0))
+                PointCongbang.Add(New Point3d(pX - B23 / 1000 / 2 / M_General.TD_TLN, M_General.Pick_Point.Y + (TempDDCNoiTiep - M_General.MSS) / M_General.TD_TLD + DK2 / 1000 / M_General.TD_TLD, 0))
                 Call Ulti.AddPlineClosed(PointCongbang, LayerDD, "Dashed")
                 PointCongbang.Clear()
-                PointInsert = New Point3d(Elevation, M_General.Pick_Point.Y + (TempDDCNoiTiep - M_General.MSS) / M_General.TD_TLD, 0)
+                PointInsert = New Point3d(pX, M_General.Pick_Point.Y + (TempDDCNoiTiep - M_General.MSS) / M_General.TD_TLD, 0)
                 Call Ulti.InsertBlockATT(PointInsert, TD_Path, NameTD, 1, Format(TempDDCNoiTiep, M_General.TD_Precision), HopNoiTiep, LayerDD)
             Else
                 DK2 = GetCellValue(i, Col_DKCV2)
@@ -262,9 +261,9 @@ Partial Public Class Dlg_TDVeTracDoc
                         TD_Path = M_General.PatchIns & "\ZENLATO_TD_PType2.dwg"
                         NameTD = "ZENLATO_TD_PType2"
                         HopNoiTiep = "D" & DK2
-                        PointCenter = New Point3d(Elevation, M_General.Pick_Point.Y + (TempDDCNoiTiep - M_General.MSS) / M_General.TD_TLD + DK2 / 1000 / M_General.TD_TLD / 2, 0)
+                        PointCenter = New Point3d(pX, M_General.Pick_Point.Y + (TempDDCNoiTiep - M_General.MSS) / M_General.TD_TLD + DK2 / 1000 / M_General.TD_TLD / 2, 0)
                         Call Ulti.AddEllipse(PointCenter, TL_LLong_HTD_Ngang, DK2 / 1000 / M_General.TD_TLD / 2, LayerDD)
-                        PointInsert = New Point3d(Elevation, M_General.Pick_Point.Y + (TempDDCNoiTiep - M_General.MSS) / M_General.TD_TLD, 0)
+                        PointInsert = New Point3d(pX, M_General.Pick_Point.Y + (TempDDCNoiTiep - M_General.MSS) / M_General.TD_TLD, 0)
                         Call Ulti.InsertBlockATT(PointInsert, TD_Path, NameTD, 1, Format(TempDDCNoiTiep, M_General.TD_Precision), HopNoiTiep, LayerDD)
                     End If
                 End If
@@ -279,7 +278,7 @@ Partial Public Class Dlg_TDVeTracDoc
         TD_LengthCumTemp = GetCellValue(i, Col_Length) / M_General.TD_TLN
         RongHGD = GetCellValue(i, Col_RongHGD) / M_General.TD_TLN
         RongHGC = GetCellValue(i, Col_RongHGC) / M_General.TD_TLN
-        Elevation = Elevation + TD_LengthCumTemp + RongHGD / 2 + RongHGC / 2
+        pX = pX + TD_LengthCumTemp + RongHGD / 2 + RongHGC / 2
         L1 = GetCellValue(i, M_General.Col_HopBangDuongHGC_KichThuoc1)
         L2 = GetCellValue(i, M_General.Col_HopBangDuongHGC_KichThuoc2)
         If L1 <> "T" Then
@@ -289,13 +288,13 @@ Partial Public Class Dlg_TDVeTracDoc
             TD_Path = M_General.PatchIns & "\ZENLATO_TD_PType1.dwg"
             NameTD = "ZENLATO_TD_PType1"
             HopNoiTiep = L1
-            PointCongbang.Add(New Point3d(Elevation - B23 / 1000 / 2 / M_General.TD_TLN, M_General.Pick_Point.Y + (TempDDC - M_General.MSS) / M_General.TD_TLD, 0))
-            PointCongbang.Add(New Point3d(Elevation + B23 / 1000 / 2 / M_General.TD_TLN, M_General.Pick_Point.Y + (TempDDC - M_General.MSS) / M_General.TD_TLD, 0))
-            PointCongbang.Add(New Point3d(Elevation + B23 / 1000 / 2 / M_General.TD_TLN, M_General.Pick_Point.Y + (TempDDC - M_General.MSS) / M_General.TD_TLD + B1 / 1000 / M_General.TD_TLD, 0))
-            PointCongbang.Add(New Point3d(Elevation - B23 / 1000 / 2 / M_General.TD_TLN, M_General.Pick_Point.Y + (TempDDC - M_General.MSS) / M_General.TD_TLD + B1 / 1000 / M_General.TD_TLD, 0))
+            PointCongbang.Add(New Point3d(pX - B23 / 1000 / 2 / M_General.TD_TLN, M_General.Pick_Point.Y + (TempDDC - M_General.MSS) / M_General.TD_TLD, 0))
+            PointCongbang.Add(New Point3d(pX + B23 / 1000 / 2 / M_General.TD_TLN, M_General.Pick_Point.Y + (TempDDC - M_General.MSS) / M_General.TD_TLD, 0))
+            PointCongbang.Add(New Point3d(pX + B23 / 1000 / 2 / M_General.TD_TLN, M_General.Pick_Point.Y + (TempDDC - M_General.MSS) / M_General.TD_TLD + B1 / 1000 / M_General.TD_TLD, 0))
+            PointCongbang.Add(New Point3d(pX - B23 / 1000 / 2 / M_General.TD_TLN, M_General.Pick_Point.Y + (TempDDC - M_General.MSS) / M_General.TD_TLD + B1 / 1000 / M_General.TD_TLD, 0))
             Call Ulti.AddPlineClosed(PointCongbang, LayerDD, "Dashed")
             PointCongbang.Clear()
-            PointInsert = New Point3d(Elevation, M_General.Pick_Point.Y + (TempDDC - M_General.MSS) / M_General.TD_TLD, 0)
+            PointInsert = New Point3d(pX, M_General.Pick_Point.Y + (TempDDC - M_General.MSS) / M_General.TD_TLD, 0)
             Call Ulti.InsertBlockATT(PointInsert, TD_Path, NameTD, 1, Format(TempDDC, M_General.TD_Precision), HopNoiTiep, LayerDD)
         Else
             DK1 = GetCellValue(i, Col_DKCVHGC)
@@ -304,9 +303,9 @@ Partial Public Class Dlg_TDVeTracDoc
                 TD_Path = M_General.PatchIns & "\ZENLATO_TD_PType1.dwg"
                 NameTD = "ZENLATO_TD_PType1"
                 HopNoiTiep = "D" & Format(DK1, "0")
-                PointCenter = New Point3d(Elevation, M_General.Pick_Point.Y + (TempDDC - M_General.MSS) / M_General.TD_TLD + DK1 / 1000 / M_General.TD_TLD / 2, 0)
+                PointCenter = New Point3d(pX, M_General.Pick_Point.Y + (TempDDC - M_General.MSS) / M_General.TD_TLD + DK1 / 1000 / M_General.TD_TLD / 2, 0)
                 Call Ulti.AddEllipse(PointCenter, TL_LLong_HTD_Ngang, DK1 / 1000 / M_General.TD_TLD / 2, LayerDD)
-                PointInsert = New Point3d(Elevation, M_General.Pick_Point.Y + (TempDDC - M_General.MSS) / M_General.TD_TLD, 0)
+                PointInsert = New Point3d(pX, M_General.Pick_Point.Y + (TempDDC - M_General.MSS) / M_General.TD_TLD, 0)
                 Call Ulti.InsertBlockATT(PointInsert, TD_Path, NameTD, 1, Format(TempDDC, M_General.TD_Precision), HopNoiTiep, LayerDD)
             End If
         End If
@@ -318,13 +317,13 @@ Partial Public Class Dlg_TDVeTracDoc
             TD_Path = M_General.PatchIns & "\ZENLATO_TD_PType2.dwg"
             NameTD = "ZENLATO_TD_PType2"
             HopNoiTiep = L2
-            PointCongbang.Add(New Point3d(Elevation - B23 / 1000 / 2 / M_General.TD_TLN, M_General.Pick_Point.Y + (TempDDCNoiTiep - M_General.MSS) / M_General.TD_TLD, 0))
-            PointCongbang.Add(New Point3d(Elevation + B23 / 1000 / 2 / M_General.TD_TLN, M_General.Pick_Point.Y + (TempDDCNoiTiep - M_General.MSS) / M_General.TD_TLD, 0))
-            PointCongbang.Add(New Point3d(Elevation + B23 / 1000 / 2 / M_General.TD_TLN, M_General.Pick_Point.Y + (TempDDCNoiTiep - M_General.MSS) / M_General.TD_TLD + DK2 / 1000 / M_General.TD_TLD, 0))
-            PointCongbang.Add(New Point3d(Elevation - B23 / 1000 / 2 / M_General.TD_TLN, M_General.Pick_Point.Y + (TempDDCNoiTiep - M_General.MSS) / M_General.TD_TLD + DK2 / 1000 / M_General.TD_TLD, 0))
+            PointCongbang.Add(New Point3d(pX - B23 / 1000 / 2 / M_General.TD_TLN, M_General.Pick_Point.Y + (TempDDCNoiTiep - M_General.MSS) / M_General.TD_TLD, 0))
+            PointCongbang.Add(New Point3d(pX + B23 / 1000 / 2 / M_General.TD_TLN, M_General.Pick_Point.Y + (TempDDCNoiTiep - M_General.MSS) / M_General.TD_TLD, 0))
+            PointCongbang.Add(New Point3d(pX + B23 / 1000 / 2 / M_General.TD_TLN, M_General.Pick_Point.Y + (TempDDCNoiTiep - M_General.MSS) / M_General.TD_TLD + DK2 / 1000 / M_General.TD_TLD, 0))
+            PointCongbang.Add(New Point3d(pX - B23 / 1000 / 2 / M_General.TD_TLN, M_General.Pick_Point.Y + (TempDDCNoiTiep - M_General.MSS) / M_General.TD_TLD + DK2 / 1000 / M_General.TD_TLD, 0))
             Call Ulti.AddPlineClosed(PointCongbang, LayerDD, "Dashed")
             PointCongbang.Clear()
-            PointInsert = New Point3d(Elevation, M_General.Pick_Point.Y + (TempDDCNoiTiep - M_General.MSS) / M_General.TD_TLD, 0)
+            PointInsert = New Point3d(pX, M_General.Pick_Point.Y + (TempDDCNoiTiep - M_General.MSS) / M_General.TD_TLD, 0)
             Call Ulti.InsertBlockATT(PointInsert, TD_Path, NameTD, 1, Format(TempDDCNoiTiep, M_General.TD_Precision), HopNoiTiep, LayerDD)
         Else
             DK2 = GetCellValue(i, Col_DKCRHGC)
@@ -334,9 +333,9 @@ Partial Public Class Dlg_TDVeTracDoc
                     TD_Path = M_General.PatchIns & "\ZENLATO_TD_PType2.dwg"
                     NameTD = "ZENLATO_TD_PType2"
                     HopNoiTiep = "D" & Format(DK2, "0")
-                    PointCenter = New Point3d(Elevation, M_General.Pick_Point.Y + (TempDDCNoiTiep - M_General.MSS) / M_General.TD_TLD + DK2 / 1000 / M_General.TD_TLD / 2, 0)
+                    PointCenter = New Point3d(pX, M_General.Pick_Point.Y + (TempDDCNoiTiep - M_General.MSS) / M_General.TD_TLD + DK2 / 1000 / M_General.TD_TLD / 2, 0)
                     Call Ulti.AddEllipse(PointCenter, TL_LLong_HTD_Ngang, DK2 / 1000 / M_General.TD_TLD / 2, LayerDD)
-                    PointInsert = New Point3d(Elevation, M_General.Pick_Point.Y + (TempDDCNoiTiep - M_General.MSS) / M_General.TD_TLD, 0)
+                    PointInsert = New Point3d(pX, M_General.Pick_Point.Y + (TempDDCNoiTiep - M_General.MSS) / M_General.TD_TLD, 0)
                     Call Ulti.InsertBlockATT(PointInsert, TD_Path, NameTD, 1, Format(TempDDCNoiTiep, M_General.TD_Precision), HopNoiTiep, LayerDD)
                 End If
             End If

@@ -27,7 +27,7 @@ Partial Public Class Dlg_TDVeTracDoc
         Try
             Dim pts3dColl As New Point3dCollection
             Dim p1, p2, p3, p4 As Point3d
-            Dim Length, CaoDoDinhDau, CaoDoDinhCuoi, BeDayCong, DK, LtvNgang, GocNghieng, RongHGD, RongHGC As Double
+            Dim Length, CaoDoDayDau, CaoDoDayCuoi, BeDayCong, DK, LtvNgang, GocNghieng, RongHGD, RongHGC As Double
             Dim LoaiCongHopTron As Integer
 
             Dim x_ As Double = Pick_Point.X
@@ -39,8 +39,8 @@ Partial Public Class Dlg_TDVeTracDoc
                 ' which 30 is drawn between the inner faces.
                 Length = CDbl(GetCellValue(i, Col_Length) + RongHGD / 2 + RongHGC / 2)
 
-                CaoDoDinhDau = CDbl(GetCellValue(i, Col_CDDCD))
-                CaoDoDinhCuoi = CDbl(GetCellValue(i, Col_CDDCC))
+                CaoDoDayDau = CDbl(GetCellValue(i, Col_CDDCD))
+                CaoDoDayCuoi = CDbl(GetCellValue(i, Col_CDDCC))
                 BeDayCong = CDbl(GetCellValue(i, Col_BeDayCong))
 
                 LoaiCongHopTron = CInt(GetCellValue(i, M_General.Col_LoaiCongHopTron))
@@ -52,10 +52,10 @@ Partial Public Class Dlg_TDVeTracDoc
 
 
                 'Ve duong day cong
-                p1 = New Point3d(x_ + RongHGD / 2 / TD_TLN, Pick_Point.Y + (CaoDoDinhDau - M_General.MSS) / TD_TLD, 0)
+                p1 = New Point3d(x_ + RongHGD / 2 / TD_TLN, Pick_Point.Y + (CaoDoDayDau - M_General.MSS) / TD_TLD, 0)
                 ' The line starts half the start manhole's width after x_ and stops half the end
                 ' manhole's width before the next centre.
-                p2 = New Point3d(x_ + Length / TD_TLN - RongHGC / 2 / TD_TLN, Pick_Point.Y + (CaoDoDinhCuoi - M_General.MSS) / TD_TLD, 0)
+                p2 = New Point3d(x_ + Length / TD_TLN - RongHGC / 2 / TD_TLN, Pick_Point.Y + (CaoDoDayCuoi - M_General.MSS) / TD_TLD, 0)
                 pts3dColl.Add(p1) : pts3dColl.Add(p2)
                 AddPlineLTS(pts3dColl, "ZENLATO_TD_Cong thoat nuoc", TD_LinetypeScale) : pts3dColl.Clear()
 
@@ -69,8 +69,8 @@ Partial Public Class Dlg_TDVeTracDoc
                 ' cosine turns a thickness measured square to the line into a vertical offset; 600
                 ' on a level pipe gives 0.6. The angle comes from the scaled drawing points, not
                 ' from real levels.
-                p3 = New Point3d(x_ + RongHGD / 2 / TD_TLN, Pick_Point.Y + (CaoDoDinhDau - M_General.MSS + LtvNgang) / TD_TLD, 0)
-                p4 = New Point3d(x_ + Length / TD_TLN - RongHGC / 2 / TD_TLN, Pick_Point.Y + (CaoDoDinhCuoi - M_General.MSS + LtvNgang) / TD_TLD, 0)
+                p3 = New Point3d(x_ + RongHGD / 2 / TD_TLN, Pick_Point.Y + (CaoDoDayDau - M_General.MSS + LtvNgang) / TD_TLD, 0)
+                p4 = New Point3d(x_ + Length / TD_TLN - RongHGC / 2 / TD_TLN, Pick_Point.Y + (CaoDoDayCuoi - M_General.MSS + LtvNgang) / TD_TLD, 0)
                 pts3dColl.Add(p3) : pts3dColl.Add(p4)
                 AddPlineLTS(pts3dColl, "ZENLATO_TD_Cong thoat nuoc", TD_LinetypeScale) : pts3dColl.Clear()
 
@@ -107,20 +107,20 @@ Partial Public Class Dlg_TDVeTracDoc
         ' caller, after any manholes already drawn.
         Try
             Dim pts3dColl As New Point3dCollection
-            Dim Length, CaoDoTDauKD, CaoDoTDauKC, CaoDoDinhHGD, CaoDoDinhHGC, RongHGD, RongHGC As Double
+            Dim Length, CaoDoTKD, CaoDoTKC, CaoDoDayHGD, CaoDoDayHGC, RongHGD, RongHGC As Double
             Dim pX As Double = Pick_Point.X
 
             RongHGD = CDbl(GetCellValue(Row_i, Col_RongHGD))
             RongHGC = CDbl(GetCellValue(Row_i, Col_RongHGC))
 
-            CaoDoTDauKD = CDbl(GetCellValue(Row_i, Col_CDTKD))
-            CaoDoDinhHGD = CDbl(GetCellValue(Row_i, Col_CDDHGD))
+            CaoDoTKD = CDbl(GetCellValue(Row_i, Col_CDTKD))
+            CaoDoDayHGD = CDbl(GetCellValue(Row_i, Col_CDDHGD))
 
             'Ve hamgatren ddoad va mep be day ban day
-            pts3dColl.Add(New Point3d(pX - RongHGD / 2 / TD_TLN, Pick_Point.Y + (CaoDoTDauKD - M_General.MSS) / TD_TLD, 0))
-            pts3dColl.Add(New Point3d(pX + RongHGD / 2 / TD_TLN, Pick_Point.Y + (CaoDoTDauKD - M_General.MSS) / TD_TLD, 0))
-            pts3dColl.Add(New Point3d(pX + RongHGD / 2 / TD_TLN, Pick_Point.Y + (CaoDoDinhHGD - M_General.MSS) / TD_TLD, 0))
-            pts3dColl.Add(New Point3d(pX - RongHGD / 2 / TD_TLN, Pick_Point.Y + (CaoDoDinhHGD - M_General.MSS) / TD_TLD, 0))
+            pts3dColl.Add(New Point3d(pX - RongHGD / 2 / TD_TLN, Pick_Point.Y + (CaoDoTKD - M_General.MSS) / TD_TLD, 0))
+            pts3dColl.Add(New Point3d(pX + RongHGD / 2 / TD_TLN, Pick_Point.Y + (CaoDoTKD - M_General.MSS) / TD_TLD, 0))
+            pts3dColl.Add(New Point3d(pX + RongHGD / 2 / TD_TLN, Pick_Point.Y + (CaoDoDayHGD - M_General.MSS) / TD_TLD, 0))
+            pts3dColl.Add(New Point3d(pX - RongHGD / 2 / TD_TLN, Pick_Point.Y + (CaoDoDayHGD - M_General.MSS) / TD_TLD, 0))
             AddPlineClosed(pts3dColl, "ZENLATO_TD_Ho ga", "ByLayer") : pts3dColl.Clear()
 
             ' With TD_Op_HGngoai there is no slab, and the bedding sits right under the manhole,
@@ -131,26 +131,26 @@ Partial Public Class Dlg_TDVeTracDoc
                 'Neu dang ve ho ga dan vuot thi co day ban ngoai
                 If TD_ShowBTLot Then
                     'Ve ban long 2 ben ho ga
-                    pts3dColl.Add(New Point3d(pX - (RongHGD / 2 + 0.1) / TD_TLN, Pick_Point.Y + (CaoDoDinhHGD - M_General.MSS) / TD_TLD, 0))
-                    pts3dColl.Add(New Point3d(pX + (RongHGD / 2 + 0.1) / TD_TLN, Pick_Point.Y + (CaoDoDinhHGD - M_General.MSS) / TD_TLD, 0))
-                    pts3dColl.Add(New Point3d(pX + (RongHGD / 2 + 0.1) / TD_TLN, Pick_Point.Y + (CaoDoDinhHGD - M_General.MSS) / TD_TLD - TD_BeDayBTLot / TD_TLD, 0))
-                    pts3dColl.Add(New Point3d(pX - (RongHGD / 2 + 0.1) / TD_TLN, Pick_Point.Y + (CaoDoDinhHGD - M_General.MSS) / TD_TLD - TD_BeDayBTLot / TD_TLD, 0))
+                    pts3dColl.Add(New Point3d(pX - (RongHGD / 2 + 0.1) / TD_TLN, Pick_Point.Y + (CaoDoDayHGD - M_General.MSS) / TD_TLD, 0))
+                    pts3dColl.Add(New Point3d(pX + (RongHGD / 2 + 0.1) / TD_TLN, Pick_Point.Y + (CaoDoDayHGD - M_General.MSS) / TD_TLD, 0))
+                    pts3dColl.Add(New Point3d(pX + (RongHGD / 2 + 0.1) / TD_TLN, Pick_Point.Y + (CaoDoDayHGD - M_General.MSS) / TD_TLD - TD_BeDayBTLot / TD_TLD, 0))
+                    pts3dColl.Add(New Point3d(pX - (RongHGD / 2 + 0.1) / TD_TLN, Pick_Point.Y + (CaoDoDayHGD - M_General.MSS) / TD_TLD - TD_BeDayBTLot / TD_TLD, 0))
                     AddPlineClosed(pts3dColl, "ZENLATO_TD_Ho ga", "ByLayer") : pts3dColl.Clear()
                 End If
             Else
                 'Neu dang ve da non vua thong thuong thi se co day ban day
-                pts3dColl.Add(New Point3d(pX - (RongHGD / 2 + 0.2) / TD_TLN, Pick_Point.Y + (CaoDoTDauKD - M_General.MSS) / TD_TLD, 0))
-                pts3dColl.Add(New Point3d(pX + (RongHGD / 2 + 0.2) / TD_TLN, Pick_Point.Y + (CaoDoTDauKD - M_General.MSS) / TD_TLD, 0))
-                pts3dColl.Add(New Point3d(pX + (RongHGD / 2 + 0.2) / TD_TLN, Pick_Point.Y + (CaoDoDinhHGD - M_General.MSS) / TD_TLD - TD_BeDayBanDayHG / TD_TLD, 0))
-                pts3dColl.Add(New Point3d(pX - (RongHGD / 2 + 0.2) / TD_TLN, Pick_Point.Y + (CaoDoDinhHGD - M_General.MSS) / TD_TLD - TD_BeDayBanDayHG / TD_TLD, 0))
+                pts3dColl.Add(New Point3d(pX - (RongHGD / 2 + 0.2) / TD_TLN, Pick_Point.Y + (CaoDoTKD - M_General.MSS) / TD_TLD, 0))
+                pts3dColl.Add(New Point3d(pX + (RongHGD / 2 + 0.2) / TD_TLN, Pick_Point.Y + (CaoDoTKD - M_General.MSS) / TD_TLD, 0))
+                pts3dColl.Add(New Point3d(pX + (RongHGD / 2 + 0.2) / TD_TLN, Pick_Point.Y + (CaoDoDayHGD - M_General.MSS) / TD_TLD - TD_BeDayBanDayHG / TD_TLD, 0))
+                pts3dColl.Add(New Point3d(pX - (RongHGD / 2 + 0.2) / TD_TLN, Pick_Point.Y + (CaoDoDayHGD - M_General.MSS) / TD_TLD - TD_BeDayBanDayHG / TD_TLD, 0))
                 AddPlineClosed(pts3dColl, "ZENLATO_TD_Ho ga", "ByLayer") : pts3dColl.Clear()
 
                 'Ve ban long 2 ben ho ga
                 If TD_ShowBTLot Then
-                    pts3dColl.Add(New Point3d(pX - (RongHGD / 2 + 0.3) / TD_TLN, Pick_Point.Y + (CaoDoDinhHGD - M_General.MSS) / TD_TLD - TD_BeDayBanDayHG / TD_TLD, 0))
-                    pts3dColl.Add(New Point3d(pX + (RongHGD / 2 + 0.3) / TD_TLN, Pick_Point.Y + (CaoDoDinhHGD - M_General.MSS) / TD_TLD - TD_BeDayBanDayHG / TD_TLD, 0))
-                    pts3dColl.Add(New Point3d(pX + (RongHGD / 2 + 0.3) / TD_TLN, Pick_Point.Y + (CaoDoDinhHGD - M_General.MSS) / TD_TLD - TD_BeDayBanDayHG / TD_TLD - TD_BeDayBTLot / TD_TLD, 0))
-                    pts3dColl.Add(New Point3d(pX - (RongHGD / 2 + 0.3) / TD_TLN, Pick_Point.Y + (CaoDoDinhHGD - M_General.MSS) / TD_TLD - TD_BeDayBanDayHG / TD_TLD - TD_BeDayBTLot / TD_TLD, 0))
+                    pts3dColl.Add(New Point3d(pX - (RongHGD / 2 + 0.3) / TD_TLN, Pick_Point.Y + (CaoDoDayHGD - M_General.MSS) / TD_TLD - TD_BeDayBanDayHG / TD_TLD, 0))
+                    pts3dColl.Add(New Point3d(pX + (RongHGD / 2 + 0.3) / TD_TLN, Pick_Point.Y + (CaoDoDayHGD - M_General.MSS) / TD_TLD - TD_BeDayBanDayHG / TD_TLD, 0))
+                    pts3dColl.Add(New Point3d(pX + (RongHGD / 2 + 0.3) / TD_TLN, Pick_Point.Y + (CaoDoDayHGD - M_General.MSS) / TD_TLD - TD_BeDayBanDayHG / TD_TLD - TD_BeDayBTLot / TD_TLD, 0))
+                    pts3dColl.Add(New Point3d(pX - (RongHGD / 2 + 0.3) / TD_TLN, Pick_Point.Y + (CaoDoDayHGD - M_General.MSS) / TD_TLD - TD_BeDayBanDayHG / TD_TLD - TD_BeDayBTLot / TD_TLD, 0))
                     AddPlineClosed(pts3dColl, "ZENLATO_TD_Ho ga", "ByLayer") : pts3dColl.Clear()
                 End If
             End If
@@ -159,44 +159,44 @@ Partial Public Class Dlg_TDVeTracDoc
                 RongHGD = CDbl(GetCellValue(i, Col_RongHGD))
                 RongHGC = CDbl(GetCellValue(i, Col_RongHGC))
 
-                CaoDoTDauKC = CDbl(GetCellValue(i, Col_CDTKC))
-                CaoDoDinhHGC = CDbl(GetCellValue(i, Col_CDDHGC))
+                CaoDoTKC = CDbl(GetCellValue(i, Col_CDTKC))
+                CaoDoDayHGC = CDbl(GetCellValue(i, Col_CDDHGC))
 
                 ' This is the same advance as in TD_DrawPipe, so manhole centres line up with the
                 ' pipe ends. Both must change together.
                 pX = pX + GetCellValue(i, Col_Length) / TD_TLN + RongHGD / 2 / TD_TLN + RongHGC / 2 / TD_TLN
 
                 'Ve hamgatren ddoad va mep be day ban day
-                pts3dColl.Add(New Point3d(pX - RongHGC / 2 / TD_TLN, Pick_Point.Y + (CaoDoTDauKC - M_General.MSS) / TD_TLD, 0))
-                pts3dColl.Add(New Point3d(pX + RongHGC / 2 / TD_TLN, Pick_Point.Y + (CaoDoTDauKC - M_General.MSS) / TD_TLD, 0))
-                pts3dColl.Add(New Point3d(pX + RongHGC / 2 / TD_TLN, Pick_Point.Y + (CaoDoDinhHGC - M_General.MSS) / TD_TLD, 0))
-                pts3dColl.Add(New Point3d(pX - RongHGC / 2 / TD_TLN, Pick_Point.Y + (CaoDoDinhHGC - M_General.MSS) / TD_TLD, 0))
+                pts3dColl.Add(New Point3d(pX - RongHGC / 2 / TD_TLN, Pick_Point.Y + (CaoDoTKC - M_General.MSS) / TD_TLD, 0))
+                pts3dColl.Add(New Point3d(pX + RongHGC / 2 / TD_TLN, Pick_Point.Y + (CaoDoTKC - M_General.MSS) / TD_TLD, 0))
+                pts3dColl.Add(New Point3d(pX + RongHGC / 2 / TD_TLN, Pick_Point.Y + (CaoDoDayHGC - M_General.MSS) / TD_TLD, 0))
+                pts3dColl.Add(New Point3d(pX - RongHGC / 2 / TD_TLN, Pick_Point.Y + (CaoDoDayHGC - M_General.MSS) / TD_TLD, 0))
                 AddPlineClosed(pts3dColl, "ZENLATO_TD_Ho ga", "ByLayer") : pts3dColl.Clear()
 
                 If TD_Op_HGngoai Then
                     'Neu dang ve ho ga dan vuot thi co day ban ngoai
                     If TD_ShowBTLot Then
                         'Ve ban long 2 ben ho ga
-                        pts3dColl.Add(New Point3d(pX - (RongHGC / 2 + 0.1) / TD_TLN, Pick_Point.Y + (CaoDoDinhHGC - M_General.MSS) / TD_TLD, 0))
-                        pts3dColl.Add(New Point3d(pX + (RongHGC / 2 + 0.1) / TD_TLN, Pick_Point.Y + (CaoDoDinhHGC - M_General.MSS) / TD_TLD, 0))
-                        pts3dColl.Add(New Point3d(pX + (RongHGC / 2 + 0.1) / TD_TLN, Pick_Point.Y + (CaoDoDinhHGC - M_General.MSS) / TD_TLD - TD_BeDayBTLot / TD_TLD, 0))
-                        pts3dColl.Add(New Point3d(pX - (RongHGC / 2 + 0.1) / TD_TLN, Pick_Point.Y + (CaoDoDinhHGC - M_General.MSS) / TD_TLD - TD_BeDayBTLot / TD_TLD, 0))
+                        pts3dColl.Add(New Point3d(pX - (RongHGC / 2 + 0.1) / TD_TLN, Pick_Point.Y + (CaoDoDayHGC - M_General.MSS) / TD_TLD, 0))
+                        pts3dColl.Add(New Point3d(pX + (RongHGC / 2 + 0.1) / TD_TLN, Pick_Point.Y + (CaoDoDayHGC - M_General.MSS) / TD_TLD, 0))
+                        pts3dColl.Add(New Point3d(pX + (RongHGC / 2 + 0.1) / TD_TLN, Pick_Point.Y + (CaoDoDayHGC - M_General.MSS) / TD_TLD - TD_BeDayBTLot / TD_TLD, 0))
+                        pts3dColl.Add(New Point3d(pX - (RongHGC / 2 + 0.1) / TD_TLN, Pick_Point.Y + (CaoDoDayHGC - M_General.MSS) / TD_TLD - TD_BeDayBTLot / TD_TLD, 0))
                         AddPlineClosed(pts3dColl, "ZENLATO_TD_Ho ga", "ByLayer") : pts3dColl.Clear()
                     End If
                 Else
                     'Neu dang ve da non vua thong thuong thi se co day ban day
-                    pts3dColl.Add(New Point3d(pX - (RongHGC / 2 + 0.2) / TD_TLN, Pick_Point.Y + (CaoDoTDauKC - M_General.MSS) / TD_TLD, 0))
-                    pts3dColl.Add(New Point3d(pX + (RongHGC / 2 + 0.2) / TD_TLN, Pick_Point.Y + (CaoDoTDauKC - M_General.MSS) / TD_TLD, 0))
-                    pts3dColl.Add(New Point3d(pX + (RongHGC / 2 + 0.2) / TD_TLN, Pick_Point.Y + (CaoDoDinhHGC - M_General.MSS) / TD_TLD - TD_BeDayBanDayHG / TD_TLD, 0))
-                    pts3dColl.Add(New Point3d(pX - (RongHGC / 2 + 0.2) / TD_TLN, Pick_Point.Y + (CaoDoDinhHGC - M_General.MSS) / TD_TLD - TD_BeDayBanDayHG / TD_TLD, 0))
+                    pts3dColl.Add(New Point3d(pX - (RongHGC / 2 + 0.2) / TD_TLN, Pick_Point.Y + (CaoDoTKC - M_General.MSS) / TD_TLD, 0))
+                    pts3dColl.Add(New Point3d(pX + (RongHGC / 2 + 0.2) / TD_TLN, Pick_Point.Y + (CaoDoTKC - M_General.MSS) / TD_TLD, 0))
+                    pts3dColl.Add(New Point3d(pX + (RongHGC / 2 + 0.2) / TD_TLN, Pick_Point.Y + (CaoDoDayHGC - M_General.MSS) / TD_TLD - TD_BeDayBanDayHG / TD_TLD, 0))
+                    pts3dColl.Add(New Point3d(pX - (RongHGC / 2 + 0.2) / TD_TLN, Pick_Point.Y + (CaoDoDayHGC - M_General.MSS) / TD_TLD - TD_BeDayBanDayHG / TD_TLD, 0))
                     AddPlineClosed(pts3dColl, "ZENLATO_TD_Ho ga", "ByLayer") : pts3dColl.Clear()
 
                     'Ve ban long 2 ben ho ga
                     If TD_ShowBTLot Then
-                        pts3dColl.Add(New Point3d(pX - (RongHGC / 2 + 0.3) / TD_TLN, Pick_Point.Y + (CaoDoDinhHGC - M_General.MSS) / TD_TLD - TD_BeDayBanDayHG / TD_TLD, 0))
-                        pts3dColl.Add(New Point3d(pX + (RongHGC / 2 + 0.3) / TD_TLN, Pick_Point.Y + (CaoDoDinhHGC - M_General.MSS) / TD_TLD - TD_BeDayBanDayHG / TD_TLD, 0))
-                        pts3dColl.Add(New Point3d(pX + (RongHGC / 2 + 0.3) / TD_TLN, Pick_Point.Y + (CaoDoDinhHGC - M_General.MSS) / TD_TLD - TD_BeDayBanDayHG / TD_TLD - TD_BeDayBTLot / TD_TLD, 0))
-                        pts3dColl.Add(New Point3d(pX - (RongHGC / 2 + 0.3) / TD_TLN, Pick_Point.Y + (CaoDoDinhHGC - M_General.MSS) / TD_TLD - TD_BeDayBanDayHG / TD_TLD - TD_BeDayBTLot / TD_TLD, 0))
+                        pts3dColl.Add(New Point3d(pX - (RongHGC / 2 + 0.3) / TD_TLN, Pick_Point.Y + (CaoDoDayHGC - M_General.MSS) / TD_TLD - TD_BeDayBanDayHG / TD_TLD, 0))
+                        pts3dColl.Add(New Point3d(pX + (RongHGC / 2 + 0.3) / TD_TLN, Pick_Point.Y + (CaoDoDayHGC - M_General.MSS) / TD_TLD - TD_BeDayBanDayHG / TD_TLD, 0))
+                        pts3dColl.Add(New Point3d(pX + (RongHGC / 2 + 0.3) / TD_TLN, Pick_Point.Y + (CaoDoDayHGC - M_General.MSS) / TD_TLD - TD_BeDayBanDayHG / TD_TLD - TD_BeDayBTLot / TD_TLD, 0))
+                        pts3dColl.Add(New Point3d(pX - (RongHGC / 2 + 0.3) / TD_TLN, Pick_Point.Y + (CaoDoDayHGC - M_General.MSS) / TD_TLD - TD_BeDayBanDayHG / TD_TLD - TD_BeDayBTLot / TD_TLD, 0))
                         AddPlineClosed(pts3dColl, "ZENLATO_TD_Ho ga", "ByLayer") : pts3dColl.Clear()
                     End If
                 End If

@@ -160,7 +160,7 @@ Partial Public Class Ulti
                             Pnt3dColl.Clear() : Pnt3dCollCopy.Clear() : sLISTDouble.Clear() : sLISTObjID.Clear()
                             Dim pSP As Point3d = SPL.StartPoint
                             Dim pEP As Point3d = SPL.EndPoint
-                            Dim eExt As Extents3d = CType(SPL, Entity).GeometricExtents
+                            Dim eExt As Extents3d = SPL.GeometricExtents
                             Dim minP As Point3d = eExt.MinPoint
                             Dim maxP As Point3d = eExt.MaxPoint
                             ReDim TypValue(0)
@@ -272,30 +272,30 @@ Partial Public Class Ulti
                 ChieuRong.Add(Math.Abs(pnt2.X - pnt1.X))
             Next
         End Using
-        Dim PtXref As New Point3d(CDbl(TD_XrefX) - CDbl(TD_XrefLength) / 2 - CDbl(TD_XrefRight) / 2, CDbl(TD_XrefY) + CDbl(TD_XrefBottom), 0)
+        Dim PtXref As New Point3d(TD_XrefX - TD_XrefLength / 2 - TD_XrefRight / 2, TD_XrefY + TD_XrefBottom, 0)
         ' Frames are handled from the last selected to the first.
         For kk As Integer = 0 To pnt3dColl.Count - 1
             ' Only a frame exactly as wide as the usable sheet width sets ptView1; until one is
             ' seen, ptView1 stays at the origin.
-            If ChieuRong.Item(pnt3dColl.Count - 1 - kk) = CDbl(TD_XrefLength) - CDbl(TD_XrefRight) - CDbl(TD_XrefLeft) Then
-                ptView1 = New Point3d(pnt3dColl(pnt3dColl.Count - 1 - kk).X - (CDbl(TD_XrefLength) - CDbl(TD_XrefRight) - CDbl(TD_XrefLeft) - CDbl(TD_LengthDauTD) - 5) / 2 + 1, pnt3dColl(pnt3dColl.Count - 1 - kk).Y, 0)
+            If ChieuRong.Item(pnt3dColl.Count - 1 - kk) = TD_XrefLength - TD_XrefRight - TD_XrefLeft Then
+                ptView1 = New Point3d(pnt3dColl(pnt3dColl.Count - 1 - kk).X - (TD_XrefLength - TD_XrefRight - TD_XrefLeft - TD_LengthDauTD - 5) / 2 + 1, pnt3dColl(pnt3dColl.Count - 1 - kk).Y, 0)
             End If
             ' Each sheet moves one title-block length to the right, and Y is the centre of this
             ' frame's height above the sheet bottom.
-            PtXref = New Point3d(PtXref.X + TD_XrefLength, CDbl(TD_XrefBottom) + CDbl(TD_XrefY) + ChieuCao.Item(pnt3dColl.Count - 1 - kk) / 2, 0)
+            PtXref = New Point3d(PtXref.X + TD_XrefLength, TD_XrefBottom + TD_XrefY + ChieuCao.Item(pnt3dColl.Count - 1 - kk) / 2, 0)
             Dim DaiThuat As Double
             ' A narrower frame gets an extra strip viewport, TD_LengthDauTD + 6 wide, showing
             ' around ptView1, and the main viewport is moved right by half that width.
-            If ChieuRong.Item(pnt3dColl.Count - 1 - kk) < CDbl(TD_XrefLength) - CDbl(TD_XrefRight) - CDbl(TD_XrefLeft) Then
-                DaiThuat = (CDbl(TD_LengthDauTD) + 5 + 1) / 2
-                Dim PtViewLeft As New Point3d(PtXref.X - (ChieuRong.Item(pnt3dColl.Count - 1 - kk) - 1) / 2 + CDbl(TD_XrefLeft) / 2 - 0.5, PtXref.Y, 0)
+            If ChieuRong.Item(pnt3dColl.Count - 1 - kk) < TD_XrefLength - TD_XrefRight - TD_XrefLeft Then
+                DaiThuat = (TD_LengthDauTD + 5 + 1) / 2
+                Dim PtViewLeft As New Point3d(PtXref.X - (ChieuRong.Item(pnt3dColl.Count - 1 - kk) - 1) / 2 + TD_XrefLeft / 2 - 0.5, PtXref.Y, 0)
                 CreateViewport(PtViewLeft, ptView1, 1, ChieuCao.Item(pnt3dColl.Count - 1 - kk), DaiThuat * 2, "ZENLATO_Layout_Khung TD")
             Else
                 DaiThuat = 0
             End If
-            Dim PtViewRight As New Point3d(PtXref.X + DaiThuat + CDbl(TD_XrefLeft) / 2, PtXref.Y, 0)
+            Dim PtViewRight As New Point3d(PtXref.X + DaiThuat + TD_XrefLeft / 2, PtXref.Y, 0)
             CreateViewport(PtViewRight, pnt3dColl(pnt3dColl.Count - 1 - kk), 1, ChieuCao.Item(pnt3dColl.Count - 1 - kk), ChieuRong.Item(pnt3dColl.Count - 1 - kk), "ZENLATO_Layout_Khung TD")
-            AddBlockFormFile(TD_XrefPath, New Point3d(TD_XrefX + CDbl(TD_XrefLength) * (pnt3dColl.Count - 1 - kk), TD_XrefY, 0), 1, 0, "ZENLATO_Layout_Khung")
+            AddBlockFormFile(TD_XrefPath, New Point3d(TD_XrefX + TD_XrefLength * (pnt3dColl.Count - 1 - kk), TD_XrefY, 0), 1, 0, "ZENLATO_Layout_Khung")
         Next
         ' The frames are erased only after every viewport and title block is placed, because their
         ' sizes and centres were read from them first.

@@ -182,8 +182,8 @@ Public Class ZENLATO_BD
                         For y = LBound(AttrCollection) To UBound(AttrCollection)
                             ' Option Compare Text makes tag and cell comparisons ignore case, so
                             ' "hg1" matches "HG1".
-                            If CType(AttrCollection(y), Object).TagString = "HG" Then
-                                BlockPipeName = CType(AttrCollection(y), Object).TextString
+                            If AttrCollection(y).TagString = "HG" Then
+                                BlockPipeName = AttrCollection(y).TextString
                             End If
                         Next
                         'Update Pipe
@@ -199,11 +199,11 @@ Public Class ZENLATO_BD
 
                                 'UPDATE BLOCK
                                 For y = LBound(AttrCollection) To UBound(AttrCollection)
-                                    Dim tagValue As Object = CType(AttrCollection(y), Object).TagString
+                                    Dim tagValue As Object = AttrCollection(y).TagString
                                     If tagValue = "CD1" Then
-                                        CType(AttrCollection(y), Object).TextString = Format(BD_PhamViCongThoat, BD_Precision)
+                                        AttrCollection(y).TextString = Format(BD_PhamViCongThoat, BD_Precision)
                                     ElseIf tagValue = "CD2" Then
-                                        CType(AttrCollection(y), Object).TextString = Format(BD_CaoDoDayCong, BD_Precision)
+                                        AttrCollection(y).TextString = Format(BD_CaoDoDayCong, BD_Precision)
                                     End If
                                 Next
                             End If
@@ -294,8 +294,8 @@ Public Class ZENLATO_BD
                     If acadObj.HasAttributes Then
                         AttrCollection = acadObj.GetAttributes
                         For y = LBound(AttrCollection) To UBound(AttrCollection)
-                            If CType(AttrCollection(y), Object).TagString = "HG" Then
-                                BlockPipeName = CType(AttrCollection(y), Object).TextString
+                            If AttrCollection(y).TagString = "HG" Then
+                                BlockPipeName = AttrCollection(y).TextString
                             End If
                         Next
 
@@ -304,11 +304,11 @@ Public Class ZENLATO_BD
                                 BD_PhamViCongThoat = Math.Round(CDbl(Ulti.GetCellValue(xRow, 2)), 3)
                                 BD_CaoDoDayCong = Math.Round(CDbl(Ulti.GetCellValue(xRow, 9)), 3)
                                 For y = LBound(AttrCollection) To UBound(AttrCollection)
-                                    Dim tagValue As Object = CType(AttrCollection(y), Object).TagString
+                                    Dim tagValue As Object = AttrCollection(y).TagString
                                     If tagValue = "CDTK" Then
-                                        CType(AttrCollection(y), Object).TextString = Format(BD_PhamViCongThoat, BD_Precision)
+                                        AttrCollection(y).TextString = Format(BD_PhamViCongThoat, BD_Precision)
                                     ElseIf tagValue = "CDDHG" Then
-                                        CType(AttrCollection(y), Object).TextString = Format(BD_CaoDoDayCong, BD_Precision)
+                                        AttrCollection(y).TextString = Format(BD_CaoDoDayCong, BD_Precision)
                                     End If
 
                                 Next

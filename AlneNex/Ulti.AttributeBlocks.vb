@@ -42,12 +42,12 @@ Partial Public Class Ulti
                 Dim br As New BlockReference(pntInsert, bt(strBlockName))
                 Dim objId As ObjectId = cr.AppendEntity(br)
                 tr.AddNewlyCreatedDBObject(br, True)
-                For Each variableId As ObjectId In cr
-                    Dim variable As Entity = variableId.GetObject(OpenMode.ForRead)
-                    If TypeOf variable Is AttributeDefinition Then
-                        variable.UpgradeOpen()
+                For Each entId As ObjectId In cr
+                    Dim ent As Entity = entId.GetObject(OpenMode.ForRead)
+                    If TypeOf ent Is AttributeDefinition Then
+                        ent.UpgradeOpen()
 
-                        Dim attributeDef As AttributeDefinition = CType(variable, AttributeDefinition)
+                        Dim attributeDef As AttributeDefinition = CType(ent, AttributeDefinition)
                         Dim attRef As New AttributeReference()
                         attRef.SetAttributeFromBlock(attributeDef, br.BlockTransform)
 
@@ -347,12 +347,10 @@ Partial Public Class Ulti
                         Dim index As Integer = listTags.FindIndex(Function(t) t = attdef.Tag)
 
                         If index >= 0 Then
-                            ' AttributeReference derives from DBText, so the text and alignment
-                            ' members are reached through that cast.
-                            CType(attref, DBText).TextString = listValues(index)
+                            attref.TextString = listValues(index)
                             ' Recomputes the alignment point after the text changes, so text that
                             ' is not left-justified stays anchored.
-                            CType(attref, DBText).AdjustAlignment(db)
+                            attref.AdjustAlignment(db)
                         End If
                     End If
                 End If

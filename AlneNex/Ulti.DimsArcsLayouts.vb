@@ -99,8 +99,8 @@ Partial Public Class Ulti
 
     Public Sub AddArc()
 
-        Dim dbCurrent = Application.DocumentManager.MdiActiveDocument
-        Dim db As Database = dbCurrent.Database
+        Dim doc = Application.DocumentManager.MdiActiveDocument
+        Dim db As Database = doc.Database
         Try
             Using acTrans As Transaction = db.TransactionManager.StartTransaction()
                 Dim acBlkTbl As BlockTable
@@ -399,7 +399,7 @@ Partial Public Class Ulti
         Next
 
         Dim lm As LayoutManager = LayoutManager.Current
-        Dim btr As ObjectId = ObjectId.Null
+        Dim layoutId As ObjectId = ObjectId.Null
         Dim oldName, newName As String
 
         Try
@@ -409,11 +409,11 @@ Partial Public Class Ulti
                     oldName = item.Key
                     newName = item.Value
                     'Get the ObjectId of the layout by name
-                    btr = lm.GetLayoutId(oldName)
+                    layoutId = lm.GetLayoutId(oldName)
                     'Text the DBID to see if it's different from the Null objectID
                     If lm.GetLayoutId(oldName) <> ObjectId.Null Then
                         'If the layout exists then create the layoutobject contrained to the Layout called object by GetLayoutId
-                        Dim oLayout As Layout = TryCast(trans.GetObject(btr, _
+                        Dim oLayout As Layout = TryCast(trans.GetObject(layoutId, _
                                                         OpenMode.ForWrite),  _
                                                         Layout)
                         'Handle Events - at the beginning of renaming a layout and the end...

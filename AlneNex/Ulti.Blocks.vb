@@ -32,29 +32,29 @@ Partial Public Class Ulti
                 Using acTrans As Transaction = acCurDb.TransactionManager.StartTransaction()
                     ' A transaction on the source database is needed to open its block table when
                     ' the definition has to be copied.
-                    Using acBlkTblTo As Transaction = ObDB.TransactionManager.StartTransaction
+                    Using acTransSrc As Transaction = ObDB.TransactionManager.StartTransaction
 
-                        Dim acBlkTblFrom As BlockTable
-                        acBlkTblFrom = TryCast(acCurDb.BlockTableId.GetObject(OpenMode.ForRead), BlockTable)
-                        Dim acBlockTblToNew As BlockTable
+                        Dim acBlkTbl As BlockTable
+                        acBlkTbl = TryCast(acCurDb.BlockTableId.GetObject(OpenMode.ForRead), BlockTable)
+                        Dim acBlkTblSrc As BlockTable
 
-                        Dim acBlkTblRecSpaceFromNew As BlockTableRecord
-                        acBlkTblRecSpaceFromNew = TryCast(acCurDb.CurrentSpaceId.GetObject(OpenMode.ForRead), BlockTableRecord)
+                        Dim acBlkTblRec As BlockTableRecord
+                        acBlkTblRec = TryCast(acCurDb.CurrentSpaceId.GetObject(OpenMode.ForRead), BlockTableRecord)
 
                         ' An existing definition in the current drawing is reused as it is; the
                         ' file is only consulted when the name is missing.
-                        If Not acBlkTblFrom.Has(BlkName) Then
+                        If Not acBlkTbl.Has(BlkName) Then
 
-                            acBlockTblToNew = TryCast(ObDB.BlockTableId.GetObject(OpenMode.ForRead), BlockTable)
+                            acBlkTblSrc = TryCast(ObDB.BlockTableId.GetObject(OpenMode.ForRead), BlockTable)
 
 
-                            Dim objId As New IdMapping
+                            Dim acIdMap As New IdMapping
                             Dim acObjIdColl As New ObjectIdCollection
                             Try
                                 ' The indexer throws when the source file has no block of this
                                 ' name; the current transaction is then committed with nothing
                                 ' placed.
-                                acObjIdColl.Add(acBlockTblToNew(BlkName))
+                                acObjIdColl.Add(acBlkTblSrc(BlkName))
                             Catch
                                 acTrans.Commit()
                                 Return
@@ -64,16 +64,16 @@ Partial Public Class Ulti
                             ' This copies the definition and the records it depends on into the
                             ' current block table; same-named records already in the drawing are
                             ' replaced by the source ones.
-                            acCurDb.WblockCloneObjects(acObjIdColl, acBlkTblFrom.ObjectId, objId, DuplicateRecordCloning.Replace, False)
+                            acCurDb.WblockCloneObjects(acObjIdColl, acBlkTbl.ObjectId, acIdMap, DuplicateRecordCloning.Replace, False)
                         End If
 
-                        Dim newBlkId As ObjectId = acBlkTblFrom(BlkName).GetObject(OpenMode.ForRead).ObjectId
+                        Dim newBlkId As ObjectId = acBlkTbl(BlkName).GetObject(OpenMode.ForRead).ObjectId
                         ' The current space was opened for read above and must be writable before
                         ' a reference can be appended.
-                        acBlkTblRecSpaceFromNew.UpgradeOpen()
+                        acBlkTblRec.UpgradeOpen()
 
                         Dim acBlkRef As BlockReference = New BlockReference(Point, newBlkId)
-                        acBlkTblRecSpaceFromNew.AppendEntity(acBlkRef)
+                        acBlkTblRec.AppendEntity(acBlkRef)
                         acTrans.AddNewlyCreatedDBObject(acBlkRef, True)
                         ' Rotation is in radians, about the insertion point.
                         acBlkRef.Rotation = Rotation
@@ -243,8 +243,8 @@ Partial Public Class Ulti
 
 
         Public Shared Sub PurgeBlock(ByVal BlockName As String)
-            Dim Bs As Database = HostApplicationServices.WorkingDatabase
-                Using trans As Transaction = Bs.TransactionManager.StartTransaction()
+            Dim db As Database = HostApplicationServices.WorkingDatabase
+                Using trans As Transaction = db.TransactionManager.StartTransaction()
                     Dim Ed As Editor = Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument.Editor
                     Try
                         ' Group code 0 filters on entity type and 2 on block name, so every placed
@@ -261,7 +261,7 @@ Partial Public Class Ulti
                             Next
                         End If
 
-                        Dim bt As BlockTable = trans.GetObject(Bs.BlockTableId, OpenMode.ForRead)
+                        Dim bt As BlockTable = trans.GetObject(db.BlockTableId, OpenMode.ForRead)
                         ' Leaving here without a commit also discards the erasures made above.
                         If Not bt.Has(BlockName) Then
                             Exit Sub
@@ -271,7 +271,7 @@ Partial Public Class Ulti
 
                         Dim idcol As New ObjectIdCollection
                         idcol.Add(btr.ObjectId)
-                        Bs.Purge(idcol)
+                        db.Purge(idcol)
                         ' Placed copies are erased first so no remaining reference points at the
                         ' removed definition. Purge drops the id while something else, such as a
                         ' reference inside another block, still uses it; the definition then stays.
